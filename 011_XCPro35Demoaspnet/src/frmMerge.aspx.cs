@@ -79,6 +79,7 @@ namespace XCPro35Demo_aspnet
 			}
 
 			string []str = Directory.GetFiles(strMerge);
+			Array.Sort(str);
 			if(str.Length<2)
 			{
 				common.DisplayRes(true, "Must be selected more than one file", lblStatus);

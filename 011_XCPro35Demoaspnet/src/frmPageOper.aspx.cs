@@ -152,10 +152,10 @@ namespace XCPro35Demo_aspnet
 				}
 				// new box coordinates
 				XCPro35_Defs.PXC_RectF rect;
-				rect.left = Convert.ToInt32(txtLeft.Text);
-				rect.top = Convert.ToInt32(txtTop.Text);
-				rect.right = Convert.ToInt32(txtRight.Text);
-				rect.bottom = Convert.ToInt32(txtBottom.Text);
+				rect.left = Convert.ToDouble(txtLeft.Text);
+				rect.top = Convert.ToDouble(txtTop.Text);
+				rect.right = Convert.ToDouble(txtRight.Text);
+				rect.bottom = Convert.ToDouble(txtBottom.Text);
 					
 				XCPro35_Defs.PXCp_PageSetBox(m_PDF, page, XCPro35_Defs.PXC_PageBox.PB_CropBox, ref rect);
 					
