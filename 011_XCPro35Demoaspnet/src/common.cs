@@ -128,7 +128,7 @@ namespace XCPro35Demo_aspnet
 					DisplayRes(true, "The file \"" + postedFile.FileName + "\" is not a valid pdf file", lblStatus);
 					return path;
 				}
-				path = page.MapPath(page.Request.ApplicationPath + "\\tmp\\" + fileName + ".pdf");
+				path = page.MapPath(page.Request.ApplicationPath + "/tmp/" + fileName + ".pdf");
 				postedFile.SaveAs(path);
 			}
 			catch(Exception ex)
