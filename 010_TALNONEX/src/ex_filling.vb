@@ -191,11 +191,11 @@ Public Class ex_filling
         While (i <= 2)
 
             offset = Marshal.OffsetOf(triangle(i).GetType(), "Vertex1").ToInt32()
-            Marshal.WriteInt32(pMesh, typeLen * i + offset, Marshal.ReadInt32(triangle(i), offset))
+            Marshal.WriteInt32(pMesh, typeLen * i + offset, triangle(i).Vertex1)
             offset = Marshal.OffsetOf(triangle(i).GetType(), "Vertex2").ToInt32()
-            Marshal.WriteInt32(pMesh, typeLen * i + offset, Marshal.ReadInt32(triangle(i), offset))
+            Marshal.WriteInt32(pMesh, typeLen * i + offset, triangle(i).Vertex2)
             offset = Marshal.OffsetOf(triangle(i).GetType(), "Vertex3").ToInt32()
-            Marshal.WriteInt32(pMesh, typeLen * i + offset, Marshal.ReadInt32(triangle(i), offset))
+            Marshal.WriteInt32(pMesh, typeLen * i + offset, triangle(i).Vertex3)
 
 
             i += 1
@@ -251,9 +251,9 @@ Public Class ex_filling
         While (i <= 2)
 
             offset = Marshal.OffsetOf(Rect(i).GetType(), "UpperLeft").ToInt32()
-            Marshal.WriteInt32(pMesh, typeLen * i + offset, Marshal.ReadInt32(Rect(i), offset))
+            Marshal.WriteInt32(pMesh, typeLen * i + offset, Rect(i).UpperLeft)
             offset = Marshal.OffsetOf(Rect(i).GetType(), "LowerRight").ToInt32()
-            Marshal.WriteInt32(pMesh, typeLen * i + offset, Marshal.ReadInt32(Rect(i), offset))
+            Marshal.WriteInt32(pMesh, typeLen * i + offset, Rect(i).LowerRight)
 
 
             i += 1
@@ -333,9 +333,9 @@ Public Class ex_filling
         While (i <= 2)
 
             offset = Marshal.OffsetOf(Rect(i).GetType(), "UpperLeft").ToInt32()
-            Marshal.WriteInt32(pMesh, typeLen * i + offset, Marshal.ReadInt32(Rect(i), offset))
+            Marshal.WriteInt32(pMesh, typeLen * i + offset, Rect(i).UpperLeft)
             offset = Marshal.OffsetOf(Rect(i).GetType(), "LowerRight").ToInt32()
-            Marshal.WriteInt32(pMesh, typeLen * i + offset, Marshal.ReadInt32(Rect(i), offset))
+            Marshal.WriteInt32(pMesh, typeLen * i + offset, Rect(i).LowerRight)
 
 
             i += 1
