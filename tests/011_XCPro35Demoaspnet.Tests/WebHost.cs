@@ -53,7 +53,7 @@ namespace XCPro35Demoaspnet.Tests
         public void Dispose()
         {
             // SIGTERM: the script stops nginx and the FastCGI server
-            Process.Start("kill", proc.Id.ToString()).WaitForExit();
+            Process.Start("/bin/sh", "-c \"kill " + proc.Id + "\"").WaitForExit();
             proc.WaitForExit(20000);
         }
     }
