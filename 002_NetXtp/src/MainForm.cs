@@ -869,7 +869,7 @@ namespace NetXtp
 
 				for(int i=0;i<lstHttpHeaders.Items.Count;i++)
 				{
-					nRet = NetLib.NXC_xTP_SetFieldA( hPost, lstHttpHeaders.Items[i].Text, 
+					nRet = NetLib.NXC_xTP_SetHeaderA( hPost, lstHttpHeaders.Items[i].Text, 
 						lstHttpHeaders.Items[i].SubItems[1].Text );
 
 					if( 0 != nRet )

@@ -237,8 +237,7 @@ Public Class Form1
             i = 0
             lItems = lstForm.Items.Count - 1
             Do While i <= lItems
-                ' SubItems(1) exists because the add handlers always add a value subitem. Headers
-                ' use the same call.
+                ' SubItems(1) exists because the add handlers always add a value subitem.
                 lErr = NetLib.NXC_xTP_SetFieldA(lID, lstForm.Items(i).Text, _
                     lstForm.Items(i).SubItems(1).Text)
                 If lErr <> 0 Then GoTo UL_RET
@@ -249,7 +248,7 @@ Public Class Form1
             i = 0
             lHeaders = lstHttpHeaders.Items.Count - 1
             Do While i <= lHeaders
-                lErr = NetLib.NXC_xTP_SetFieldA(lID, lstHttpHeaders.Items(i).Text, _
+                lErr = NetLib.NXC_xTP_SetHeaderA(lID, lstHttpHeaders.Items(i).Text, _
                     lstHttpHeaders.Items(i).SubItems(1).Text)
                 If lErr <> 0 Then GoTo UL_RET
                 i = i + 1

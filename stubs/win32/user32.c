@@ -13,3 +13,18 @@ unsigned int RegisterWindowMessageA(const char *name)
 		h = (h ^ (unsigned char)tolower((unsigned char)*name)) * 16777619u;
 	return 0xC000 | (h & 0x3FFF);
 }
+
+/* GetSystemMenu / AppendMenu (002, 007 constructors): X11 has no window system menu, so nothing shows
+   the appended items; the menu handle is a token for the window (0 when bRevert asks to restore the
+   default menu, as on Windows), and appending succeeds. The About item (command 666) is reached by
+   posting WM_SYSCOMMAND with wParam 666 to the window, as the menu would. */
+int GetSystemMenu(int hWnd, int bRevert)
+{
+	return bRevert ? 0 : (hWnd & 0x3FFF) | 0x4000;
+}
+
+int AppendMenu(int hMenu, int uFlags, int uIDNewItem, const char *lpNewItem)
+{
+	(void)uFlags; (void)uIDNewItem; (void)lpNewItem;
+	return hMenu != 0;
+}
