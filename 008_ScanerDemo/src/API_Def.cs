@@ -443,14 +443,14 @@ namespace ScanerDemo
 		/// <param name="DeviceID">设备ID，标识唯一性</param>
 		/// <param name="DriverVersion">驱动版本号</param>
 		/// <param name="WIAVersion">WIA版本号</param>
-      	[StructLayout( LayoutKind.Sequential, Pack = 4 )]
+      	[StructLayout( LayoutKind.Sequential )]
 		public struct WIA_Device_Information
 		{
 	    	/// <summary>
 	    	/// The order and types of these fields must match the native structure exactly, since
 	    	/// the layout is Sequential. Each LPWStr field is marshaled as a pointer, so the struct
-	    	/// size depends on pointer size. With Pack = 4 there is no padding, which gives 6 * 4 +
-	    	/// 4 = 28 bytes in a 32-bit process and 6 * 8 + 4 = 52 bytes in a 64-bit one.
+	    	/// size depends on pointer size. With natural alignment this gives 6 * 4 + 4 = 28 bytes in a
+	    	/// 32-bit process and 6 * 8 + 4 + 4 (padding before DeviceName) = 56 bytes in a 64-bit one.
 	    	/// </summary>
 	    	[ MarshalAs( UnmanagedType.LPWStr ) ] public string  VendorDecsription; // A string indicating the name of the manufacturer of the device. 
 	    	[ MarshalAs( UnmanagedType.LPWStr ) ] public string  DeviceDecsription;  // A string indicating the type of device, for example, "Flatbed Scanner". 
@@ -1248,7 +1248,7 @@ namespace ScanerDemo
 		/// <summary>
 		/// 设备信息(关于这个结构,请查看Twain规范)
 		/// </summary>
-    	[StructLayout( LayoutKind.Sequential, Pack = 4 )]
+    	[StructLayout( LayoutKind.Sequential, Pack = 2 )]
     	public struct TW_IDENTITY_4
     	{
         	/// <summary>

@@ -308,7 +308,7 @@ namespace ScanerDemo
 
 			Debuggi.WriteLine("SXC_GetSourcesInfo", lRes);
 			
-			int ip = buffer.ToInt32();
+			long ip = buffer.ToInt64();
 			// Record i starts at byte offset i * srcSize, so the pointer advances by exactly one
 			// marshalled struct size per step.
 			for (i=0; i<SrcNum; i++)

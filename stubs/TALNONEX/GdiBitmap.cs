@@ -39,6 +39,7 @@ namespace TALNONEX
             for (int y = 0; y < bm.bmHeight; y++)
                 Marshal.Copy(bits, y * bm.bmWidth * 4, new IntPtr(bd.Scan0.ToInt64() + (long)y * bd.Stride), bm.bmWidth * 4);
             bmp.UnlockBits(bd);
+            bmp.SetResolution(96, 96);
             return bmp;
         }
     }

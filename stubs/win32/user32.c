@@ -14,6 +14,20 @@ unsigned int RegisterWindowMessageA(const char *name)
 	return 0xC000 | (h & 0x3FFF);
 }
 
+/* GetDC / ReleaseDC (005/008 frmChild.SaveToFile): a device context of a window. No drawing goes
+   through it here; the stand-in of gdi32 ignores the DC its bitmap calls get, so the handle is a token
+   for the window (never 0, the failure value). */
+int GetDC(int hWnd)
+{
+	return (hWnd & 0x3FFF) | 0x8000;
+}
+
+int ReleaseDC(int hWnd, int hDC)
+{
+	(void)hWnd;
+	return hDC != 0;
+}
+
 /* GetSystemMenu / AppendMenu (002, 007 constructors): X11 has no window system menu, so nothing shows
    the appended items; the menu handle is a token for the window (0 when bRevert asks to restore the
    default menu, as on Windows), and appending succeeds. The About item (command 666) is reached by
