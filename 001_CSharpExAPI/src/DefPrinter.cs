@@ -11,8 +11,6 @@ namespace CSharpExAPI
 	{
 		public static bool Get( ref string name )
 		{
-			// Listing the printers makes Mono read the default anew.
-			PrinterSettings.StringCollection printers = PrinterSettings.InstalledPrinters;
 			name = new PrinterSettings().PrinterName;
 			return name.Length > 0;
 		}
@@ -20,7 +18,9 @@ namespace CSharpExAPI
 		public static bool Set( string name )
 		{
 			Environment.SetEnvironmentVariable( "PRINTER", name );
-			return true;
+			// Mono reads the default when it lists the printers: listing them anew makes printing
+			// use the new one from now on.
+			return PrinterSettings.InstalledPrinters.Count > 0;
 		}
 	}
 }

@@ -106,9 +106,6 @@ namespace AxSHDocVw
 		{
 			if (cmdID != SHDocVw.OLECMDID.OLECMDID_PRINT)
 				return;
-			// Mono reads the default printer when it lists the printers: list them anew so that
-			// a default changed since is the one printed to.
-			int count = PrinterSettings.InstalledPrinters.Count;
 			string rest = pageText;
 			using (PrintDocument pd = new PrintDocument())
 			using (Font font = new Font(FontFamily.GenericSansSerif, 11))

@@ -4,8 +4,8 @@
    in Mono's registry files): it posts "TALNONEX3_StartDoc" (lParam = JOB) to each such window, waits for
    the program to write the job's settings to the key ...\Control\<JOB as 8 hex digits>, makes the PDF
    with Ghostscript's ps2pdf from the spooled PostScript where Save.FullFileName says, with the
-   compression and font settings read there, opens it with xdg-open when Save.App.Run is "default",
-   and posts "TALNONEX3_DocSaved". Window messages go the way Mono's Windows Forms posts them to
+   compression and font settings read there, opens it with xdg-open (or the program named in PDF_VIEWER)
+   when Save.App.Run is "default", and posts "TALNONEX3_DocSaved". Window messages go the way Mono's Windows Forms posts them to
    itself: an X ClientMessage of type _SWF_PostMessageAtom; the numbers come from user32's
    RegisterWindowMessageA (libuser32.so beside this program), as the programs get them. */
 #define _GNU_SOURCE
@@ -171,7 +171,7 @@ int main(int argc, char **argv)
 		return fprintf(stderr, "pdfdriver: job %ld: no PDF written to \"%s\"\n", id, out), 1;
 	unlink(argv[2]);
 	if (!strcmp(value(job, "Save.App.Run"), "default")) {
-		char *open[] = { "xdg-open", out, NULL };
+		char *open[] = { getenv("PDF_VIEWER") ? getenv("PDF_VIEWER") : "xdg-open", out, NULL };
 		pid_t pid;
 		posix_spawnp(&pid, open[0], NULL, NULL, open, environ);
 	}
