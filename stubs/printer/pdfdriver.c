@@ -12,6 +12,7 @@
 #include <ctype.h>
 #include <dlfcn.h>
 #include <glob.h>
+#include <pwd.h>
 #include <libgen.h>
 #include <spawn.h>
 #include <stdio.h>
@@ -115,6 +116,8 @@ int main(int argc, char **argv)
 	void *user32;
 	int i, n;
 
+	if (!home && getpwuid(getuid()))
+		home = getpwuid(getuid())->pw_dir; /* as Mono finds the user's home */
 	if (argc != 3 || !printer || !home)
 		return fprintf(stderr, "usage: PDF_PRINTER=name pdfdriver JOB SPOOLFILE\n"), 2;
 	id = atol(argv[1]);
