@@ -87,6 +87,9 @@ Public Class FrmMainTests
         Assert.Contains("/Subtype /Image /Width 16 /Height 16", pdf)
         ' The pattern chosen between building the ellipse and stroking it comes before the path.
         Assert.Matches("/Pattern CS /P\d+ SCN\n[\d.]+ [\d.]+ m\n", pdf)
+        ' Dash state until NoDash; a caption keeps the fill gray set before it for the rectangle after it.
+        Assert.Matches("\[20 10\] 5 d\n[^d]+\nS\n\[\] 0 d\n", pdf)
+        Assert.Matches("0.9098 g\nq\n0 0 0 rg\nBT[^Q]+Q\n[^\n]+ re\nS\nq\n0 0 0 rg\nBT[^Q]+Q\n[^\n]+ re\nf\n", pdf)
         Assert.Contains("/ShadingType 4", pdf)
         Assert.Contains("7 Tr -10 Tc", pdf)
         Assert.Contains("/PCS cs 0.9412 0.902 0.549 /P", pdf)
