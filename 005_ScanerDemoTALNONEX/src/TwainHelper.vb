@@ -335,7 +335,7 @@ Public Class TwainHelper
 
         Dim error_code As Integer
         Dim i As Integer
-        Dim basePtr As Integer
+        Dim basePtr As Long
         Dim ptr As IntPtr
         Dim src As IntPtr
 
@@ -360,7 +360,7 @@ Public Class TwainHelper
 
 
         Debuggi.WriteLine("SXC_GetSourcesInfo", error_code)
-        basePtr = src.ToInt32()
+        basePtr = src.ToInt64()
         For i = 0 To SrcNum - 1
             ptr = New System.IntPtr(basePtr)
             ' PtrToStructure builds a new managed value from the bytes, so idents keeps no pointer
@@ -483,7 +483,7 @@ Public Class TwainHelper
         End If
 
     End Sub
-    Public Sub GetMaxHeight(ByVal mVal As Single)
+    Public Sub GetMaxHeight(ByRef mVal As Single)
 
         If Me.m_object = 0 Then
             Throw New EmptyTwainObjectException
@@ -1060,6 +1060,48 @@ Public Class TwainScaner
             ' report it.
             Throw
         End Try
+    End Sub
+
+    Public Sub Uninit() Implements IScaner.Uninit
+        If ShowErrIfNeed() Then
+            Return
+        End If
+        m_Caller.CallDemoFunc(m_parent, New Caller.DemoFunc(AddressOf m_helper.DeleteTwainObject))
+    End Sub
+
+    Public Sub SelectDataSourceUI() Implements IScaner.SelectDataSourceUI
+        If ShowErrIfNeed() Then
+            Return
+        End If
+        m_Caller.CallDemoFunc(m_parent, New Caller.DemoFunc(AddressOf m_helper.SelectTwainSourceUI))
+    End Sub
+
+    Public Sub SelectDefaultDataSource()
+        If ShowErrIfNeed() Then
+            Return
+        End If
+        m_Caller.CallDemoFunc(m_parent, New Caller.DemoFunc(AddressOf m_helper.SelectDefaultDS))
+    End Sub
+
+    Public Sub OpenDataSource()
+        If ShowErrIfNeed() Then
+            Return
+        End If
+        m_Caller.CallDemoFunc(m_parent, New Caller.DemoFunc(AddressOf m_helper.OpenSource))
+    End Sub
+
+    Public Sub CloseDataSource()
+        If ShowErrIfNeed() Then
+            Return
+        End If
+        m_Caller.CallDemoFunc(m_parent, New Caller.DemoFunc(AddressOf m_helper.CloseDS))
+    End Sub
+
+    Public Sub GetOSEStat()
+        If ShowErrIfNeed() Then
+            Return
+        End If
+        m_Caller.CallDemoFunc(m_parent, New Caller.DemoFunc(AddressOf m_helper.GetDS_Status))
     End Sub
 
     Public Sub SelectDataSourceByID() Implements IScaner.SelectDataSourceByID

@@ -202,7 +202,7 @@ Public Class Twain_Def
     Public Declare Function SXC_GetYResolutionInfo Lib "xcscan30" (ByVal twObject As Int32, ByRef Min_val As Single, ByRef Max_val As Single, _
                                                              ByRef Current As Single, ByRef [Def] As Single) As Int32
     Public Declare Function SXC_SetXResolution Lib "xcscan30" (ByVal twObject As Int32, ByVal XRes As Single) As Int32
-    Public Declare Function SXC_SetYResolution Lib "xcscan30" (ByVal twObject As Int32, ByVal YRes As Single) As Object
+    Public Declare Function SXC_SetYResolution Lib "xcscan30" (ByVal twObject As Int32, ByVal YRes As Single) As Int32
 
     Public Declare Function SXC_SetImageLayout Lib "xcscan30" (ByVal twObject As Int32, ByRef pFrame As twFrame) As Int32
     Public Declare Function SXC_GetImageLayout Lib "xcscan30" (ByVal twObject As Int32, ByRef pFrame As twFrame) As Int32

@@ -50,6 +50,22 @@ Public Class WiaScaner
         AddHandler m_helper.ScanerMsg, AddressOf OnScan
     End Sub
 
+    Public Sub Uninit()
+        If ShowErrIfNeed() Then
+            Exit Sub
+        End If
+
+        m_Caller.CallDemoFunc(m_parent, New Caller.DemoFunc(AddressOf m_helper.DeleteWiaObject))
+    End Sub
+
+    Public Sub SelectDataSourceUI()
+        If ShowErrIfNeed() Then
+            Exit Sub
+        End If
+
+        m_Caller.CallDemoFunc(m_parent, New Caller.DemoFunc(AddressOf m_helper.SelectDeviceUI))
+    End Sub
+
     Public Sub SelectDataSourceByID()
         If ShowErrIfNeed() Then
             Exit Sub

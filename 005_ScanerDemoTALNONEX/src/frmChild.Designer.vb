@@ -11,8 +11,9 @@ Partial Class frmChild
             End If
         End If
         MyBase.Dispose(disposing)
-        If m_BitmapData.ToInt32 > 0 Then
+        If m_BitmapData <> IntPtr.Zero Then
             Marshal.FreeHGlobal(m_BitmapData)
+            m_BitmapData = IntPtr.Zero
         End If
 
     End Sub

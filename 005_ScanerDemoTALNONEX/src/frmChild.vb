@@ -149,7 +149,7 @@ Public Class frmChild
 
         ' Each palette entry or mask takes 4 bytes, so 256 entries take 1024 bytes.
         PalSize *= 4 ' 4 bytes
-        pPal = New IntPtr(pData.ToInt32() + Marshal.SizeOf(bmih))
+        pPal = New IntPtr(pData.ToInt64() + Marshal.SizeOf(bmih))
         ' Rows are padded to a 4-byte boundary. For example, 100 pixels at 24 bpp gives (2400 +
         ' 31) \ 32 = 75 dwords, so the stride is 300 bytes.
         stride = ((width * bmih.biBitCount + 31) \ 32) * 4
@@ -158,10 +158,10 @@ Public Class frmChild
             ' For a bottom-up image, scan0 points at the last row in memory, which is the top row
             ' of the picture. The negative stride then walks upward. For example, 3 rows of 300
             ' bytes start at offset header + palette + 600.
-            scan0 = New IntPtr(m_BitmapData.ToInt32() + Marshal.SizeOf(bmih) + PalSize + stride * (height - 1))
+            scan0 = New IntPtr(m_BitmapData.ToInt64() + Marshal.SizeOf(bmih) + PalSize + stride * (height - 1))
             stride = -stride
         Else               'if top-down
-            scan0 = New IntPtr(m_BitmapData.ToInt32() + Marshal.SizeOf(bmih) + PalSize)
+            scan0 = New IntPtr(m_BitmapData.ToInt64() + Marshal.SizeOf(bmih) + PalSize)
             ' A negative height marks a top-down DIB. GDI+ needs the positive row count.
             height = -height
         End If
@@ -189,7 +189,7 @@ Public Class frmChild
     <DllImport("gdi32")> Public Shared Function CreateCompatibleDC(ByVal hdc As Integer) As Integer
     End Function
 
-    <DllImport("gdi32")> Public Shared Function CreateDIBitmap(ByVal hdc As Integer, ByVal lpbmih As Integer, ByVal fdwInit As Integer, ByVal lpbInit As Integer, ByVal lpbmi As Integer, ByVal fuUsage As Integer) As Integer
+    <DllImport("gdi32")> Public Shared Function CreateDIBitmap(ByVal hdc As Integer, ByVal lpbmih As IntPtr, ByVal fdwInit As Integer, ByVal lpbInit As IntPtr, ByVal lpbmi As IntPtr, ByVal fuUsage As Integer) As Integer
     End Function
     <DllImport("gdi32")> Public Shared Function SelectObject(ByVal hdc As Integer, ByVal obj As Integer) As Integer
     End Function
@@ -267,7 +267,7 @@ Public Class frmChild
             'create GDI image context
             hdcImage = CreateCompatibleDC(hdc)
             'create DDB image
-            hbmimage = CreateDIBitmap(hdc, m_BitmapData.ToInt32(), 4, m_BitmapData.ToInt32() + bmih.biSize + ppalsize, m_BitmapData.ToInt32, 0)
+            hbmimage = CreateDIBitmap(hdc, m_BitmapData, 4, New IntPtr(m_BitmapData.ToInt64() + bmih.biSize + ppalsize), m_BitmapData, 0)
             'select and add image into dc
             PageHandle = SelectObject(hdcImage, hbmimage)
             'Add image to the page into document scope

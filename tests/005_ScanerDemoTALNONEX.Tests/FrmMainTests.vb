@@ -1,0 +1,179 @@
+Imports System.Diagnostics
+Imports System.IO
+Imports System.Linq
+Imports System.Reflection
+Imports ScanerDemo_TALNONEX
+
+' Drives frmMain as the program does: its menu handlers run on the stand-in scanner
+' (stubs/xcscan30); dialogs are answered as a user would, from Application.Idle.
+Public Class FrmMainTests
+
+    Const Any As BindingFlags = BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Instance
+
+    Private Shared Function [Get](ByVal o As Object, ByVal field As String) As Object
+        Return o.GetType().GetField(field, Any).GetValue(o)
+    End Function
+
+    Private Shared Sub Menu(ByVal frm As Form, ByVal handler As String)
+        frm.GetType().GetMethod(handler, Any).Invoke(frm, New Object() {frm, EventArgs.Empty})
+    End Sub
+
+    ' Runs act; the first dialog that opens meanwhile goes to answer, which closes it.
+    Private Shared Sub WithDialog(ByVal act As Action, ByVal answer As Action(Of Form))
+        Dim idle As EventHandler = Nothing
+        idle = Sub(s, e)
+                   Dim dlg As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Modal AndAlso f.Visible)
+                   If dlg Is Nothing Then Return
+                   RemoveHandler Application.Idle, idle
+                   answer(dlg)
+               End Sub
+        AddHandler Application.Idle, idle
+        Try
+            act()
+        Finally
+            RemoveHandler Application.Idle, idle
+        End Try
+    End Sub
+
+    ' The text of the message box act shows ("" if none).
+    Private Shared Function MessageOf(ByVal act As Action) As String
+        Dim text As String = ""
+        WithDialog(act, Sub(dlg)
+                            text = CStr([Get](dlg, "msgbox_text"))
+                            dlg.Close()
+                        End Sub)
+        Return text
+    End Function
+
+    Private Shared Function Page(ByVal child As Form) As Bitmap
+        Return CType([Get](child, "m_Bitmap"), Bitmap)
+    End Function
+
+    Private Shared Function Start() As frmMain
+        Dim frm As New frmMain()
+        frm.Show()
+        Return frm
+    End Function
+
+    Private Shared Function Run(ByVal exe As String, ByVal args As String) As String
+        Dim psi As New ProcessStartInfo(exe, args) With {.UseShellExecute = False, .RedirectStandardOutput = True}
+        Using p As Process = Process.Start(psi)
+            Dim s As String = p.StandardOutput.ReadToEnd()
+            p.WaitForExit()
+            Return s
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub TwainScanShowsThePageInAChildWindow()
+        Using frm As frmMain = Start()
+            Menu(frm, "mnuTwain_CreateObj_Click")
+            Menu(frm, "mnuTwain_Scan_Click")
+            Dim child As frmChild = Assert.IsType(Of frmChild)(Assert.Single(frm.MdiChildren))
+            Assert.True(child.Visible)
+            Dim pg As Bitmap = Page(child)
+            Assert.Same(pg, child.pictureBox.Image)
+            ' Letter at 100 dpi: black border, red at the left of the colour band on top.
+            Assert.Equal(New Size(850, 1100), pg.Size)
+            Assert.Equal(Color.Black.ToArgb(), pg.GetPixel(5, 5).ToArgb())
+            Dim c As Color = pg.GetPixel(40, 100)
+            Assert.True(c.R > 200 AndAlso c.G < 60 AndAlso c.B < 60, c.ToString())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub WiaTransferShowsProgressThenThePage()
+        Using frm As frmMain = Start()
+            Menu(frm, "mnuWia_CreateObj_Click")
+            Menu(frm, "mnuWia_DoTrans_Click")
+            Dim child As frmChild = Assert.IsType(Of frmChild)(Assert.Single(frm.MdiChildren))
+            Assert.Equal(New Size(850, 1100), Page(child).Size)
+            Dim progress As frmProgress = CType([Get]([Get](frm, "m_WiaScaner"), "m_ProgressForm"), frmProgress)
+            Assert.Equal(100, progress.prgScan.Value)
+            Assert.False(progress.Visible)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SaveWritesTheActivePageToPdf()
+        Dim file As String = Path.Combine(Path.GetTempPath(), "scanerdemo005_" & Guid.NewGuid().ToString("N") & ".pdf")
+        Dim dir As String = Path.Combine(Path.GetTempPath(), Path.GetFileNameWithoutExtension(file))
+        Using frm As frmMain = Start()
+            Menu(frm, "mnuTwain_CreateObj_Click")
+            Menu(frm, "mnuTwain_ScanUI_Click")
+            Dim child As frmChild = CType(frm.MdiChildren(0), frmChild)
+            child.Activate()
+            ' The save dialog answered with the file name, as the user types it.
+            child.saveDlg.FileName = file
+            WithDialog(Sub() Menu(frm, "mnuFile_Save_Click"), Sub(dlg) dlg.AcceptButton.PerformClick())
+
+            Dim info As String = Run("pdfinfo", file)
+            Assert.Matches("Pages:\s+1\n", info)
+            Assert.Contains("612 x 792 pts", info)
+            ' The image in the file holds the scanned pixels.
+            Directory.CreateDirectory(dir)
+            Run("pdfimages", "-png """ & file & """ """ & dir & "/im""")
+            Using img As New Bitmap(Path.Combine(dir, "im-000.png"))
+                Dim pg As Bitmap = Page(child)
+                Assert.Equal(pg.Size, img.Size)
+                For Each p As Point In {New Point(5, 5), New Point(40, 100), New Point(425, 100), New Point(800, 100), New Point(300, 600), New Point(425, 1050)}
+                    Assert.Equal(pg.GetPixel(p.X, p.Y).ToArgb(), img.GetPixel(p.X, p.Y).ToArgb())
+                Next
+            End Using
+        End Using
+        System.IO.File.Delete(file)
+        Directory.Delete(dir, True)
+    End Sub
+
+    <Fact>
+    Public Sub OptionsSetAreReadBack()
+        Using frm As frmMain = Start()
+            Menu(frm, "mnuTwain_CreateObj_Click")
+            Dim helper As TwainHelper = CType([Get]([Get](frm, "m_TwainScaner"), "m_helper"), TwainHelper)
+            Dim dlg As New frmScanOpt(helper)
+            dlg.Initialize()
+            dlg.txtXRes.Text = "200"
+            dlg.txtYRes.Text = "150"
+            dlg.txtRight.Text = "4"
+            dlg.txtBottom.Text = "5"
+            dlg.cmbPixType.SelectedItem = "Gray"
+            dlg.cmbBitDepth.SelectedItem = "8 bpp"
+            For Each b As String In {"btnSetXRes", "btnSetYRes", "btnSetImgLayout", "btnSetPixType", "btnSetBitDepth"}
+                Menu(dlg, b & "_Click")
+            Next
+
+            Dim again As New frmScanOpt(helper)
+            again.Initialize()
+            Assert.Equal({"200", "150", "0", "0", "4", "5", "Gray", "8 bpp", "8.5", "14"},
+                         {again.txtXRes.Text, again.txtYRes.Text, again.txtLeft.Text, again.txtTop.Text, again.txtRight.Text, again.txtBottom.Text,
+                          again.cmbPixType.Text, again.cmbBitDepth.Text, again.txtMaxWidth.Text, again.txtMaxHeight.Text})
+
+            ' A value out of the device's range is refused with the library's reason.
+            again.txtYRes.Text = "5000"
+            Assert.Equal("Can't set Y resolution", MessageOf(Sub() Menu(again, "btnSetYRes_Click")))
+
+            ' The next scan has the new size: 4 x 5 in at 200 x 150 dpi, in gray.
+            Menu(frm, "mnuTwain_Scan_Click")
+            Dim pg As Bitmap = Page(frm.MdiChildren(0))
+            Assert.Equal(New Size(800, 750), pg.Size)
+            Dim c As Color = pg.GetPixel(40, 60)
+            Assert.True(c.R = c.G AndAlso c.G = c.B, c.ToString())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CommandsBeforeTheObjectExistsOrAfterDeleteSayWhy()
+        Using frm As frmMain = Start()
+            Assert.Equal("You must create TWAIN object before using", MessageOf(Sub() Menu(frm, "mnuTwain_Scan_Click")))
+            Assert.Equal("You must create WIA object before using", MessageOf(Sub() Menu(frm, "mnuWia_DoTrans_Click")))
+            Menu(frm, "mnuWia_CreateObj_Click")
+            Menu(frm, "mnuWia_DelObj_Click")
+            Assert.Equal("The object is not created", MessageOf(Sub() Menu(frm, "mnuWia_DoTrans_Click")))
+            Assert.Equal("There is no data to save!", MessageOf(Sub()
+                                                                     Menu(frm, "mnuFile_New_Click")
+                                                                     Menu(frm, "mnuFile_Save_Click")
+                                                                 End Sub))
+            Assert.DoesNotContain(frm.MdiChildren, Function(c) Page(c) IsNot Nothing)
+        End Using
+    End Sub
+End Class
