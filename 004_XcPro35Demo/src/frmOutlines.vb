@@ -378,7 +378,7 @@ Partial Public Class frmOutlines
         ' frmOutlines_Closed does not call PXCp_Delete on it.
         nStatus = XCPro35_Defs.PXCp_WriteDocumentW(m_pdf, m_strToOutput, XCPro35_Defs.PXCp_CreationDisposition.PXCp_CreationDisposition_Overwrite, 0)
         m_pdf = 0
-        Me.Close()
+        Me.DialogResult = DialogResult.OK
     End Sub
     ''------------------------------------------------------------------------------------------
     '' This function will be used in parent dialog to get the name of the output file 

@@ -206,32 +206,33 @@ namespace XCPro35Demo
 
         // Named destinations: references by name in outlines and links are replaced by the explicit
         // destination, then the catalog's /Dests and /Names /Dests go.
-        public static int PXCp_OptimizeRemoveNamedDests(int pdf) =>
-            Run(pdf, d =>
-            {
-                PdfCatalog catalog = d.Pdf.Internals.Catalog;
-                var names = new Dictionary<string, PdfItem>();
-                PdfDictionary old = catalog.Elements.GetDictionary("/Dests");
-                if (old != null)
-                    foreach (string k in old.Elements.Keys) names[k.Substring(1)] = old.Elements.GetValue(k);
-                PdfDictionary nameDict = catalog.Elements.GetDictionary("/Names");
-                PdfDictionary tree = nameDict?.Elements.GetDictionary("/Dests");
-                if (tree != null) ReadNameTree(tree, names);
-                foreach (PdfObject obj in d.Pdf.Internals.GetAllObjects())
-                    if (obj is PdfDictionary dict)
-                    {
-                        Resolve(dict, "/Dest", names);
-                        PdfDictionary a = dict.Elements.GetDictionary("/A");
-                        if (a != null && a.Elements.GetName("/S") == "/GoTo") Resolve(a, "/D", names);
-                    }
-                catalog.Elements.Remove("/Dests");
-                if (nameDict != null)
+        public static int PXCp_OptimizeRemoveNamedDests(int pdf) => Run(pdf, d => { ResolveNamedDests(d, true); return 0; });
+
+        internal static void ResolveNamedDests(Doc d, bool remove)
+        {
+            PdfCatalog catalog = d.Pdf.Internals.Catalog;
+            var names = new Dictionary<string, PdfItem>();
+            PdfDictionary old = catalog.Elements.GetDictionary("/Dests");
+            if (old != null)
+                foreach (string k in old.Elements.Keys) names[k.Substring(1)] = old.Elements.GetValue(k);
+            PdfDictionary nameDict = catalog.Elements.GetDictionary("/Names");
+            PdfDictionary tree = nameDict?.Elements.GetDictionary("/Dests");
+            if (tree != null) ReadNameTree(tree, names);
+            foreach (PdfObject obj in d.Pdf.Internals.GetAllObjects())
+                if (obj is PdfDictionary dict)
                 {
-                    nameDict.Elements.Remove("/Dests");
-                    if (nameDict.Elements.Count == 0) catalog.Elements.Remove("/Names");
+                    Resolve(dict, "/Dest", names);
+                    PdfDictionary a = dict.Elements.GetDictionary("/A");
+                    if (a != null && a.Elements.GetName("/S") == "/GoTo") Resolve(a, "/D", names);
                 }
-                return 0;
-            });
+            if (!remove) return;
+            catalog.Elements.Remove("/Dests");
+            if (nameDict != null)
+            {
+                nameDict.Elements.Remove("/Dests");
+                if (nameDict.Elements.Count == 0) catalog.Elements.Remove("/Names");
+            }
+        }
 
         static void ReadNameTree(PdfDictionary node, Dictionary<string, PdfItem> names)
         {

@@ -64,7 +64,7 @@ namespace XCPro35Demo
             public PdfDocument Pdf = new PdfDocument();
             public byte[] Bytes;                    // the file as read or last written; null when edited since
             public int Version = 14;                // 10 + minor, kept apart for 1.0 and 1.1
-            public List<PdfOutline> Items = new List<PdfOutline> { null };   // outline handles; 1 = root
+            public List<PdfOutline> Items = new List<PdfOutline> { null, null };   // outline handles from 2; 1 = root
             public List<IntPtr> Owned = new List<IntPtr>();                  // buffers handed to the caller
             public UglyToad.PdfPig.PdfDocument Pig;
             public List<UglyToad.PdfPig.Content.IPdfImage> Images = new List<UglyToad.PdfPig.Content.IPdfImage>();
@@ -128,7 +128,7 @@ namespace XCPro35Demo
         {
             d.Pdf = PdfReader.Open(new MemoryStream(bytes), PdfDocumentOpenMode.Modify);
             d.Bytes = bytes;
-            d.Items.RemoveRange(1, d.Items.Count - 1);
+            d.Items.RemoveRange(2, d.Items.Count - 2);
             string head = Encoding.ASCII.GetString(bytes, 0, Math.Min(bytes.Length, 16));
             int at = head.IndexOf("%PDF-1.", StringComparison.Ordinal);
             d.Version = at >= 0 && at + 7 < head.Length && char.IsDigit(head[at + 7]) ? 10 + head[at + 7] - '0' : d.Pdf.Version;
@@ -315,10 +315,12 @@ namespace XCPro35Demo
             return 0;
         }
 
-        // Fonts are subset and merged by Ghostscript's pdfwrite.
+        // Fonts are subset and merged by Ghostscript's pdfwrite, which drops links to named
+        // destinations: those are made explicit first.
         public static int PXCp_OptimizeFonts(int pdf, PXCp_OPTIMIZE_FONTS_OPTION option) =>
             Run(pdf, d =>
             {
+                ResolveNamedDests(d, false);
                 string dir = TempDir(), input = Path.Combine(dir, "opt-in.pdf"), output = Path.Combine(dir, "opt-out.pdf");
                 File.WriteAllBytes(input, Snapshot(d));
                 int code = Exec("gs", "-q", "-dSAFER", "-dBATCH", "-dNOPAUSE", "-sDEVICE=pdfwrite", "-dSubsetFonts=true",

@@ -1,0 +1,241 @@
+Imports System.Drawing
+Imports PdfSharp.Pdf
+Imports PdfSharp.Pdf.IO
+Imports UglyToad.PdfPig.Outline
+
+' One test per operation of the main window, each through its dialog's own handlers; then the
+' rules the operations rest on.
+Public Class OperationTests
+    <Fact> Public Sub MergeAppendsFilesInListOrder()
+        Dim f = Open(Of frmMerge)(), out As String = Output("merged.pdf")
+        Run(f, "btnSelect_Click", Sample("m1"))
+        Run(f, "btnSelect_Click", Sample("m2", 3))
+        Run(f, "btnOutputPDF_Click", out)
+        Run(f, "btnOK_Click")
+        Dim t = Texts(out)
+        Assert.Equal(8, t.Length)
+        Assert.Contains("Page 5", t(4))
+        Assert.Contains("Page 1", t(5))
+    End Sub
+
+    <Fact> Public Sub OptimizationRewritesEachFileAndResolvesNamedDests()
+        Dim f = Open(Of frmOptimization)(), a As String = Sample("o1"), b As String = Sample("o2", 2)
+        Run(f, "btnSelect_Click", a)
+        Run(f, "btnSelect_Click", b)
+        Assert.Equal({"Optimization complete"}, Run(f, "btnOK_Click"))
+        Assert.Equal(4, f.lstView.Items(0).SubItems.Count)
+        Assert.Contains("Hello from page 2", Texts(b)(1))
+        Dim d As PdfDocument = PdfReader.Open(a, PdfDocumentOpenMode.Import)
+        Assert.False(d.Internals.Catalog.Elements.ContainsKey("/Dests"))
+        Dim link As PdfDictionary = d.Pages(0).Elements.GetArray("/Annots").Elements.GetDictionary(0)
+        Dim target = CType(link.Elements.GetArray("/Dest").Elements(0), PdfSharp.Pdf.Advanced.PdfReference)
+        Assert.Same(d.Pages(1).Reference, target)
+    End Sub
+
+    <Fact> Public Sub ExtractPagesKeepsListedPagesInOrder()
+        Dim f = Open(Of frmExtractPages)(), out As String = Output("extracted.pdf")
+        Run(f, "btnInputPDF_Click", Sample("e"))
+        Run(f, "btnOutputPDF_Click", out)
+        f.txtSelectedPage.Text = "5,1-2,2"
+        Run(f, "btnOK_Click")
+        Dim t = Texts(out)
+        Assert.Equal(3, t.Length)
+        Assert.Contains("Page 1", t(0)) : Assert.Contains("Page 2", t(1)) : Assert.Contains("Page 5", t(2))
+    End Sub
+
+    <Fact> Public Sub ExtractImagesWritesFilesAndMultipageTiff()
+        Dim f = Open(Of frmExtractImages)(), dir As String = Directory.CreateDirectory(Path.Combine(Helpers.Dir, "img")).FullName
+        For Each old In Directory.GetFiles(dir) : File.Delete(old) : Next
+        Run(f, "btnInputPDF_Click", Sample("i"))
+        f.txtOutputPDF.Text = dir
+        f.cmbFmtSave.SelectedIndex = 1
+        Assert.Equal({"3 file(s) extracted"}, Run(f, "btnOK_Click"))
+        Using png As New Bitmap(Path.Combine(dir, "IMG1.png"))
+            Assert.Equal(New Size(64, 48), png.Size)
+        End Using
+        Assert.Equal(3, Directory.GetFiles(dir, "IMG*.png").Length)
+        f = Open(Of frmExtractImages)()
+        Run(f, "btnInputPDF_Click", Sample("i"))
+        f.txtOutputPDF.Text = dir
+        f.optSaveImgX.Checked = True
+        f.cmbFmtSave.SelectedIndex = 10
+        f.chkMultypage.Checked = True
+        Run(f, "btnOK_Click")
+        Using tif As Image = Image.FromFile(Path.Combine(dir, "IMG1.tif"))
+            Assert.Equal(3, tif.GetFrameCount(Imaging.FrameDimension.Page))
+        End Using
+    End Sub
+
+    <Fact> Public Sub PageInfoShowsBoxRotationAndDocumentInfo()
+        Dim f = Open(Of frmPageInfo)()
+        Run(f, "btnInputPDF_Click", Sample("p"))
+        Assert.Equal({"0", "612", "792", "0"}, {f.txtLeft.Text, f.txtRight.Text, f.txtTop.Text, f.txtBottom.Text})
+        Assert.Equal("0", f.txtRotateAngle.Text)
+        Assert.Equal({"Sample document", "Test Author", "Samples", "pdf test"}, {f.txtTitle.Text, f.txtAuthor.Text, f.txtSubject.Text, f.txtKeywords.Text})
+    End Sub
+
+    <Fact> Public Sub RotateSetsTheChosenPage()
+        Dim f = Open(Of frmRotatePage)(), out As String = Output("rotated.pdf")
+        Run(f, "btnInputPDF_Click", Sample("r"))
+        Run(f, "btnOutputPDF_Click", out)
+        f.udPageNum.Value = 2
+        f.udAngle.Value = 270
+        Run(f, "btnOK_Click")
+        Using d = Pdf(out)
+            Assert.Equal({0, 270, 0}, {d.GetPage(1).Rotation.Value, d.GetPage(2).Rotation.Value, d.GetPage(3).Rotation.Value})
+        End Using
+    End Sub
+
+    <Fact> Public Sub OutlinesReadEditAddDeleteAndWrite()
+        Dim f = Open(Of frmOutlines)(), out As String = Output("outlines.pdf")
+        Run(f, "btnInputPDF_Click", Sample("b"))
+        Dim ch1 = f.treeView.Nodes(0), ch2 = f.treeView.Nodes(1)
+        Assert.Equal({"Chapter 1", "Chapter 2"}, {ch1.Text, ch2.Text})
+        Assert.Equal({"Section 1.1", "Section 1.2"}, {ch1.Nodes(0).Text, ch1.Nodes(1).Text})
+        f.treeView.SelectedNode = ch2
+        Run(f, "btnNew_Click", answer:=Sub(d)
+                                           Dim a = CType(d, frmAddOutline)
+                                           a.txtTitle.Text = "Web" : a.rdoUrl.Checked = True : a.txtUrl.Text = "http://example.org/"
+                                           Click(a, "btnOK_Click")
+                                       End Sub)
+        f.treeView.SelectedNode = ch1.Nodes(0)
+        Run(f, "btnEdit_Click", answer:=Sub(d)
+                                            Dim a = CType(d, frmAddOutline)
+                                            a.txtTitle.Text = "Intro" : a.udPage.Value = 5
+                                            Click(a, "btnOK_Click")
+                                        End Sub)
+        f.treeView.SelectedNode = ch1.Nodes(1)
+        Run(f, "btnDelete_Click")
+        Run(f, "btnOutputPDF_Click", out)
+        Run(f, "btnOK_Click")
+        Dim marks As Bookmarks = Nothing
+        Using d = Pdf(out)
+            Assert.True(d.TryGetBookmarks(marks))
+        End Using
+        Dim roots = marks.Roots
+        Assert.Equal({"Chapter 1", "Chapter 2"}, roots.Select(Function(n) n.Title))
+        Dim intro = Assert.IsType(Of DocumentBookmarkNode)(Assert.Single(roots(0).Children))
+        Assert.Equal({"Intro", "5"}, {intro.Title, intro.PageNumber.ToString()})
+        Dim web = Assert.IsType(Of UriBookmarkNode)(Assert.Single(roots(1).Children))
+        Assert.Equal("http://example.org/", web.Uri)
+    End Sub
+
+    <Fact> Public Sub WatermarkTextOnOddPagesAndImageOnOnePage()
+        Dim f = Open(Of frmWatermark)(), out As String = Output("text-wm.pdf")
+        Run(f, "btnInputPDF_Click", Sample("w"))
+        Run(f, "btnOutputPDF_Click", out)
+        f.txtWaterText.Text = "DRAFT"
+        f.rdoOdd.Checked = True
+        f.chkTransparency.Checked = True
+        Run(f, "btnOK_Click")
+        Assert.Equal({True, False, True, False, True}, Texts(out).Select(Function(t) t.Contains("DRAFT")))
+        Dim pic As String = Path.Combine(Helpers.Dir, "mark.png")
+        Using b As New Bitmap(40, 20)
+            Graphics.FromImage(b).Clear(Color.Red)
+            b.Save(pic, Imaging.ImageFormat.Png)
+        End Using
+        f = Open(Of frmWatermark)()
+        out = Output("image-wm.pdf")
+        Run(f, "btnInputPDF_Click", Sample("w"))
+        Run(f, "btnOutputPDF_Click", out)
+        f.rdoImage.Checked = True
+        Run(f, "btnImageFile_Click", pic)
+        f.udPageNum.Value = 2
+        Run(f, "btnOK_Click")
+        Using d = Pdf(out)
+            Dim img = Assert.Single(d.GetPage(2).GetImages())
+            Assert.Equal({40, 20}, {img.WidthInSamples, img.HeightInSamples})
+            Assert.Equal(0, d.GetPage(4).GetImages().Count())
+        End Using
+    End Sub
+
+    <Fact> Public Sub VersionIsWrittenIntoTheHeader()
+        Dim f = Open(Of frmPDFVer)(), out As String = Output("v11.pdf")
+        Run(f, "btnInput_Click", Sample("v"))
+        Assert.Equal("Ver. 1.4", f.txtCurVer.Text)
+        Run(f, "btnOutput_Click", out)
+        f.cmbNewVer.SelectedItem = "Ver. 1.1"
+        Run(f, "btnOK_Click")
+        Assert.Equal("%PDF-1.1", File.ReadAllText(out).Substring(0, 8))
+        Assert.Equal(5, Texts(out).Length)
+    End Sub
+
+    <Fact> Public Sub CropSetsTheCropBoxOfOnePage()
+        Dim f = Open(Of frmCropPage)(), out As String = Output("cropped.pdf")
+        Run(f, "btnInputPDF_Click", Sample("c"))
+        Assert.Equal({"612", "792"}, {f.txtPageWidth.Text, f.txtPageHeight.Text})
+        Run(f, "btnOutputPDF_Click", out)
+        f.udPageNum.Value = 2
+        f.txtLeft.Text = "100" : f.txtTop.Text = "700" : f.txtRight.Text = "400" : f.txtBottom.Text = "200"
+        Run(f, "btnOK_Click")
+        Dim d As PdfDocument = PdfReader.Open(out, PdfDocumentOpenMode.Import)
+        Dim box = d.Pages(1).CropBox
+        Assert.Equal({100.0, 200.0, 400.0, 700.0}, {box.X1, box.Y1, box.X2, box.Y2})
+        Assert.False(d.Pages(0).HasCropBox)
+    End Sub
+
+    <Fact> Public Sub CopyWritesTheRangeToANewFile()
+        Dim f = Open(Of frmCopyPage)(), out As String = Output("copied.pdf")
+        Run(f, "btnInputPDF_Click", Sample("cp"))
+        Run(f, "btnOutputPDF_Click", out)
+        f.udPageFrom.Value = 2 : f.udPageTo.Value = 4
+        Run(f, "btnOK_Click")
+        Dim t = Texts(out)
+        Assert.Equal(3, t.Length)
+        Assert.Contains("Page 2", t(0)) : Assert.Contains("Page 4", t(2))
+    End Sub
+
+    <Fact> Public Sub RemoveDropsOnePage()
+        Dim f = Open(Of frmRemove)(), out As String = Output("removed.pdf")
+        Run(f, "btnInputPDF_Click", Sample("rm"))
+        Run(f, "btnOutputPDF_Click", out)
+        f.udPage.Value = 3
+        Run(f, "btnOK_Click")
+        Dim t = Texts(out)
+        Assert.Equal(4, t.Length)
+        Assert.Contains("Page 4", t(2))
+    End Sub
+
+    <Fact> Public Sub TextExtractionWritesPagesWithSeparators()
+        Dim f = Open(Of frmTextExtraction)(), out As String = Output("text.txt")
+        Run(f, "btnPDF_Click", Sample("t", 3))
+        Run(f, "btnTxt_Click", out)
+        f.chkRun.Checked = False
+        Assert.Equal({"Operation has been complete successful"}, Run(f, "btnOK_Click"))
+        Dim text As String = File.ReadAllText(out)
+        Assert.Contains("Hello from page 1, second line.", text)
+        Assert.Contains("------------------------- 3 -------------------------", text)
+        Assert.True(text.IndexOf("Page 2") > text.IndexOf("- 2 -"))
+    End Sub
+End Class
+
+' The checks and rules the operations rest on.
+Public Class RuleTests
+    <Fact> Public Sub MergeNeedsTwoFiles()
+        Dim f = Open(Of frmMerge)(), out As String = Output("single.pdf")
+        Run(f, "btnSelect_Click", Sample("s1"))
+        Run(f, "btnOutputPDF_Click", out)
+        Assert.Equal({"Must be at least two files to merge"}, Run(f, "btnOK_Click"))
+        Assert.False(File.Exists(out))
+    End Sub
+
+    <Fact> Public Sub VersionAboveOneSixIsShownAsOneSix()
+        Dim v17 As String = Sample("v17")
+        Dim b = File.ReadAllBytes(v17) : b(7) = AscW("7"c) : File.WriteAllBytes(v17, b)
+        Dim f = Open(Of frmPDFVer)()
+        Assert.Empty(Run(f, "btnInput_Click", v17))
+        Assert.Equal("Ver. 1.6", f.txtCurVer.Text)
+        Assert.Equal(6, f.cmbNewVer.Items.Count)
+    End Sub
+
+    <Fact> Public Sub TextPositionsKeepColumnsApartOnOneLine()
+        Dim f = Open(Of frmTextExtraction)(), out As String = Output("columns.txt")
+        Run(f, "btnPDF_Click", Sample("t2", 1))
+        Run(f, "btnTxt_Click", out)
+        f.chkRun.Checked = False
+        f.cmbCompose.SelectedIndex = 1
+        Run(f, "btnOK_Click")
+        Dim line As String = File.ReadAllLines(out).Single(Function(l) l.Contains("Column A"))
+        Assert.Matches("^ +Column A {10,}Column B$", line)
+    End Sub
+End Class
