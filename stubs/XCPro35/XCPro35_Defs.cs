@@ -129,9 +129,20 @@ namespace XCPro35Demo
             d.Pdf = PdfReader.Open(new MemoryStream(bytes), PdfDocumentOpenMode.Modify);
             d.Bytes = bytes;
             d.Items.RemoveRange(2, d.Items.Count - 2);
+            KeepOpenState(d.Pdf.Outlines);
             string head = Encoding.ASCII.GetString(bytes, 0, Math.Min(bytes.Length, 16));
             int at = head.IndexOf("%PDF-1.", StringComparison.Ordinal);
             d.Version = at >= 0 && at + 7 < head.Length && char.IsDigit(head[at + 7]) ? 10 + head[at + 7] - '0' : d.Pdf.Version;
+        }
+
+        // PDFsharp reads no open state (a positive /Count) and would write every item closed.
+        static void KeepOpenState(PdfOutlineCollection items)
+        {
+            foreach (PdfOutline o in items)
+            {
+                o.Opened = o.Elements.GetInteger("/Count") > 0;
+                KeepOpenState(o.Outlines);
+            }
         }
 
         internal static void Reopen(Doc d, byte[] bytes)

@@ -92,6 +92,7 @@ Public Class OperationTests
         Dim ch1 = f.treeView.Nodes(0), ch2 = f.treeView.Nodes(1)
         Assert.Equal({"Chapter 1", "Chapter 2"}, {ch1.Text, ch2.Text})
         Assert.Equal({"Section 1.1", "Section 1.2"}, {ch1.Nodes(0).Text, ch1.Nodes(1).Text})
+        Assert.True(ch1.IsExpanded)
         f.treeView.SelectedNode = ch2
         Run(f, "btnNew_Click", answer:=Sub(d)
                                            Dim a = CType(d, frmAddOutline)
