@@ -59,7 +59,6 @@ Partial Class frmPDFVer
         '
         'btnOK
         '
-        Me.btnOK.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.btnOK.Location = New System.Drawing.Point(104, 148)
         Me.btnOK.Name = "btnOK"
         Me.btnOK.TabIndex = 15

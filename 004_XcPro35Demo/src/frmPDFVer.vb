@@ -196,6 +196,7 @@ Partial Public Class frmPDFVer
             rc = PXCp_WriteDocumentW(m_pdf, _
               m_strToOutput, PXCp_CreationDisposition.PXCp_CreationDisposition_Overwrite, 0)
             m_pdf = 0
+            Me.DialogResult = DialogResult.OK
         End If
     End Sub
 
