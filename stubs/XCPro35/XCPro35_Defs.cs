@@ -129,7 +129,8 @@ namespace XCPro35Demo
             d.Pdf = PdfReader.Open(new MemoryStream(bytes), PdfDocumentOpenMode.Modify);
             d.Bytes = bytes;
             d.Items.RemoveRange(2, d.Items.Count - 2);
-            KeepOpenState(d.Pdf.Outlines);
+            try { KeepOpenState(d.Pdf.Outlines); }
+            catch (Exception) { }   // an outline PDFsharp cannot read (e.g. a target page that is missing) stays as it is
             string head = Encoding.ASCII.GetString(bytes, 0, Math.Min(bytes.Length, 16));
             int at = head.IndexOf("%PDF-1.", StringComparison.Ordinal);
             d.Version = at >= 0 && at + 7 < head.Length && char.IsDigit(head[at + 7]) ? 10 + head[at + 7] - '0' : d.Pdf.Version;

@@ -25,6 +25,9 @@ Public Class OperationTests
         Assert.Equal({"Optimization complete"}, Run(f, "btnOK_Click"))
         Assert.Equal(4, f.lstView.Items(0).SubItems.Count)
         Assert.Contains("Hello from page 2", Texts(b)(1))
+        Using d2 = Pdf(b)
+            Assert.StartsWith("PDFsharp", d2.Information.Producer)
+        End Using
         Dim d As PdfDocument = PdfReader.Open(a, PdfDocumentOpenMode.Import)
         Assert.False(d.Internals.Catalog.Elements.ContainsKey("/Dests"))
         Dim link As PdfDictionary = d.Pages(0).Elements.GetArray("/Annots").Elements.GetDictionary(0)
