@@ -215,12 +215,15 @@ End Class
 
 ' The checks and rules the operations rest on.
 Public Class RuleTests
-    <Fact> Public Sub MergeNeedsTwoFiles()
+    <Fact> Public Sub MergeNeedsTwoFilesAndTextAnOutput()
         Dim f = Open(Of frmMerge)(), out As String = Output("single.pdf")
         Run(f, "btnSelect_Click", Sample("s1"))
         Run(f, "btnOutputPDF_Click", out)
         Assert.Equal({"Must be at least two files to merge"}, Run(f, "btnOK_Click"))
         Assert.False(File.Exists(out))
+        Dim t = Open(Of frmTextExtraction)()
+        Run(t, "btnPDF_Click", Sample("s1"))
+        Assert.Equal({"Can't find output file, please select it!"}, Run(t, "btnOK_Click"))
     End Sub
 
     <Fact> Public Sub VersionAboveOneSixIsShownAsOneSix()
