@@ -221,7 +221,8 @@ namespace XCPro35Demo
                 case 14: args.AddRange(new[] { "-type", "TrueColorAlpha" }); break;
                 case 17: args.AddRange(new[] { "-type", "Grayscale" }); break;
             }
-            args.Add("-adjoin");
+            // One canvas around all frames: a GIF otherwise takes the first frame's size and clips larger ones.
+            args.AddRange(new[] { "-layers", "trim-bounds", "-adjoin" });
             args.Add(fmt + ":" + fileName);
             return Exec("/usr/bin/convert-im6.q16", args.ToArray()) == 0 ? 0 : ERR_FAILED;
         }
