@@ -934,7 +934,7 @@ Public Class TwainHelper
 
 
     End Sub
-    Public Sub TraceLastStatus(ByVal str As String)
+    Public Sub TraceLastStatus(ByRef str As String)
         ' The status code is read from the library for the most recent TWAIN call. It stays 0 if
         ' the library does not set it.
         Dim m_StatusCode As Short = 0

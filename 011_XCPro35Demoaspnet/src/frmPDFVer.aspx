@@ -12,7 +12,7 @@
 <tr><td>New version:</td><td><asp:DropDownList id="cmbNewVer" runat="server" /></td></tr>
 </table>
 <p><asp:Button id="btnOK" runat="server" Text="OK" Enabled="False" /> <asp:Button id="btnReturn" runat="server" Text="Return" /></p>
-<asp:Label id="lblStatus" runat="server" />
+<asp:Label id="lblStatus" runat="server" /> <a href="tmp/Result.pdf">Result.pdf</a>
 </form>
 </body>
 </html>

@@ -151,6 +151,9 @@ Public Class FrmMainTests
             ' A value out of the device's range is refused with the library's reason.
             again.txtYRes.Text = "5000"
             Assert.Equal("Can't set Y resolution", MessageOf(Sub() Menu(again, "btnSetYRes_Click")))
+            ' The log names the error and the TWAIN status of the failed call.
+            Assert.Contains("'Twain_Err_InvalidArg': Invalid argument" & vbCrLf & "   >>> Last TWAIN call status is: TWCC_BADVALUE",
+                            CType([Get](helper, "m_log"), TextBox).Text)
 
             ' The next scan has the new size: 4 x 5 in at 200 x 150 dpi, in gray.
             Menu(frm, "mnuTwain_Scan_Click")

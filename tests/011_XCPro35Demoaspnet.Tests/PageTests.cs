@@ -162,7 +162,10 @@ namespace XCPro35Demoaspnet.Tests
             Assert.StartsWith("Ver. 1.", r.Value("txtCurVer"));
             r = r.Post(host, "btnOK", new { cmbNewVer = "Ver. 1.2" });
             Assert.Equal("Result: Succeed", Status(r));
-            Assert.StartsWith("%PDF-1.2", System.Text.Encoding.ASCII.GetString(host.Get("tmp/Result.pdf").Body, 0, 8));
+            // The page links to the written file.
+            string link = Reply.Attr(Regex.Match(r.Html, "<a [^>]*>Result.pdf</a>").Value, "href");
+            var pdf = new Reply(host.Http.GetAsync(new Uri(r.Url, link)).Result);
+            Assert.StartsWith("%PDF-1.2", System.Text.Encoding.ASCII.GetString(pdf.Body, 0, 8));
         }
 
         [Fact]
