@@ -112,9 +112,13 @@ namespace AxSHDocVw
 			{
 				pd.PrintPage += delegate(object sender, PrintPageEventArgs ev)
 				{
+					// Mono's printing measures and places text in points (at 4/3 its size), where the page's
+					// bounds are in 1/100 inch: the text is laid out in the margins taken in points.
+					RectangleF area = ev.MarginBounds;
+					area = new RectangleF(area.X * 0.72f, area.Y * 0.72f, area.Width * 0.72f, area.Height * 0.72f);
 					int chars, lines;
-					ev.Graphics.MeasureString(rest, font, ev.MarginBounds.Size, StringFormat.GenericTypographic, out chars, out lines);
-					ev.Graphics.DrawString(rest.Substring(0, chars), font, Brushes.Black, ev.MarginBounds, StringFormat.GenericTypographic);
+					ev.Graphics.MeasureString(rest, font, area.Size, StringFormat.GenericTypographic, out chars, out lines);
+					ev.Graphics.DrawString(rest.Substring(0, chars), font, Brushes.Black, area, StringFormat.GenericTypographic);
 					rest = rest.Substring(chars);
 					ev.HasMorePages = chars > 0 && rest.Length > 0;
 				};

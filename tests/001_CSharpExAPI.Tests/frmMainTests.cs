@@ -1,4 +1,5 @@
 using System;
+using System.Collections.Generic;
 using System.Diagnostics;
 using System.Drawing.Printing;
 using System.IO;
@@ -92,37 +93,64 @@ namespace CSharpExAPI.Tests
 		}
 
 		[Fact]
-		public void WebPageIsShownPrintedAndTheDefaultPrinterRestored()
+		public void WebPagesAreShownPrintedWholeAndTheDefaultPrinterRestored()
 		{
 			var port = new TcpListener(IPAddress.Loopback, 0);
 			port.Start();
-			string url = "http://127.0.0.1:" + ((IPEndPoint)port.LocalEndpoint).Port + "/page.html";
+			string url = "http://127.0.0.1:" + ((IPEndPoint)port.LocalEndpoint).Port + "/";
 			port.Stop();
+			// A short page, a long paragraph of distinct words and 120 numbered lines, the last two
+			// longer than a sheet: every word and line is to be found in the PDF.
+			string[] words = Enumerable.Range(1, 400).Select(i => "word" + i).ToArray();
+			string[] lines = Enumerable.Range(1, 120).Select(i => "Line " + i + " of 120").ToArray();
+			var pages = new[] {
+				"<html><body><h1>Loopback page</h1><p>Quarterly &amp; yearly</p></body></html>",
+				"<html><body><p>" + string.Join(" ", words) + "</p></body></html>",
+				"<html><body>" + string.Join("<br>", lines) + "</body></html>" };
 			var server = new HttpListener();
-			server.Prefixes.Add(url.Substring(0, url.LastIndexOf('/') + 1));
+			server.Prefixes.Add(url);
 			server.Start();
 			ThreadPool.QueueUserWorkItem(delegate
 			{
-				var ctx = server.GetContext();
-				byte[] page = Encoding.UTF8.GetBytes("<html><body><h1>Loopback page</h1><p>Quarterly &amp; yearly</p></body></html>");
-				ctx.Response.ContentType = "text/html";
-				ctx.Response.OutputStream.Write(page, 0, page.Length);
-				ctx.Response.Close();
+				try
+				{
+					while (true)
+					{
+						var ctx = server.GetContext();
+						byte[] page = Encoding.UTF8.GetBytes(pages[int.Parse(ctx.Request.Url.AbsolutePath.Trim('/'))]);
+						ctx.Response.ContentType = "text/html";
+						ctx.Response.OutputStream.Write(page, 0, page.Length);
+						ctx.Response.Close();
+					}
+				}
+				catch (HttpListenerException) { }
+				catch (ObjectDisposedException) { }
 			});
 			string pdf = Path.Combine(Path.GetTempPath(), "001-web-" + Guid.NewGuid().ToString("N") + ".pdf");
+			var printed = new string[pages.Length];
 			try
 			{
 				using (var f = Open(pdf))
 				{
-					F<TextBox>(f, "txt_IE_URL").Text = url;
-					F<RadioButton>(f, "rdoIE").Checked = true;
 					var go = F<Button>(f, "btnGo");
-					PumpUntil(() => go.Enabled);
-					Call(f, "btnGo_Click", f, EventArgs.Empty);
-					Assert.Equal(Printer, Environment.GetEnvironmentVariable("PRINTER"));
-					PumpUntil(() => Complete(pdf) && !F<bool>(f, "m_bNeedSetDefPrnAfterPrint"));
+					for (int i = 0; i < pages.Length; i++)
+					{
+						F<TextBox>(f, "txt_IE_URL").Text = url + i;
+						if (i == 0)
+							F<RadioButton>(f, "rdoIE").Checked = true;
+						else
+							Call(f, "btn_IE_Go_Click", f, EventArgs.Empty);
+						PumpUntil(() => go.Enabled);
+						File.Delete(pdf);
+						Call(f, "btnGo_Click", f, EventArgs.Empty);
+						Assert.Equal(Printer, Environment.GetEnvironmentVariable("PRINTER"));
+						PumpUntil(() => Complete(pdf) && !F<bool>(f, "m_bNeedSetDefPrnAfterPrint"));
+						printed[i] = PdfText(pdf);
+					}
 				}
-				Assert.Contains("Loopback page\nQuarterly & yearly", PdfText(pdf));
+				Assert.Contains("Loopback page\nQuarterly & yearly", printed[0]);
+				Assert.Subset(new HashSet<string>(printed[1].Split(' ', '\n', '\f')), new HashSet<string>(words));
+				Assert.Subset(new HashSet<string>(printed[2].Split('\n', '\f')), new HashSet<string>(lines));
 				string def = null;
 				DefPrinter.Get(ref def);
 				Assert.Equal(UserDefault, def);
