@@ -204,6 +204,18 @@ namespace XCPro35Demo
                 return 0;
             });
 
+        // /Count of an item (or the root) from its children, set before a save (PDFsharp writes back the counts
+        // it read): open, the number of visible descendants; closed, minus those opening it shows; none without
+        // children. Returns the number visible below the item.
+        static int SetCounts(PdfDictionary item, PdfOutlineCollection children, bool open)
+        {
+            int n = 0;
+            foreach (PdfOutline o in children) n += 1 + SetCounts(o, o.Outlines, o.Opened);
+            if (n == 0) item.Elements.Remove("/Count");
+            else item.Elements.SetInteger("/Count", open ? n : -n);
+            return open ? n : 0;
+        }
+
         // Named destinations: references by name in outlines and links are replaced by the explicit
         // destination, then the catalog's /Dests and /Names /Dests go.
         public static int PXCp_OptimizeRemoveNamedDests(int pdf) => Run(pdf, d => { ResolveNamedDests(d, true); return 0; });

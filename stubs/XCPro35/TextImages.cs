@@ -85,17 +85,21 @@ namespace XCPro35Demo
             var sb = new StringBuilder();
             if (o.ComposeMethod == PXP_TE_TextComposeMethod.TETCM_PreservePositions)
             {
-                // Lines from top to bottom, each letter in the column its x gives (columns of half an em).
+                // Lines from top to bottom; a letter follows the one before unless the page leaves a gap of more
+                // than a quarter em, then it goes to the column its x gives (columns of half an em), a space at least.
                 double cell = letters.Count > 0 ? letters.Select(x => x.L.PointSize > 0 ? x.L.PointSize : 10).Average() / 2 : 5;
                 var lines = letters.GroupBy(x => Math.Round(x.L.StartBaseLine.Y / (cell * 1.5))).OrderByDescending(g => g.Key);
                 foreach (var line in lines)
                 {
                     var row = new StringBuilder();
+                    Letter before = null;
                     foreach (var x in line.OrderBy(x => x.L.StartBaseLine.X))
                     {
                         int col = (int)Math.Round(x.L.StartBaseLine.X / cell);
-                        if (row.Length < col) row.Append(' ', col - row.Length);
+                        if (before == null || x.L.StartBaseLine.X - before.EndBaseLine.X > Math.Max(before.PointSize, 1) * 0.25)
+                            row.Append(' ', Math.Max(row.Length > 0 && row[row.Length - 1] != ' ' ? 1 : 0, col - row.Length));
                         row.Append(x.V);
+                        before = x.L;
                     }
                     sb.Append(row.ToString().TrimEnd()).Append("\r\n");
                 }

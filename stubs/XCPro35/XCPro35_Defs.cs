@@ -117,6 +117,8 @@ namespace XCPro35Demo
             if (d.Pdf.PageCount == 0) throw new InvalidOperationException("The document has no pages");
             d.Pdf.Version = Math.Max(d.Version, 12);
             var ms = new MemoryStream();
+            PdfDictionary outlines = d.Pdf.Internals.Catalog.Elements.GetDictionary("/Outlines");
+            if (outlines != null) SetCounts(outlines, d.Pdf.Outlines, true);
             d.Pdf.Save(ms, false);
             byte[] bytes = ms.ToArray();
             if (d.Version < 12) bytes[7] = (byte)('0' + d.Version - 10);   // "%PDF-1.x": PDFsharp writes 1.2 at least

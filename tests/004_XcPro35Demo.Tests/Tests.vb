@@ -122,6 +122,9 @@ Public Class OperationTests
         Assert.Equal({"Intro", "5"}, {intro.Title, intro.PageNumber.ToString()})
         Dim web = Assert.IsType(Of UriBookmarkNode)(Assert.Single(roots(1).Children))
         Assert.Equal("http://example.org/", web.Uri)
+        Dim root As PdfDictionary = PdfReader.Open(out, PdfDocumentOpenMode.Import).Internals.Catalog.Elements.GetDictionary("/Outlines")
+        Dim first As PdfDictionary = root.Elements.GetDictionary("/First")
+        Assert.Equal({3, 1, -1}, {root, first, first.Elements.GetDictionary("/Next")}.Select(Function(o) o.Elements.GetInteger("/Count")))
     End Sub
 
     <Fact> Public Sub WatermarkTextOnOddPagesAndImageOnOnePage()
@@ -235,14 +238,16 @@ Public Class RuleTests
         Assert.Equal(6, f.cmbNewVer.Items.Count)
     End Sub
 
-    <Fact> Public Sub TextPositionsKeepColumnsApartOnOneLine()
+    <Fact> Public Sub TextPositionsKeepWordsWholeAndColumnsApart()
         Dim f = Open(Of frmTextExtraction)(), out As String = Output("columns.txt")
         Run(f, "btnPDF_Click", Sample("t2", 1))
         Run(f, "btnTxt_Click", out)
         f.chkRun.Checked = False
         f.cmbCompose.SelectedIndex = 1
         Run(f, "btnOK_Click")
-        Dim line As String = File.ReadAllLines(out).Single(Function(l) l.Contains("Column A"))
+        Dim lines As String() = File.ReadAllLines(out)
+        Assert.Equal({"Page 1", "Hello from page 1, second line."}, lines.Take(2).Select(Function(l) l.Trim()))
+        Dim line As String = lines.Single(Function(l) l.Contains("Column A"))
         Assert.Matches("^ +Column A {10,}Column B$", line)
     End Sub
 End Class
