@@ -110,7 +110,7 @@ Public Class MainForm
                     String2BytesA(.szUser, txtAccountName.Text)
                     String2BytesA(.szPassword, txtPassword.Text)
                 End If
-                If chkLogonSecure.Checked Then .nFlags = .nFlags Or 2
+                If chkReqAuth.Checked AndAlso chkLogonSecure.Checked Then .nFlags = .nFlags Or 2
             End If
         End With
 
