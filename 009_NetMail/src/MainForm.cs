@@ -593,7 +593,7 @@ namespace NetMail
 					String2BytesA(lpSMTP.szUser, this.txtAccountName.Text);
 					String2BytesA(lpSMTP.szPassword, this.txtPassword.Text);
 				}
-				if(this.chkLogonSecure.Checked)
+				if(this.chkReqAuth.Checked && this.chkLogonSecure.Checked)
 				{
 					lpSMTP.nFlags|=(int)NetLib.NXC_MailSMTPFlags.SMTP_NeedSecureAuth;
 				}
