@@ -23,6 +23,77 @@ namespace XCPro35Demo_aspnet
 		private static int[] m_nSaveFmtBpp;
 		#endregion
 
+		// filled once for the application, before any request (a first GET or a postback) reads them
+		static frmExtractImages()
+		{
+			m_liSaveFmt = new System.Web.UI.WebControls.ListItem[fmt_cnt];
+			m_strSaveFmtExt = new string[fmt_cnt];
+			m_nSaveFmt = new int[fmt_cnt];
+			m_nSaveFmtBpp = new int[fmt_cnt];
+			m_liSaveFmt[0] = new ListItem("BMP (Windows Bitmap Files)");
+			m_liSaveFmt[1] = new ListItem("PNG (Portable Network Graphic)");
+			m_liSaveFmt[2] = new ListItem("GIF (Compuserve GIF)");
+			m_liSaveFmt[3] = new ListItem("PGM (Portable Graymap)");
+			m_liSaveFmt[4] = new ListItem("PBM (Portable Bitmap)");
+			m_liSaveFmt[5] = new ListItem("PPM (Portable Pixelmap)");
+			m_liSaveFmt[6] = new ListItem("JP2K (Jpeg 2000)");
+			m_liSaveFmt[7] = new ListItem("JPEG (Jpeg)");
+			m_liSaveFmt[8] = new ListItem("JNG (Jpeg Network Graphic)");
+			m_liSaveFmt[9] = new ListItem("TGA (Truevision Targa)");
+			m_liSaveFmt[10] = new ListItem("TIFF (TIFF Files)");
+			m_liSaveFmt[11] = new ListItem("WBMP (Wireless mono bitmap)");
+			m_liSaveFmt[12] = new ListItem("PCX (PC Paintbrush File Format)");
+			m_liSaveFmt[13] = new ListItem("DCX (Multipage PCX)");
+
+			// --- extensions
+			m_strSaveFmtExt[0] = ".bmp";
+			m_strSaveFmtExt[1] = ".png";
+			m_strSaveFmtExt[2] = ".gif";
+			m_strSaveFmtExt[3] = ".pgm";
+			m_strSaveFmtExt[4] = ".pbm";
+			m_strSaveFmtExt[5] = ".ppm";
+			m_strSaveFmtExt[6] = ".j2k";
+			m_strSaveFmtExt[7] = ".jpg";
+			m_strSaveFmtExt[8] = ".jng";
+			m_strSaveFmtExt[9] = ".tga";
+			m_strSaveFmtExt[10] = ".tif";
+			m_strSaveFmtExt[11] = ".wbm";
+			m_strSaveFmtExt[12] = ".pcx";
+			m_strSaveFmtExt[13] = ".dcx";
+
+			// --- saving formats
+			m_nSaveFmt[0] = 1112363040;
+			m_nSaveFmt[1] = 1347307296;
+			m_nSaveFmt[2] = 1195984416;
+			m_nSaveFmt[3] = 1346850080;
+			m_nSaveFmt[4] = 1346522400;
+			m_nSaveFmt[5] = 1347439904;
+			m_nSaveFmt[6] = 1246769739;
+			m_nSaveFmt[7] = 1246774599;
+			m_nSaveFmt[8] = 1246644000;
+			m_nSaveFmt[9] = 1413955872;
+			m_nSaveFmt[10] = 1414088262;
+			m_nSaveFmt[11] = 1463962960;
+			m_nSaveFmt[12] = 1346590752;
+			m_nSaveFmt[13] = 1145264160;
+
+			// --- image types
+			m_nSaveFmtBpp[0] = 14;
+			m_nSaveFmtBpp[1] = 13;
+			m_nSaveFmtBpp[2] = 9;
+			m_nSaveFmtBpp[3] = 17;
+			m_nSaveFmtBpp[4] = 1;
+			m_nSaveFmtBpp[5] = 13;
+			m_nSaveFmtBpp[6] = 13;
+			m_nSaveFmtBpp[7] = 13;
+			m_nSaveFmtBpp[8] = 13;
+			m_nSaveFmtBpp[9] = 14;
+			m_nSaveFmtBpp[10] = 9;
+			m_nSaveFmtBpp[11] = 1;
+			m_nSaveFmtBpp[12] = 13;
+			m_nSaveFmtBpp[13] = 13;
+		}
+
 		#region local variables
 		protected System.Web.UI.WebControls.Button btnAdd;
 		protected System.Web.UI.WebControls.TextBox txtPagesCnt;
@@ -64,73 +135,6 @@ namespace XCPro35Demo_aspnet
 				txtImgPref.Text = "IMG";
 
 				EnableAll(false);
-
-				m_liSaveFmt = new System.Web.UI.WebControls.ListItem[fmt_cnt];
-				m_strSaveFmtExt = new string[fmt_cnt];
-				m_nSaveFmt = new int[fmt_cnt];
-				m_nSaveFmtBpp = new int[fmt_cnt];
-				m_liSaveFmt[0] = new ListItem("BMP (Windows Bitmap Files)");
-				m_liSaveFmt[1] = new ListItem("PNG (Portable Network Graphic)");
-				m_liSaveFmt[2] = new ListItem("GIF (Compuserve GIF)");
-				m_liSaveFmt[3] = new ListItem("PGM (Portable Graymap)");
-				m_liSaveFmt[4] = new ListItem("PBM (Portable Bitmap)");
-				m_liSaveFmt[5] = new ListItem("PPM (Portable Pixelmap)");
-				m_liSaveFmt[6] = new ListItem("JP2K (Jpeg 2000)");
-				m_liSaveFmt[7] = new ListItem("JPEG (Jpeg)");
-				m_liSaveFmt[8] = new ListItem("JNG (Jpeg Network Graphic)");
-				m_liSaveFmt[9] = new ListItem("TGA (Truevision Targa)");
-				m_liSaveFmt[10] = new ListItem("TIFF (TIFF Files)");
-				m_liSaveFmt[11] = new ListItem("WBMP (Wireless mono bitmap)");
-				m_liSaveFmt[12] = new ListItem("PCX (PC Paintbrush File Format)");
-				m_liSaveFmt[13] = new ListItem("DCX (Multipage PCX)");
-
-				// --- extensions
-				m_strSaveFmtExt[0] = ".bmp";
-				m_strSaveFmtExt[1] = ".png";
-				m_strSaveFmtExt[2] = ".gif";
-				m_strSaveFmtExt[3] = ".pgm";
-				m_strSaveFmtExt[4] = ".pbm";
-				m_strSaveFmtExt[5] = ".ppm";
-				m_strSaveFmtExt[6] = ".j2k";
-				m_strSaveFmtExt[7] = ".jpg";
-				m_strSaveFmtExt[8] = ".jng";
-				m_strSaveFmtExt[9] = ".tga";
-				m_strSaveFmtExt[10] = ".tif";
-				m_strSaveFmtExt[11] = ".wbm";
-				m_strSaveFmtExt[12] = ".pcx";
-				m_strSaveFmtExt[13] = ".dcx";
-
-				// --- saving formats
-				m_nSaveFmt[0] = 1112363040;
-				m_nSaveFmt[1] = 1347307296;
-				m_nSaveFmt[2] = 1195984416;
-				m_nSaveFmt[3] = 1346850080;
-				m_nSaveFmt[4] = 1346522400;
-				m_nSaveFmt[5] = 1347439904;
-				m_nSaveFmt[6] = 1246769739;
-				m_nSaveFmt[7] = 1246774599;
-				m_nSaveFmt[8] = 1246644000;
-				m_nSaveFmt[9] = 1413955872;
-				m_nSaveFmt[10] = 1414088262;
-				m_nSaveFmt[11] = 1463962960;
-				m_nSaveFmt[12] = 1346590752;
-				m_nSaveFmt[13] = 1145264160;
-
-				// --- image types
-				m_nSaveFmtBpp[0] = 14;
-				m_nSaveFmtBpp[1] = 13;
-				m_nSaveFmtBpp[2] = 9;
-				m_nSaveFmtBpp[3] = 17;
-				m_nSaveFmtBpp[4] = 1;
-				m_nSaveFmtBpp[5] = 13;
-				m_nSaveFmtBpp[6] = 13;
-				m_nSaveFmtBpp[7] = 13;
-				m_nSaveFmtBpp[8] = 13;
-				m_nSaveFmtBpp[9] = 14;
-				m_nSaveFmtBpp[10] = 9;
-				m_nSaveFmtBpp[11] = 1;
-				m_nSaveFmtBpp[12] = 13;
-				m_nSaveFmtBpp[13] = 13;
 
 				cmbFmt.Items.AddRange(m_liSaveFmt);
 				cmbFmt.SelectedIndex = 0;

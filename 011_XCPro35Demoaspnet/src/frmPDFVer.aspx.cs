@@ -24,8 +24,14 @@ namespace XCPro35Demo_aspnet
 		protected System.Web.UI.HtmlControls.HtmlInputFile inpBrowse;
 		protected System.Web.UI.WebControls.Label lblStatus;
 		
-		private static string[] m_sVers;
-		private static int[] m_iVers;
+		private static string[] m_sVers = new string[7]{"Ver. 1.0", "Ver. 1.1", "Ver. 1.2", "Ver. 1.3", "Ver. 1.4", "Ver. 1.5", "Ver. 1.6"};
+		private static int[] m_iVers = new int[7]{(int)XCPro35_Defs.PXC_SpecVersion.PXC_SpecVersion_1_0,
+								  (int)XCPro35_Defs.PXC_SpecVersion.PXC_SpecVersion_1_1,
+								  (int)XCPro35_Defs.PXC_SpecVersion.PXC_SpecVersion_1_2,
+								  (int)XCPro35_Defs.PXC_SpecVersion.PXC_SpecVersion_1_3,
+								  (int)XCPro35_Defs.PXC_SpecVersion.PXC_SpecVersion_1_4,
+								  (int)XCPro35_Defs.PXC_SpecVersion.PXC_SpecVersion_1_5,
+								  (int)XCPro35_Defs.PXC_SpecVersion.PXC_SpecVersion_1_6};
 	
 		private int m_PDF
 		{
@@ -81,17 +87,6 @@ namespace XCPro35Demo_aspnet
 		{
 			if(!Page.IsPostBack)
 			{
-				string[] strArray = new string[7]{"Ver. 1.0", "Ver. 1.1", "Ver. 1.2", "Ver. 1.3", "Ver. 1.4", "Ver. 1.5", "Ver. 1.6"};
-				
-				m_sVers = strArray;
-				m_iVers = new int[7]{(int)XCPro35_Defs.PXC_SpecVersion.PXC_SpecVersion_1_0,
-								  (int)XCPro35_Defs.PXC_SpecVersion.PXC_SpecVersion_1_1,
-								  (int)XCPro35_Defs.PXC_SpecVersion.PXC_SpecVersion_1_2,
-								  (int)XCPro35_Defs.PXC_SpecVersion.PXC_SpecVersion_1_3,
-								  (int)XCPro35_Defs.PXC_SpecVersion.PXC_SpecVersion_1_4,
-								  (int)XCPro35_Defs.PXC_SpecVersion.PXC_SpecVersion_1_5,
-								  (int)XCPro35_Defs.PXC_SpecVersion.PXC_SpecVersion_1_6};
-
 				m_PDF = 0;
 			}
 		}

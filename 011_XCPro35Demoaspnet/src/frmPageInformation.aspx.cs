@@ -37,7 +37,9 @@ namespace XCPro35Demo_aspnet
 
 		protected System.Web.UI.HtmlControls.HtmlForm frmPageInfo;
 
-		private static XCPro35_Defs.PXC_PageBox[] m_nBoxes;
+		// Page boxes defenitions
+		private static XCPro35_Defs.PXC_PageBox[] m_nBoxes = new XCPro35_Defs.PXC_PageBox[]{XCPro35_Defs.PXC_PageBox.PB_MediaBox, XCPro35_Defs.PXC_PageBox.PB_CropBox,
+			XCPro35_Defs.PXC_PageBox.PB_BleedBox, XCPro35_Defs.PXC_PageBox.PB_TrimBox, XCPro35_Defs.PXC_PageBox.PB_ArtBox};
 
 		private int m_PDF
 		{
@@ -83,15 +85,6 @@ namespace XCPro35Demo_aspnet
 			{
 				EnableAll(false);
 
-				// Page boxes defenitions
-				XCPro35_Defs.PXC_PageBox nMediaBox = XCPro35_Defs.PXC_PageBox.PB_MediaBox;
-				XCPro35_Defs.PXC_PageBox nCropBox = XCPro35_Defs.PXC_PageBox.PB_CropBox;	
-				XCPro35_Defs.PXC_PageBox nBleedBox = XCPro35_Defs.PXC_PageBox.PB_BleedBox;
-				XCPro35_Defs.PXC_PageBox nTrimBox = XCPro35_Defs.PXC_PageBox.PB_TrimBox;
-				XCPro35_Defs.PXC_PageBox nArtBox = XCPro35_Defs.PXC_PageBox.PB_ArtBox;
-				m_nBoxes = new XCPro35_Defs.PXC_PageBox[]{nMediaBox, nCropBox, nBleedBox, nTrimBox, nArtBox};
-
-			
 				// Add page boxes to combo
 				ListItem[]item = new ListItem[5]{new ListItem("Media Box"), new ListItem("Crop Box"), new ListItem("Bleed Box"), new ListItem("Trim Box"), new ListItem("Art Box")};
 				cmbCoord.Items.AddRange(item);				

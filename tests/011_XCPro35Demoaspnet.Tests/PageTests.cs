@@ -119,6 +119,20 @@ namespace XCPro35Demoaspnet.Tests
         }
 
         [Fact]
+        public void PostbackAfterApplicationRestart()
+        {
+            // the pages' static tables must be there for a postback that is the new application's first request
+            var ver = host.Get("frmPDFVer.aspx");
+            var info = host.Get("frmPageInfo.aspx");
+            var images = host.Get("frmExtractImages.aspx");
+            host.RestartApplication();
+            Assert.StartsWith("Ver. 1.", ver.Post(host, "btnAdd", null, ("inpBrowse", "in.pdf", Pdf(Sizes(200)), PDF)).Value("txtCurVer"));
+            Assert.Equal("200", info.Post(host, "btnAdd", null, ("inpBrowse", "in.pdf", Pdf(Sizes(200)), PDF)).Value("txtRight"));
+            var r = images.Post(host, "btnAdd", null, ("inpBrowse", "in.pdf", Pdf(Sizes(300), images: new[] { 1 }), PDF));
+            Assert.EndsWith("/tmp/result.htm", r.Post(host, "btnProcess", new { txtImgPref = "restart" }).Url.AbsolutePath);
+        }
+
+        [Fact]
         public void PageInformationShowsBoxRotationAndInfo()
         {
             var r = Open("frmPageInfo.aspx", Pdf(Sizes(200, 300), title: "Quarterly report", rotateLast: 90));

@@ -19,12 +19,14 @@ namespace XCPro35Demoaspnet.Tests
         readonly Process proc;
         public readonly HttpClient Http = new HttpClient { Timeout = TimeSpan.FromSeconds(120) };
         public readonly string Root;
+        readonly string appDll;
 
         public WebHost()
         {
             string dir = AppDomain.CurrentDomain.BaseDirectory;
             while (!Directory.Exists(Path.Combine(dir, "011_XCPro35Demoaspnet"))) dir = Path.GetDirectoryName(dir);
             string script = Path.Combine(dir, "011_XCPro35Demoaspnet", "host", "start.sh");
+            appDll = Path.Combine(dir, "011_XCPro35Demoaspnet", "src", "bin", "XCPro35Demoaspnet.dll");
             int port = FreePort(), fcgi = FreePort();
             Root = "http://127.0.0.1:" + port + "/";
             proc = Process.Start(new ProcessStartInfo("/bin/sh", "\"" + script + "\" " + port + " " + fcgi)
@@ -49,6 +51,13 @@ namespace XCPro35Demoaspnet.Tests
         }
 
         public Reply Get(string page) => new Reply(Http.GetAsync(Root + page).Result);
+
+        // ASP.NET restarts the application when a library in its bin/ changes, as after an update.
+        public void RestartApplication()
+        {
+            File.SetLastWriteTimeUtc(appDll, DateTime.UtcNow);
+            Thread.Sleep(3000);
+        }
 
         public void Dispose()
         {
