@@ -182,8 +182,12 @@ namespace XCPro35Demo_aspnet
 
 		private void btnProcess_Click(object sender, System.EventArgs e)
 		{
-			int nFrom = Convert.ToInt32(txtFrom.Text);
-			int nTo = Convert.ToInt32(txtTo.Text);
+			int nFrom, nTo;
+			if(!int.TryParse(txtFrom.Text, out nFrom) || !int.TryParse(txtTo.Text, out nTo))
+			{
+				common.DisplayRes(true, "Invalid page range", lblStatus);
+				return;
+			}
 			int nIndex = 1;
 			string strPref = txtImgPref.Text;
 			if(strPref == "")
@@ -218,7 +222,8 @@ namespace XCPro35Demo_aspnet
 					opt.yDPI = 300;
 					opt.CompressionMethod = 0;
 					opt.CompressionLevel = 0;
-					if(bMulty)
+					// the first image starts the file anew, the others are appended to it
+					if(bMulty && nCount > 0)
 						opt.bAppendToExisting = 1;
 					else
 						opt.bAppendToExisting = 0;

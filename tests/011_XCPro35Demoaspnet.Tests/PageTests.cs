@@ -119,6 +119,20 @@ namespace XCPro35Demoaspnet.Tests
         }
 
         [Fact]
+        public void MultipageImageFileHoldsOnlyThisRunsImages()
+        {
+            byte[] pdf = Pdf(Sizes(300, 300), images: new[] { 2, 1 });
+            for (int run = 0; run < 2; run++)
+            {
+                var r = Open("frmExtractImages.aspx", pdf).Post(host, null, new { cmbFmt = "GIF (Compuserve GIF)" });
+                r = r.Post(host, "btnProcess", new { chkMulty = "on", txtImgPref = "multi" });
+                Assert.Single(Regex.Matches(r.Html, "<a href=\"[^\"]*/tmp/multi1\\.gif\""));
+            }
+            using (var gif = new Bitmap(new MemoryStream(host.Get("tmp/multi1.gif").Body)))
+                Assert.Equal(3, gif.GetFrameCount(new FrameDimension(gif.FrameDimensionsList[0])));
+        }
+
+        [Fact]
         public void PostbackAfterApplicationRestart()
         {
             // the pages' static tables must be there for a postback that is the new application's first request
@@ -219,6 +233,7 @@ namespace XCPro35Demoaspnet.Tests
 
             r = Open("frmExtractImages.aspx", Pdf(Sizes(300), images: new[] { 1 }));
             Assert.Equal("Result: Invalid image file name prefix", Status(r.Post(host, "btnProcess", new { txtImgPref = "../up" })));
+            Assert.Equal("Result: Invalid page range", Status(r.Post(host, "btnProcess", new { txtFrom = "" })));
         }
     }
 }
