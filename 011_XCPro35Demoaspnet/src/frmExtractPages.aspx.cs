@@ -100,19 +100,32 @@ namespace XCPro35Demo_aspnet
 
 		private void btnProcess_Click(object sender, System.EventArgs e)
 		{
+			int nFrom, nTo;
+			if(!int.TryParse(txtFrom.Text, out nFrom) || !int.TryParse(txtTo.Text, out nTo))
+			{
+				common.DisplayRes(true, "Invalid page range", lblStatus);
+				return;
+			}
 			string result = common.GetResultPDFName(Request);
 			int pdfNew = 0;
 			int res = XCPro35_Defs.PXCp_Init(out pdfNew, XCPro35_Defs.g_RegKey, XCPro35_Defs.g_DevCode);
 			XCPro35_Defs.PXCp_CopyPageRange[] range = new XCPro35_Defs.PXCp_CopyPageRange[1];
-			range[0].StartPage = Convert.ToInt32(txtFrom.Text) - 1;
-			range[0].EndPage = Convert.ToInt32(txtTo.Text) - 1;
+			range[0].StartPage = nFrom - 1;
+			range[0].EndPage = nTo - 1;
 			range[0].InsertBefore = -1;
 			res = XCPro35_Defs.PXCp_InsertPagesTo(m_PDF, pdfNew, range, 1, 0);
-			res = XCPro35_Defs.PXCp_WriteDocumentW(pdfNew, result, XCPro35_Defs.PXCp_CreationDisposition.PXCp_CreationDisposition_Overwrite, 0);
+			if(PXCp_Error.IS_DS_SUCCESSFUL(res))
+				res = XCPro35_Defs.PXCp_WriteDocumentW(pdfNew, result, XCPro35_Defs.PXCp_CreationDisposition.PXCp_CreationDisposition_Overwrite, 0);
+			XCPro35_Defs.PXCp_Delete(pdfNew);
 			result = Request.Url.AbsoluteUri.Replace("frmExtractPages.aspx", "tmp/Result.pdf");
-			m_PDF = 0;
 			if(!PXCp_Error.IS_DS_SUCCESSFUL(res))
+			{
+				// the document stays open for another range
 				common.DisplayRes(true, PXCp_Error.ShowDSErrorString(res), lblStatus);
+				return;
+			}
+			XCPro35_Defs.PXCp_Delete(m_PDF);
+			m_PDF = 0;
 			Response.Redirect(result);
 		}
 

@@ -105,9 +105,13 @@ namespace XCPro35Demo_aspnet
 				ret = XCPro35_Defs.PXCp_Delete(pdfSrc);
 			}
 			ret = XCPro35_Defs.PXCp_WriteDocumentW(pdf, result, XCPro35_Defs.PXCp_CreationDisposition.PXCp_CreationDisposition_Overwrite, 0);
+			XCPro35_Defs.PXCp_Delete(pdf);
 			result = Request.Url.AbsoluteUri.Replace("frmMerge.aspx", "tmp/Result.pdf");
 			if(!PXCp_Error.IS_DS_SUCCESSFUL(ret))
+			{
 				common.DisplayRes(true, PXCp_Error.ShowDSErrorString(ret), lblStatus);
+				return;
+			}
 			Response.Redirect(result);
 		}
 

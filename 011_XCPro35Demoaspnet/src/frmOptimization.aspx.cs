@@ -105,6 +105,7 @@ namespace XCPro35Demo_aspnet
 					XCPro35_Defs.PXCp_OptimizeStreamCompression(pdf);
 
 					XCPro35_Defs.PXCp_WriteDocumentW(pdf, URL[i], XCPro35_Defs.PXCp_CreationDisposition.PXCp_CreationDisposition_Overwrite, 0);
+					XCPro35_Defs.PXCp_Delete(pdf);
 
 					fi.Refresh();
 					lc[1].Text = common.GetSeparatedString(fi.Length.ToString());

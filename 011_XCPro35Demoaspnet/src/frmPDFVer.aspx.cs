@@ -124,7 +124,13 @@ namespace XCPro35Demo_aspnet
 				int pdf = 0;
 				int nPagesCnt = 0;
 				XCPro35_Defs.PXCp_Init(out pdf, XCPro35_Defs.g_RegKey, XCPro35_Defs.g_DevCode);
-				XCPro35_Defs.PXCp_ReadDocumentW(pdf, URL, 0);
+				int ret = XCPro35_Defs.PXCp_ReadDocumentW(pdf, URL, 0);
+				if (!PXCp_Error.IS_DS_SUCCESSFUL(ret))
+				{
+					XCPro35_Defs.PXCp_Delete(pdf);
+					common.DisplayRes(true, PXCp_Error.ShowDSErrorString(ret), lblStatus);
+					return;
+				}
 				XCPro35_Defs.PXCp_GetPagesCount(pdf, out nPagesCnt);
 				m_PagesCount = nPagesCnt;
 				txtPagesCnt.Text = ( m_PagesCount).ToString();
@@ -183,6 +189,7 @@ namespace XCPro35Demo_aspnet
 
 			// write to destName location
 			ret = XCPro35_Defs.PXCp_WriteDocumentW(m_PDF, destName, XCPro35_Defs.PXCp_CreationDisposition.PXCp_CreationDisposition_Overwrite,0);
+			XCPro35_Defs.PXCp_Delete(m_PDF);
 			m_PDF = 0;
       
 			if (PXCp_Error.IS_DS_SUCCESSFUL(ret))

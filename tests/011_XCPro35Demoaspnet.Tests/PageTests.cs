@@ -235,5 +235,25 @@ namespace XCPro35Demoaspnet.Tests
             Assert.Equal("Result: Invalid image file name prefix", Status(r.Post(host, "btnProcess", new { txtImgPref = "../up" })));
             Assert.Equal("Result: Invalid page range", Status(r.Post(host, "btnProcess", new { txtFrom = "" })));
         }
+
+        [Fact]
+        public void FailuresShowTheirMessage()
+        {
+            // a range the document lacks: the message, and the document stays open for another range
+            var r = Open("frmExtractPages.aspx", Pdf(Sizes(100, 200, 300))).Post(host, "btnProcess", new { txtTo = 9 });
+            Assert.EndsWith("/frmExtractPages.aspx", r.Url.AbsolutePath);
+            Assert.Equal("Result: Invalid argument", Status(r));
+            Assert.Equal(new double[] { 200, 300 }, Widths(r.Post(host, "btnProcess", new { txtFrom = 2, txtTo = 3 }).Body));
+            Assert.Equal("Result: Invalid page range", Status(Open("frmExtractPages.aspx", Pdf(Sizes(100))).Post(host, "btnProcess", new { txtFrom = "" })));
+
+            // a result that cannot be written is no redirect to an older file
+            r = host.Get("frmMerge.aspx").Post(host, "btnProcess", null, ("inpFile1", "a.pdf", new byte[] { 1, 2 }, PDF), ("inpFile2", "b.pdf", new byte[] { 3, 4 }, PDF));
+            Assert.Equal("Result: Operation failed: The document has no pages", Status(r));
+
+            // a file that is no PDF
+            r = Open("frmPDFVer.aspx", new byte[] { 1, 2, 3 });
+            Assert.StartsWith("Result: Operation failed", Status(r));
+            Assert.Equal("", r.Value("txtCurVer"));
+        }
     }
 }
