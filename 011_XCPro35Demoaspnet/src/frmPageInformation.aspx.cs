@@ -215,7 +215,7 @@ namespace XCPro35Demo_aspnet
 			int rotate = 0;
 
 			int nPageNum = 0;
-			nPageNum = Convert.ToInt32(txtPageNum.Text) - 1;
+			nPageNum = (int.TryParse(txtPageNum.Text, out nPageNum) ? nPageNum : 0) - 1;
 			
 			if( nPageNum < 0 || nPageNum >= m_PagesCount )
 			{

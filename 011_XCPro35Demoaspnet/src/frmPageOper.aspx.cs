@@ -144,7 +144,8 @@ namespace XCPro35Demo_aspnet
 			if( rdoOperType.SelectedIndex == 0 )
 			{
 				int page;
-				page = Convert.ToInt32(txtCropPageNum.Text)-1;
+				// a page number that is no number reads as 0, outside the ranges checked below
+				page = (int.TryParse(txtCropPageNum.Text, out page) ? page : 0)-1;
 				if( page < 0 || page >= m_PagesCount )
 				{
 					common.DisplayRes(true, "Number of page should be in a range from 1 up to "+m_PagesCount, lblStatus);
@@ -152,15 +153,24 @@ namespace XCPro35Demo_aspnet
 				}
 				// new box coordinates
 				XCPro35_Defs.PXC_RectF rect;
-				rect.left = Convert.ToDouble(txtLeft.Text);
-				rect.top = Convert.ToDouble(txtTop.Text);
-				rect.right = Convert.ToDouble(txtRight.Text);
-				rect.bottom = Convert.ToDouble(txtBottom.Text);
+				if( !double.TryParse(txtLeft.Text, out rect.left) || !double.TryParse(txtTop.Text, out rect.top) ||
+					!double.TryParse(txtRight.Text, out rect.right) || !double.TryParse(txtBottom.Text, out rect.bottom) )
+				{
+					common.DisplayRes(true, "Box coordinates should be numbers", lblStatus);
+					return;
+				}
 					
-				XCPro35_Defs.PXCp_PageSetBox(m_PDF, page, XCPro35_Defs.PXC_PageBox.PB_CropBox, ref rect);
+				int ret = XCPro35_Defs.PXCp_PageSetBox(m_PDF, page, XCPro35_Defs.PXC_PageBox.PB_CropBox, ref rect);
 					
-				XCPro35_Defs.PXCp_WriteDocumentW(m_PDF, destName, XCPro35_Defs.PXCp_CreationDisposition.PXCp_CreationDisposition_Overwrite, 0);
+				if( PXCp_Error.IS_DS_SUCCESSFUL(ret) )
+					ret = XCPro35_Defs.PXCp_WriteDocumentW(m_PDF, destName, XCPro35_Defs.PXCp_CreationDisposition.PXCp_CreationDisposition_Overwrite, 0);
+				XCPro35_Defs.PXCp_Delete(m_PDF);
 				m_PDF = 0;
+				if( !PXCp_Error.IS_DS_SUCCESSFUL(ret) )
+				{
+					common.DisplayRes(true, PXCp_Error.ShowDSErrorString(ret), lblStatus);
+					return;
+				}
 				// Display result
 				Response.Redirect(URL);
 			}
@@ -168,8 +178,8 @@ namespace XCPro35Demo_aspnet
 			{
 				int nStartPage;
 				int nEndPage;
-				nStartPage = Convert.ToInt32(txtCopyFrom.Text)-1;
-				nEndPage = Convert.ToInt32(txtCopyTo.Text)-1;
+				nStartPage = (int.TryParse(txtCopyFrom.Text, out nStartPage) ? nStartPage : 0)-1;
+				nEndPage = (int.TryParse(txtCopyTo.Text, out nEndPage) ? nEndPage : 0)-1;
 				if( nStartPage < 0 || nStartPage >= m_PagesCount )
 				{
 					common.DisplayRes(true, "Number of page should be in a range from 1 up to "+m_PagesCount, lblStatus );
@@ -203,6 +213,8 @@ namespace XCPro35Demo_aspnet
 				// save result
 				XCPro35_Defs.PXCp_WriteDocumentW(newPDF, destName, XCPro35_Defs.PXCp_CreationDisposition.PXCp_CreationDisposition_Overwrite, 0);
 
+				XCPro35_Defs.PXCp_Delete(newPDF);
+				XCPro35_Defs.PXCp_Delete(m_PDF);
 				m_PDF = 0;
 
 				// display results
@@ -212,18 +224,25 @@ namespace XCPro35Demo_aspnet
 			else
 			{
 				int pageNumber;
-				pageNumber = Convert.ToInt32(txtRemovePage.Text)-1;
+				pageNumber = (int.TryParse(txtRemovePage.Text, out pageNumber) ? pageNumber : 0)-1;
 				if( pageNumber < 0 || pageNumber >= m_PagesCount )
 				{
 					common.DisplayRes(true, "Number of page should be in a range from 1 up to "+m_PagesCount, lblStatus );
 					return;
 				}
 				// remove page from document
-				XCPro35_Defs.PXCp_RemovePage(m_PDF, pageNumber);
+				int ret = XCPro35_Defs.PXCp_RemovePage(m_PDF, pageNumber);
 				// save result
-				XCPro35_Defs.PXCp_WriteDocumentW(m_PDF, destName, XCPro35_Defs.PXCp_CreationDisposition.PXCp_CreationDisposition_Overwrite, 0);
+				if( PXCp_Error.IS_DS_SUCCESSFUL(ret) )
+					ret = XCPro35_Defs.PXCp_WriteDocumentW(m_PDF, destName, XCPro35_Defs.PXCp_CreationDisposition.PXCp_CreationDisposition_Overwrite, 0);
 
+				XCPro35_Defs.PXCp_Delete(m_PDF);
 				m_PDF = 0;
+				if( !PXCp_Error.IS_DS_SUCCESSFUL(ret) )
+				{
+					common.DisplayRes(true, PXCp_Error.ShowDSErrorString(ret), lblStatus);
+					return;
+				}
 
 				// display results
 				Response.Redirect(URL);

@@ -117,7 +117,7 @@ namespace XCPro35Demo_aspnet
 
 		private void btnOK_Click(object sender, System.EventArgs e)
 		{
-			int page = Convert.ToInt32(txtPageNum.Text) - 1;
+			int page = (int.TryParse(txtPageNum.Text, out page) ? page : 0) - 1;
 			if( page < 0 || page >= m_PagesCount )
 			{
 				common.DisplayRes(true, "Number of page should be in a range from 1 up to " + m_PagesCount, lblStatus);

@@ -246,7 +246,23 @@ namespace XCPro35Demoaspnet.Tests
             Assert.Equal(new double[] { 200, 300 }, Widths(r.Post(host, "btnProcess", new { txtFrom = 2, txtTo = 3 }).Body));
             Assert.Equal("Result: Invalid page range", Status(Open("frmExtractPages.aspx", Pdf(Sizes(100))).Post(host, "btnProcess", new { txtFrom = "" })));
 
+            // page numbers and coordinates left empty
+            r = Open("frmPageOper.aspx", Pdf(Sizes(100, 200, 300)));
+            Assert.Equal("Result: Number of page should be in a range from 1 up to 3", Status(r.Post(host, "btnOK", new { txtCropPageNum = "" })));
+            Assert.Equal("Result: Box coordinates should be numbers", Status(r.Post(host, "btnOK", new { txtLeft = "" })));
+            Assert.Equal("Result: Invalid argument", Status(r.Post(host, "btnOK", new { txtRight = 0 })));
+            r = Open("frmPageOper.aspx", Pdf(Sizes(100, 200, 300))).Post(host, null, new { rdoOperType = "Copy pages" });
+            Assert.Equal("Result: Number of page should be in a range from 1 up to 3", Status(r.Post(host, "btnOK", new { txtCopyFrom = "" })));
+            r = r.Post(host, null, new { rdoOperType = "Remove page" });
+            Assert.Equal("Result: Number of page should be in a range from 1 up to 3", Status(r.Post(host, "btnOK", new { txtRemovePage = "" })));
+            r = Open("frmPageInfo.aspx", Pdf(Sizes(100, 200)));
+            Assert.Equal("Result: Page number should be from 1 to 2 range", Status(r.Post(host, "btnPageNum", new { txtPageNum = "" })));
+            r = Open("frmRotatePage.aspx", Pdf(Sizes(100, 200)));
+            Assert.Equal("Result: Number of page should be in a range from 1 up to 2", Status(r.Post(host, "btnOK", new { txtPageNum = "" })));
+
             // a result that cannot be written is no redirect to an older file
+            r = Open("frmPageOper.aspx", Pdf(Sizes(100))).Post(host, null, new { rdoOperType = "Remove page" });
+            Assert.Equal("Result: Operation failed: The document has no pages", Status(r.Post(host, "btnOK", new { txtRemovePage = 1 })));
             r = host.Get("frmMerge.aspx").Post(host, "btnProcess", null, ("inpFile1", "a.pdf", new byte[] { 1, 2 }, PDF), ("inpFile2", "b.pdf", new byte[] { 3, 4 }, PDF));
             Assert.Equal("Result: Operation failed: The document has no pages", Status(r));
 
