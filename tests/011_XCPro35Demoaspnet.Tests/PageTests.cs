@@ -119,6 +119,34 @@ namespace XCPro35Demoaspnet.Tests
         }
 
         [Fact]
+        public void MultipageImageFileHoldsOnlyThisRunsImages()
+        {
+            byte[] pdf = Pdf(Sizes(300, 300), images: new[] { 2, 1 });
+            for (int run = 0; run < 2; run++)
+            {
+                var r = Open("frmExtractImages.aspx", pdf).Post(host, null, new { cmbFmt = "GIF (Compuserve GIF)" });
+                r = r.Post(host, "btnProcess", new { chkMulty = "on", txtImgPref = "multi" });
+                Assert.Single(Regex.Matches(r.Html, "<a href=\"[^\"]*/tmp/multi1\\.gif\""));
+            }
+            using (var gif = new Bitmap(new MemoryStream(host.Get("tmp/multi1.gif").Body)))
+                Assert.Equal(3, gif.GetFrameCount(new FrameDimension(gif.FrameDimensionsList[0])));
+        }
+
+        [Fact]
+        public void PostbackAfterApplicationRestart()
+        {
+            // the pages' static tables must be there for a postback that is the new application's first request
+            var ver = host.Get("frmPDFVer.aspx");
+            var info = host.Get("frmPageInfo.aspx");
+            var images = host.Get("frmExtractImages.aspx");
+            host.RestartApplication();
+            Assert.StartsWith("Ver. 1.", ver.Post(host, "btnAdd", null, ("inpBrowse", "in.pdf", Pdf(Sizes(200)), PDF)).Value("txtCurVer"));
+            Assert.Equal("200", info.Post(host, "btnAdd", null, ("inpBrowse", "in.pdf", Pdf(Sizes(200)), PDF)).Value("txtRight"));
+            var r = images.Post(host, "btnAdd", null, ("inpBrowse", "in.pdf", Pdf(Sizes(300), images: new[] { 1 }), PDF));
+            Assert.EndsWith("/tmp/result.htm", r.Post(host, "btnProcess", new { txtImgPref = "restart" }).Url.AbsolutePath);
+        }
+
+        [Fact]
         public void PageInformationShowsBoxRotationAndInfo()
         {
             var r = Open("frmPageInfo.aspx", Pdf(Sizes(200, 300), title: "Quarterly report", rotateLast: 90));
@@ -205,6 +233,43 @@ namespace XCPro35Demoaspnet.Tests
 
             r = Open("frmExtractImages.aspx", Pdf(Sizes(300), images: new[] { 1 }));
             Assert.Equal("Result: Invalid image file name prefix", Status(r.Post(host, "btnProcess", new { txtImgPref = "../up" })));
+            Assert.Equal("Result: Invalid page range", Status(r.Post(host, "btnProcess", new { txtFrom = "" })));
+        }
+
+        [Fact]
+        public void FailuresShowTheirMessage()
+        {
+            // a range the document lacks: the message, and the document stays open for another range
+            var r = Open("frmExtractPages.aspx", Pdf(Sizes(100, 200, 300))).Post(host, "btnProcess", new { txtTo = 9 });
+            Assert.EndsWith("/frmExtractPages.aspx", r.Url.AbsolutePath);
+            Assert.Equal("Result: Invalid argument", Status(r));
+            Assert.Equal(new double[] { 200, 300 }, Widths(r.Post(host, "btnProcess", new { txtFrom = 2, txtTo = 3 }).Body));
+            Assert.Equal("Result: Invalid page range", Status(Open("frmExtractPages.aspx", Pdf(Sizes(100))).Post(host, "btnProcess", new { txtFrom = "" })));
+
+            // page numbers and coordinates left empty
+            r = Open("frmPageOper.aspx", Pdf(Sizes(100, 200, 300)));
+            Assert.Equal("Result: Number of page should be in a range from 1 up to 3", Status(r.Post(host, "btnOK", new { txtCropPageNum = "" })));
+            Assert.Equal("Result: Box coordinates should be numbers", Status(r.Post(host, "btnOK", new { txtLeft = "" })));
+            Assert.Equal("Result: Invalid argument", Status(r.Post(host, "btnOK", new { txtRight = 0 })));
+            r = Open("frmPageOper.aspx", Pdf(Sizes(100, 200, 300))).Post(host, null, new { rdoOperType = "Copy pages" });
+            Assert.Equal("Result: Number of page should be in a range from 1 up to 3", Status(r.Post(host, "btnOK", new { txtCopyFrom = "" })));
+            r = r.Post(host, null, new { rdoOperType = "Remove page" });
+            Assert.Equal("Result: Number of page should be in a range from 1 up to 3", Status(r.Post(host, "btnOK", new { txtRemovePage = "" })));
+            r = Open("frmPageInfo.aspx", Pdf(Sizes(100, 200)));
+            Assert.Equal("Result: Page number should be from 1 to 2 range", Status(r.Post(host, "btnPageNum", new { txtPageNum = "" })));
+            r = Open("frmRotatePage.aspx", Pdf(Sizes(100, 200)));
+            Assert.Equal("Result: Number of page should be in a range from 1 up to 2", Status(r.Post(host, "btnOK", new { txtPageNum = "" })));
+
+            // a result that cannot be written is no redirect to an older file
+            r = Open("frmPageOper.aspx", Pdf(Sizes(100))).Post(host, null, new { rdoOperType = "Remove page" });
+            Assert.Equal("Result: Operation failed: The document has no pages", Status(r.Post(host, "btnOK", new { txtRemovePage = 1 })));
+            r = host.Get("frmMerge.aspx").Post(host, "btnProcess", null, ("inpFile1", "a.pdf", new byte[] { 1, 2 }, PDF), ("inpFile2", "b.pdf", new byte[] { 3, 4 }, PDF));
+            Assert.Equal("Result: Operation failed: The document has no pages", Status(r));
+
+            // a file that is no PDF
+            r = Open("frmPDFVer.aspx", new byte[] { 1, 2, 3 });
+            Assert.StartsWith("Result: Operation failed", Status(r));
+            Assert.Equal("", r.Value("txtCurVer"));
         }
     }
 }
