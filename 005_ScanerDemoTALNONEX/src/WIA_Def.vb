@@ -80,11 +80,11 @@ Public Class WIA_Def
     ''' </summary>
     Public Declare Function SXC_WIAGetDeviceInfo2 Lib "xcscan30" (ByVal wiaObject As Integer, ByRef pInfo As WIA_Device_Information2) As Integer
     'int __declspec(dllexport) SXC_WIAGetAllDevices(int wiaObject, WIA_Device_Information* pInfo, int Count);
-    Public Declare Function SXC_WIAGetAllDevices Lib "xcscan30" (ByVal wiaObject As Integer, ByRef pInfo As WIA_Device_Information, ByVal Count As Integer) As Integer
+    Public Declare Function SXC_WIAGetAllDevices Lib "xcscan30" (ByVal wiaObject As Integer, <[In](), Out()> ByVal pInfo() As WIA_Device_Information, ByVal Count As Integer) As Integer
     ''' <summary>
     ''' Count is the number of entries the caller hands over, as passed by WiaHelper.GetAllDevices.
     ''' </summary>
-    Public Declare Function SXC_WIAGetAllDevices2 Lib "xcscan30" (ByVal wiaObject As Integer, ByRef pInfo As WIA_Device_Information2, ByVal Count As Integer) As Integer
+    Public Declare Function SXC_WIAGetAllDevices2 Lib "xcscan30" (ByVal wiaObject As Integer, <[In](), Out()> ByVal pInfo() As WIA_Device_Information2, ByVal Count As Integer) As Integer
     'int __declspec(dllexport) SXC_WIASetColorMode(int wiaObject, int mode);
     Public Declare Function SXC_WIASetColorMode Lib "xcscan30" (ByVal wiaObject As Integer, ByVal mode As Integer) As Integer
 

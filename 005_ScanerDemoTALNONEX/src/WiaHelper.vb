@@ -181,10 +181,10 @@ Public Class WiaHelper
 
         AddLog("Getting all devices...")
 
-        ' Info(DevNum) declares indexes 0 to DevNum, which is DevNum + 1 entries, while the native
-        ' call is told DevNum. For example, DevNum 3 gives 4 elements.
-        Dim Info(DevNum) As WIA_Def.WIA_Device_Information
-        nRes = WIA_Def.SXC_WIAGetAllDevices(m_object, Info(0), DevNum)
+        ' Info(DevNum - 1) declares indexes 0 to DevNum - 1, the DevNum entries the native call is
+        ' told of and fills. For example, DevNum 3 gives 3 elements.
+        Dim Info(DevNum - 1) As WIA_Def.WIA_Device_Information
+        nRes = WIA_Def.SXC_WIAGetAllDevices(m_object, Info, DevNum)
 
         Debuggi.WriteLine("SXC_GetSourcesInfo", nRes)
         ' pInfo is assigned before the result check, so the caller gets the array even when the
@@ -407,11 +407,11 @@ Public Class WiaHelper
     End Sub
 
     ''' <summary>
-    ''' Logs a message for the given code. A code outside the known WIA_ values leaves ErrorStr
-    ''' empty, so an empty line is logged.
+    ''' Logs a message for the given code and returns False for a negative (error) code. A code
+    ''' outside the known WIA_ values leaves ErrorStr empty, so an empty line is logged.
     ''' </summary>
     Public Function TraceError(ByVal hr As Integer) As Boolean
-        Dim bRet As Boolean = True
+        Dim bRet As Boolean = (hr >= WIA_Def.WIA_OK)
         Dim ErrorStr As String = ""
 
         If hr = WIA_Def.WIA_OK Then

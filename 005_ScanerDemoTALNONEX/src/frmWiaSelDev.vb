@@ -43,14 +43,19 @@ Public Class frmWiaSelDev
             For Each info In m_pInfo
                 If info.DeviceDecsription IsNot Nothing Then
                     cmbDevID.Items.Add(info.DeviceDecsription)
+                Else
+                    ' A device without a description keeps its place, so the combo index stays
+                    ' the index into m_pInfo.
+                    cmbDevID.Items.Add(String.Empty)
                 End If
             Next
 
             cmbDevID.Text = cmbDevID.Items(0).ToString()
             ShowData(0)
         Catch ex As Exception
-            ' Errors are shown, not rethrown, so the dialog stays open.
+            ' Errors are shown, not rethrown, and the dialog closes, as it has no device to select.
             Common.ErrorBox(Me, ex.Message)
+            Me.Close()
         End Try
     End Sub
 

@@ -1,3 +1,4 @@
+Imports System.Collections.Generic
 Imports System.Diagnostics
 Imports System.IO
 Imports System.Linq
@@ -27,6 +28,24 @@ Public Class FrmMainTests
                    RemoveHandler Application.Idle, idle
                    answer(dlg)
                End Sub
+        AddHandler Application.Idle, idle
+        Try
+            act()
+        Finally
+            RemoveHandler Application.Idle, idle
+        End Try
+    End Sub
+
+    ' Runs act; each modal dialog that opens meanwhile, the newest first, goes to the next answer.
+    Private Shared Sub WithDialogs(ByVal act As Action, ByVal ParamArray answers() As Action(Of Form))
+        Dim answered As New List(Of Form)
+        Dim idle As EventHandler = Sub(s, e)
+                                       If answered.Count = answers.Length Then Return
+                                       Dim dlg As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Modal AndAlso f.Visible AndAlso Not answered.Contains(f))
+                                       If dlg Is Nothing Then Return
+                                       answered.Add(dlg)
+                                       answers(answered.Count - 1)(dlg)
+                                   End Sub
         AddHandler Application.Idle, idle
         Try
             act()
@@ -123,6 +142,39 @@ Public Class FrmMainTests
         End Using
         System.IO.File.Delete(file)
         Directory.Delete(dir, True)
+    End Sub
+
+    <Fact>
+    Public Sub WiaDevicesAreListedAndFailuresReported()
+        Using frm As frmMain = Start()
+            Menu(frm, "mnuWia_CreateObj_Click")
+            Dim helper As WiaHelper = CType([Get]([Get](frm, "m_WiaScaner"), "m_helper"), WiaHelper)
+            Dim num As Integer
+            Dim devices() As WIA_Def.WIA_Device_Information = Nothing
+            helper.GetDevicesNumber(num)
+            helper.GetAllDevices(num, devices)
+            Assert.Equal(num, devices.Length)
+            Assert.Equal("Stub Scanner", devices(0).DeviceName)
+
+            ' A resolution out of the device's range is refused, and the log says why.
+            Dim ex As CommonException = Assert.Throws(Of CommonException)(Sub() helper.SetCurXYRes(5000, 5000))
+            Assert.Equal("Can't set current X & Y resolution", ex.Message)
+            Assert.EndsWith("WIA: Invalid Argument" & Environment.NewLine, CType([Get](helper, "m_log"), TextBox).Text)
+
+            ' Without the object the device dialog says why and closes.
+            Menu(frm, "mnuWia_DelObj_Click")
+            Dim shown As New List(Of String)
+            WithDialogs(Sub() Menu(frm, "mnuWia_SelDevbyID_Click"),
+                        Sub(dlg)
+                            shown.Add(CStr([Get](dlg, "msgbox_text")))
+                            dlg.Close()
+                        End Sub,
+                        Sub(dlg)
+                            shown.Add(dlg.GetType().Name)
+                            dlg.Close()
+                        End Sub)
+            Assert.Equal({"The object is not created"}, shown.ToArray())
+        End Using
     End Sub
 
     <Fact>
