@@ -20,7 +20,7 @@ Public Class TwainCallbackClass
 
             ' A zero size or a null pointer marks the end of the transfer, and nothing is
             ' forwarded.
-            If DataSize = 0 Or pData.ToInt32 = 0 Then
+            If DataSize = 0 Or pData = IntPtr.Zero Then
                 m_th.AddLog("End of data transfer")
                 Return
             End If

@@ -23,7 +23,7 @@ Public Class WiaCallbackClass
 
             ' A zero size or null pointer marks the end of the transfer, and no page message is
             ' sent for it.
-            If DataSize = 0 Or pData.ToInt32 = 0 Then
+            If DataSize = 0 Or pData = IntPtr.Zero Then
                 m_wh.AddLog("End of data transfer")
                 Return
             End If

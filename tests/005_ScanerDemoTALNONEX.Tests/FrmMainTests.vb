@@ -145,6 +145,21 @@ Public Class FrmMainTests
     End Sub
 
     <Fact>
+    Public Sub PagesAtAddressesAboveFourGigabytesAreForwarded()
+        ' The callbacks only pass the block on; it is not read here. Its address has zero low 32 bits.
+        Dim block As New IntPtr(&H100000000L)
+        Dim got As New List(Of IntPtr)
+        Dim handler As New ScanerCallbackManager.ScanerMsgEventHandler(Sub(s, e) got.Add(e.data))
+        Dim wia As New WiaHelper(False, Nothing, Nothing)
+        AddHandler wia.ScanerMsg, handler
+        WiaCallbackClass.CallbackFunc_GetData(0, block, 100)
+        Dim twain As New TwainHelper(False, Nothing, Nothing)
+        AddHandler twain.ScanerMsg, handler
+        TwainCallbackClass.CallbackFunc(0, block, 100)
+        Assert.Equal({block, block}, got.ToArray())
+    End Sub
+
+    <Fact>
     Public Sub WiaDevicesAreListedAndFailuresReported()
         Using frm As frmMain = Start()
             Menu(frm, "mnuWia_CreateObj_Click")
