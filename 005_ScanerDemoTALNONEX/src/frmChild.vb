@@ -73,6 +73,15 @@ Public Class frmChild
 
             ' The Bitmap wraps the copied memory in place rather than decoding it.
             m_Bitmap = New Bitmap(width, height, stride, format, scan0)
+            ' An indexed bitmap takes its colours from the DIB's palette (4-byte blue, green, red,
+            ' reserved entries), not from the default palette of its format.
+            If (format And PixelFormat.Indexed) <> 0 Then
+                Dim pal As ColorPalette = m_Bitmap.Palette
+                For i As Integer = 0 To ppalsize \ 4 - 1
+                    pal.Entries(i) = Color.FromArgb(Marshal.ReadByte(ppal, i * 4 + 2), Marshal.ReadByte(ppal, i * 4 + 1), Marshal.ReadByte(ppal, i * 4))
+                Next
+                m_Bitmap.Palette = pal
+            End If
 
         Catch ex As Exception
             ErrorBox(Me, ex.Message)
@@ -211,7 +220,7 @@ Public Class frmChild
     Public Function SaveToFile() As Boolean
         Dim filename As String = ""
         ' Blocks saving before Initialize has filled the buffer.
-        If m_DataSize = 0 Or m_BitmapData.ToInt32 = 0 Then
+        If m_DataSize = 0 Or m_BitmapData = IntPtr.Zero Then
             ErrorBox(Me, "There is no data to save!")
             Return False
         End If
@@ -297,7 +306,12 @@ Public Class frmChild
             SelectObject(hdcImage, PageHandle)
             DeleteDC(hdcImage)
             ReleaseDC(Me.pictureBox.Handle.ToInt32(), hdc)
-            errcode = TALNONEX_Funcs.PXC_ReleaseDocument(pdf)
+            TALNONEX_Funcs.PXC_ReleaseDocument(pdf)
+            ' errcode still holds the result of writing the file.
+            If IS_DS_FAILED(errcode) Then
+                ErrorBox(Me, "Can't write pdf file!")
+                Return False
+            End If
             Return True
         End If
 

@@ -3,6 +3,7 @@ Imports System.Diagnostics
 Imports System.IO
 Imports System.Linq
 Imports System.Reflection
+Imports System.Runtime.InteropServices
 Imports ScanerDemo_TALNONEX
 
 ' Drives frmMain as the program does: its menu handlers run on the stand-in scanner
@@ -142,6 +143,53 @@ Public Class FrmMainTests
         End Using
         System.IO.File.Delete(file)
         Directory.Delete(dir, True)
+    End Sub
+
+    <Fact>
+    Public Sub SaveThatCannotWriteTheFileSaysSo()
+        Using frm As frmMain = Start()
+            Menu(frm, "mnuTwain_CreateObj_Click")
+            Menu(frm, "mnuTwain_Scan_Click")
+            Dim child As frmChild = CType(frm.MdiChildren(0), frmChild)
+            child.Activate()
+            ' A folder no file can be created in.
+            child.saveDlg.FileName = "/proc/scanerdemo005.pdf"
+            Dim text As String = ""
+            Dim saved As Boolean = True
+            WithDialogs(Sub() saved = child.SaveToFile(),
+                        Sub(dlg) dlg.AcceptButton.PerformClick(),
+                        Sub(dlg)
+                            text = CStr([Get](dlg, "msgbox_text"))
+                            dlg.Close()
+                        End Sub)
+            Assert.Equal("Can't write pdf file!", text)
+            Assert.False(saved)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PalettedPageShowsThePaletteColours()
+        ' An 8-bit gray page, 4 x 2 pixels, top-down: header, 256 gray entries, rows of index values.
+        Dim dib(40 + 1024 + 8 - 1) As Byte
+        Dim hdr() As Integer = {40, 4, -2, 8 << 16 Or 1, 0, 8, 0, 0, 0, 0}
+        Buffer.BlockCopy(hdr, 0, dib, 0, 40)
+        For i As Integer = 0 To 255
+            dib(40 + i * 4) = CByte(i)
+            dib(40 + i * 4 + 1) = CByte(i)
+            dib(40 + i * 4 + 2) = CByte(i)
+        Next
+        Dim px() As Byte = {0, 60, 130, 200, 255, 250, 100, 10}
+        Array.Copy(px, 0, dib, 40 + 1024, 8)
+        Dim p As IntPtr = Marshal.AllocHGlobal(dib.Length)
+        Marshal.Copy(dib, 0, p, dib.Length)
+        Using child As New frmChild()
+            child.Initialize(0, p, dib.Length)
+            Marshal.FreeHGlobal(p)
+            Dim pg As Bitmap = Page(child)
+            For k As Integer = 0 To 7
+                Assert.Equal(Color.FromArgb(px(k), px(k), px(k)).ToArgb(), pg.GetPixel(k Mod 4, k \ 4).ToArgb())
+            Next
+        End Using
     End Sub
 
     <Fact>
