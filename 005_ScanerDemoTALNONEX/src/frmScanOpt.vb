@@ -102,6 +102,7 @@ Public Class frmScanOpt
         Dim ui As UnitsInfo
         Dim value As Integer, supported As Integer, current As Integer
         Try
+            cmbUnits.Items.Clear()
             m_helper.GetUnits(supported, value, current)
             Dim i As Integer = -1
             For Each ui In m_UnitsData
@@ -187,6 +188,7 @@ Public Class frmScanOpt
         Dim ui As UnitsInfo
         Dim value As Integer, supported As Integer, current As Integer
         Try
+            cmbPixType.Items.Clear()
             m_helper.GetPixelTypeInfo(supported, value, current)
             Dim i As Integer = -1
             For Each ui In m_PixelTypeData
@@ -211,6 +213,7 @@ Public Class frmScanOpt
         Dim ui As UnitsInfo
         Dim value As Integer, supported As Integer, current As Integer
         Try
+            cmbBitDepth.Items.Clear()
             m_helper.GetBitsDepth(supported, value, current)
             Dim i As Integer = -1
             For Each ui In m_BppData
