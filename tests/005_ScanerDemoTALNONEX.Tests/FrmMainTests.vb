@@ -1,7 +1,9 @@
+Imports System.Collections.Generic
 Imports System.Diagnostics
 Imports System.IO
 Imports System.Linq
 Imports System.Reflection
+Imports System.Runtime.InteropServices
 Imports ScanerDemo_TALNONEX
 
 ' Drives frmMain as the program does: its menu handlers run on the stand-in scanner
@@ -27,6 +29,24 @@ Public Class FrmMainTests
                    RemoveHandler Application.Idle, idle
                    answer(dlg)
                End Sub
+        AddHandler Application.Idle, idle
+        Try
+            act()
+        Finally
+            RemoveHandler Application.Idle, idle
+        End Try
+    End Sub
+
+    ' Runs act; each modal dialog that opens meanwhile, the newest first, goes to the next answer.
+    Private Shared Sub WithDialogs(ByVal act As Action, ByVal ParamArray answers() As Action(Of Form))
+        Dim answered As New List(Of Form)
+        Dim idle As EventHandler = Sub(s, e)
+                                       If answered.Count = answers.Length Then Return
+                                       Dim dlg As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Modal AndAlso f.Visible AndAlso Not answered.Contains(f))
+                                       If dlg Is Nothing Then Return
+                                       answered.Add(dlg)
+                                       answers(answered.Count - 1)(dlg)
+                                   End Sub
         AddHandler Application.Idle, idle
         Try
             act()
@@ -123,6 +143,101 @@ Public Class FrmMainTests
         End Using
         System.IO.File.Delete(file)
         Directory.Delete(dir, True)
+    End Sub
+
+    <Fact>
+    Public Sub SaveThatCannotWriteTheFileSaysSo()
+        Using frm As frmMain = Start()
+            Menu(frm, "mnuTwain_CreateObj_Click")
+            Menu(frm, "mnuTwain_Scan_Click")
+            Dim child As frmChild = CType(frm.MdiChildren(0), frmChild)
+            child.Activate()
+            ' A folder no file can be created in.
+            child.saveDlg.FileName = "/proc/scanerdemo005.pdf"
+            Dim text As String = ""
+            Dim saved As Boolean = True
+            WithDialogs(Sub() saved = child.SaveToFile(),
+                        Sub(dlg) dlg.AcceptButton.PerformClick(),
+                        Sub(dlg)
+                            text = CStr([Get](dlg, "msgbox_text"))
+                            dlg.Close()
+                        End Sub)
+            Assert.Equal("Can't write pdf file!", text)
+            Assert.False(saved)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PalettedPageShowsThePaletteColours()
+        ' An 8-bit gray page, 4 x 2 pixels, top-down: header, 256 gray entries, rows of index values.
+        Dim dib(40 + 1024 + 8 - 1) As Byte
+        Dim hdr() As Integer = {40, 4, -2, 8 << 16 Or 1, 0, 8, 0, 0, 0, 0}
+        Buffer.BlockCopy(hdr, 0, dib, 0, 40)
+        For i As Integer = 0 To 255
+            dib(40 + i * 4) = CByte(i)
+            dib(40 + i * 4 + 1) = CByte(i)
+            dib(40 + i * 4 + 2) = CByte(i)
+        Next
+        Dim px() As Byte = {0, 60, 130, 200, 255, 250, 100, 10}
+        Array.Copy(px, 0, dib, 40 + 1024, 8)
+        Dim p As IntPtr = Marshal.AllocHGlobal(dib.Length)
+        Marshal.Copy(dib, 0, p, dib.Length)
+        Using child As New frmChild()
+            child.Initialize(0, p, dib.Length)
+            Marshal.FreeHGlobal(p)
+            Dim pg As Bitmap = Page(child)
+            For k As Integer = 0 To 7
+                Assert.Equal(Color.FromArgb(px(k), px(k), px(k)).ToArgb(), pg.GetPixel(k Mod 4, k \ 4).ToArgb())
+            Next
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PagesAtAddressesAboveFourGigabytesAreForwarded()
+        ' The callbacks only pass the block on; it is not read here. Its address has zero low 32 bits.
+        Dim block As New IntPtr(&H100000000L)
+        Dim got As New List(Of IntPtr)
+        Dim handler As New ScanerCallbackManager.ScanerMsgEventHandler(Sub(s, e) got.Add(e.data))
+        Dim wia As New WiaHelper(False, Nothing, Nothing)
+        AddHandler wia.ScanerMsg, handler
+        WiaCallbackClass.CallbackFunc_GetData(0, block, 100)
+        Dim twain As New TwainHelper(False, Nothing, Nothing)
+        AddHandler twain.ScanerMsg, handler
+        TwainCallbackClass.CallbackFunc(0, block, 100)
+        Assert.Equal({block, block}, got.ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub WiaDevicesAreListedAndFailuresReported()
+        Using frm As frmMain = Start()
+            Menu(frm, "mnuWia_CreateObj_Click")
+            Dim helper As WiaHelper = CType([Get]([Get](frm, "m_WiaScaner"), "m_helper"), WiaHelper)
+            Dim num As Integer
+            Dim devices() As WIA_Def.WIA_Device_Information = Nothing
+            helper.GetDevicesNumber(num)
+            helper.GetAllDevices(num, devices)
+            Assert.Equal(num, devices.Length)
+            Assert.Equal("Stub Scanner", devices(0).DeviceName)
+
+            ' A resolution out of the device's range is refused, and the log says why.
+            Dim ex As CommonException = Assert.Throws(Of CommonException)(Sub() helper.SetCurXYRes(5000, 5000))
+            Assert.Equal("Can't set current X & Y resolution", ex.Message)
+            Assert.EndsWith("WIA: Invalid Argument" & Environment.NewLine, CType([Get](helper, "m_log"), TextBox).Text)
+
+            ' Without the object the device dialog says why and closes.
+            Menu(frm, "mnuWia_DelObj_Click")
+            Dim shown As New List(Of String)
+            WithDialogs(Sub() Menu(frm, "mnuWia_SelDevbyID_Click"),
+                        Sub(dlg)
+                            shown.Add(CStr([Get](dlg, "msgbox_text")))
+                            dlg.Close()
+                        End Sub,
+                        Sub(dlg)
+                            shown.Add(dlg.GetType().Name)
+                            dlg.Close()
+                        End Sub)
+            Assert.Equal({"The object is not created"}, shown.ToArray())
+        End Using
     End Sub
 
     <Fact>
