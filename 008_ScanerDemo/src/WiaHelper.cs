@@ -452,12 +452,12 @@ namespace ScanerDemo
 		#endregion
 		#region private helper functions
 		/// <summary>
-		/// Zero is success. Codes -1 to -4 are logged with their text, and any other non-zero code
-		/// logs an empty line.
+		/// Zero, or a positive count, is success. Codes -1 to -4 are logged with their text, and any
+		/// other negative code logs an empty line; a negative code returns false.
 		/// </summary>
 		private bool TraceError(int hr)
 		{
-			if(hr == 0)
+			if(hr >= 0)
 			{
 				AddLog("  >>> Operation Successful");
 				return true;
@@ -481,7 +481,7 @@ namespace ScanerDemo
 			}
 
 			AddLog(err);
-			return true;
+			return false;
 		}
 		#endregion
 	}

@@ -173,6 +173,20 @@ public class FrmMainTests
 	}
 
 	[Fact]
+	public void WiaFailureIsReportedAsAnError()
+	{
+		using (frmMain frm = Start())
+		{
+			Menu(frm, "mnuWia_CreateObj_Click");
+			var helper = (WiaHelper)Get(Get(frm, "m_WiaScaner"), "m_helper");
+			// A resolution out of the device's range is refused, and the refusal reaches the caller.
+			var ex = Assert.Throws<CommonException>(() => helper.SetCurXYRes(5000, 5000));
+			Assert.Equal("Can't set current X & Y resolution", ex.Message);
+			Assert.EndsWith("WIA: Invalid Argument" + Environment.NewLine, ((TextBox)Get(frm, "txtLog")).Text);
+		}
+	}
+
+	[Fact]
 	public void CommandsBeforeTheObjectExistsOrAfterDeleteSayWhy()
 	{
 		using (frmMain frm = Start())
