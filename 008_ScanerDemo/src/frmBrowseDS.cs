@@ -361,6 +361,8 @@ namespace ScanerDemo
       	this.Close();
     	}catch(System.Exception ex){
       		Common.ErrorBox(this,ex.Message);
+      		// A failed selection closes the dialog as Cancel, not with Select's fixed OK result.
+      		this.DialogResult = System.Windows.Forms.DialogResult.Cancel;
     	}
     }
   #endregion

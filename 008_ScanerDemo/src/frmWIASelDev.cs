@@ -295,8 +295,15 @@ namespace ScanerDemo
   #region "Event handlers"
   private void btnSel_Click(object sender, System.EventArgs e)
   {
-    m_helper.SelectDeviceByID(m_pInfo[cmbDevID.SelectedIndex].DeviceID);
-    this.Close();
+    try
+    {
+      m_helper.SelectDeviceByID(m_pInfo[cmbDevID.SelectedIndex].DeviceID);
+      this.Close();
+    }
+    catch (System.Exception ex)
+    {
+      Common.ErrorBox(this, ex.Message);
+    }
   }
 
   private void frmWiaSelDev_Load(object sender, System.EventArgs e)
