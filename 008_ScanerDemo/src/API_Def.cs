@@ -194,7 +194,7 @@ namespace ScanerDemo
         ///	*WIA_ERR_NO_DEV_MAN 设备管理器失效<br>
         ///	</returns>	
     	[DllImport("xcscan30")]
-		public static extern  int SXC_WIAGetAllDevices(int wiaObject, ref WIA_Device_Information pInfo, int Count);
+		public static extern  int SXC_WIAGetAllDevices(int wiaObject, [In, Out] WIA_Device_Information[] pInfo, int Count);
 
 		/// <summary>
 		/// 获取设备信息列表
@@ -210,7 +210,7 @@ namespace ScanerDemo
         ///	*WIA_ERR_NO_DEV_MAN 设备管理器失效<br>
         ///	</returns>	
     	[DllImport("xcscan30")]
-		public static extern  int SXC_WIAGetAllDevices2(int wiaObject, ref WIA_Device_Information2 pInfo, int Count);
+		public static extern  int SXC_WIAGetAllDevices2(int wiaObject, [In, Out] WIA_Device_Information2[] pInfo, int Count);
 
 		/// <summary>
 		/// 设置颜色模式

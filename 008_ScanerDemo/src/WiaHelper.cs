@@ -217,8 +217,7 @@ namespace ScanerDemo
 		}
 
 		/// <summary>
-		/// DevNum must be at least 1. With zero, InfoArr[0] throws IndexOutOfRangeException before
-		/// the native call.
+		/// DevNum must be at least 1. With zero, an empty array goes to the native call.
 		/// </summary>
 		public void GetAllDevices(int DevNum, out Wia_Def.WIA_Device_Information[] pInfo)
 		{
@@ -229,9 +228,9 @@ namespace ScanerDemo
 
 			Wia_Def.WIA_Device_Information[] InfoArr = new Wia_Def.WIA_Device_Information[DevNum];
 
-				// Passing InfoArr[0] by ref hands native code the start of the array, and DevNum
+				// The whole array of DevNum entries is marshaled to native code and back, and DevNum
 				// tells it how many entries there are.
-				int nRet =  Wia_Def.SXC_WIAGetAllDevices(m_object, ref InfoArr[0], DevNum);
+				int nRet =  Wia_Def.SXC_WIAGetAllDevices(m_object, InfoArr, DevNum);
 
 			Debuggi.WriteLine("SXC_GetSourcesInfo", nRet);
 
