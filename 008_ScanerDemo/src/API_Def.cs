@@ -104,7 +104,7 @@ namespace ScanerDemo
         ///	*WIA_ERR_NO_DEV_ITEM 没有可用设备<br>
         ///	</returns>	
     	[DllImport("xcscan30")]
-		public static extern  int SXC_WIASelectDeviceByID(int wiaObject, string DevID);
+		public static extern  int SXC_WIASelectDeviceByID(int wiaObject, [MarshalAs( UnmanagedType.BStr )] string DevID);
 
 		/// <summary>
 		/// 选定设备(没有通过bstring传值)
