@@ -184,8 +184,11 @@ namespace ScanerDemo
 			{
 				// Brightness is sent first. If it throws, contrast is never sent and the dialog
 				// stays open. If contrast throws, the new brightness has already been applied.
-				m_helper.SetBrightness( trackBrightness.Value );
-				m_helper.SetContrast( trackContrast.Value );
+				// A slider disabled at load, whose value was never read, is not sent.
+				if( trackBrightness.Enabled )
+					m_helper.SetBrightness( trackBrightness.Value );
+				if( trackContrast.Enabled )
+					m_helper.SetContrast( trackContrast.Value );
 				this.Close();
 			}
 			catch(Exception ex)
