@@ -104,7 +104,7 @@ namespace ScanerDemo
         ///	*WIA_ERR_NO_DEV_ITEM 没有可用设备<br>
         ///	</returns>	
     	[DllImport("xcscan30")]
-		public static extern  int SXC_WIASelectDeviceByID(int wiaObject, string DevID);
+		public static extern  int SXC_WIASelectDeviceByID(int wiaObject, [MarshalAs( UnmanagedType.BStr )] string DevID);
 
 		/// <summary>
 		/// 选定设备(没有通过bstring传值)
@@ -194,7 +194,7 @@ namespace ScanerDemo
         ///	*WIA_ERR_NO_DEV_MAN 设备管理器失效<br>
         ///	</returns>	
     	[DllImport("xcscan30")]
-		public static extern  int SXC_WIAGetAllDevices(int wiaObject, ref WIA_Device_Information pInfo, int Count);
+		public static extern  int SXC_WIAGetAllDevices(int wiaObject, [In, Out] WIA_Device_Information[] pInfo, int Count);
 
 		/// <summary>
 		/// 获取设备信息列表
@@ -210,7 +210,7 @@ namespace ScanerDemo
         ///	*WIA_ERR_NO_DEV_MAN 设备管理器失效<br>
         ///	</returns>	
     	[DllImport("xcscan30")]
-		public static extern  int SXC_WIAGetAllDevices2(int wiaObject, ref WIA_Device_Information2 pInfo, int Count);
+		public static extern  int SXC_WIAGetAllDevices2(int wiaObject, [In, Out] WIA_Device_Information2[] pInfo, int Count);
 
 		/// <summary>
 		/// 设置颜色模式
