@@ -447,6 +447,9 @@ namespace XCPro35Demo
 					{
 						firstpage = DoIntFilter(list[0]);
 						if (firstpage > max_value) firstpage = max_value;
+						// A range with no start or starting at zero, such as "-3" or "0-3", starts
+						// at page 1.
+						if (firstpage < 1) firstpage = 1;
 						lastpage = DoIntFilter(list[1]);
 						if (lastpage > max_value) lastpage = max_value;
 					}

@@ -124,6 +124,17 @@ namespace XCPro35Demo.Tests
 			}
 		}
 
+		[Fact]
+		public void RangeWithoutStartBeginsAtPageOne()
+		{
+			string output = Path.Combine(dir, "out.pdf");
+			using (frmExtractPages f = RunExtractPages(MakePdf(5, false), output, "-2,5"))
+			{
+				Assert.Equal(new[] { 101, 102, 105 }, Widths(output));
+				Assert.Equal(DialogResult.OK, f.DialogResult);
+			}
+		}
+
 		// Runs OK of the images dialog on pages 2..3, dismissing its closing message box.
 		void RunExtractImages(int format, bool imageXChange, bool multipage)
 		{
