@@ -627,7 +627,8 @@ namespace XCPro35Demo
 
 		private void btnOutputPDF_Click(object sender, System.EventArgs e)
 		{
-			StringBuilder b = new StringBuilder();
+			// SHGetPathFromIDList fills the buffer up to MAX_PATH (260) characters.
+			StringBuilder b = new StringBuilder(260);
 
 			XCPro35_Defs.BROWSEINFO bi = new XCPro35_Defs.BROWSEINFO();
             bi.lpszTitle = "Select directory";
