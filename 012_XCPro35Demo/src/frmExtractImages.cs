@@ -642,7 +642,7 @@ namespace XCPro35Demo
 				m_strToOutput = path;
 
 			this.txtOutputPDF.Text = m_strToOutput;
-			this.btnOK.Enabled = true;
+			this.btnOK.Enabled = m_strToOutput != "";
 		}
 
 		private void btnOK_Click(object sender, System.EventArgs e)

@@ -135,6 +135,24 @@ namespace XCPro35Demo.Tests
 			}
 		}
 
+		[Fact]
+		public void CancelledFolderBrowseBeforeAnyFolderLeavesOkDisabled()
+		{
+			using (var f = new frmExtractImages())
+			{
+				f.Show();
+				Open(f, MakePdf(4, true));
+				f.GetType().GetMethod("EnableAll", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(f, null);
+				var t = new Timer { Interval = 200 };
+				t.Tick += (s, e) => { foreach (Form o in Application.OpenForms) if (o.Text == "Browse For Folder") { o.Close(); break; } };
+				t.Start();
+				Call(f, "btnOutputPDF_Click");
+				t.Dispose();
+				Assert.Equal("", f.GetOutputStr());
+				Assert.False(((Button)Field(f, "btnOK")).Enabled);
+			}
+		}
+
 		// Runs OK of the images dialog on pages 2..3, dismissing its closing message box.
 		void RunExtractImages(int format, bool imageXChange, bool multipage)
 		{
