@@ -694,8 +694,9 @@ namespace XCPro35Demo
 						opt.CompressionMethod = 0;
 						opt.CompressionLevel = 0;
 						// Appending makes every image in the range go into the one file name,
-						// since fileNum does not advance.
-						if(bMultypage)
+						// since fileNum does not advance; the first image replaces a file left
+						// from an earlier extraction.
+						if(bMultypage && iSavedImages > 0)
 							opt.bAppendToExisting = 1;
 						else
 							opt.bAppendToExisting = 0;

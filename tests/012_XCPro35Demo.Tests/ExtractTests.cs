@@ -187,6 +187,14 @@ namespace XCPro35Demo.Tests
 		}
 
 		[Fact]
+		public void ExtractImagesMultipageAgainViaThePdfLibraryReplacesTheFile()
+		{
+			RunExtractImages(10, false, true);
+			RunExtractImages(10, false, true);
+			Assert.Equal("TIFF 50x50;TIFF 40x70;TIFF 80x30;", Identify(Path.Combine(dir, "IMG1.tif")));
+		}
+
+		[Fact]
 		public void ExtractImagesMultipageViaImageXChange()
 		{
 			RunExtractImages(10, true, true);
