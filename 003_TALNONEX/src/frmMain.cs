@@ -391,6 +391,9 @@ namespace TALNONEX
 			// RELEASE DOCUMENT
 			//
 			TALNONEX_Funcs.PXC_ReleaseDocument(Doc);
+			if (Common.IS_DS_FAILED(res)) {
+				MessageBox.Show(this, "Could not write destination File");
+			}
 		}
 
 		//*************************************************************************
