@@ -712,8 +712,9 @@ namespace CSharpExAPI
 				case 3:
 					// ExecWB with DONTPROMPTUSER prints to the default printer, so the default is
 					// switched to the PDF printer first. The old name is saved here for OnDocEnd
-					// to restore.
-					DefPrinter.Get( ref m_DefPrinter );
+					// to restore, unless an earlier job's restore is still pending.
+					if ( !m_bNeedSetDefPrnAfterPrint )
+						DefPrinter.Get( ref m_DefPrinter );
 					DefPrinter.Set( m_cstrPrinterName );
 					object obj1 = null;
 					object obj2 = null;
