@@ -627,7 +627,8 @@ namespace XCPro35Demo
 
 		private void btnOutputPDF_Click(object sender, System.EventArgs e)
 		{
-			StringBuilder b = new StringBuilder();
+			// SHGetPathFromIDList fills the buffer up to MAX_PATH (260) characters.
+			StringBuilder b = new StringBuilder(260);
 
 			XCPro35_Defs.BROWSEINFO bi = new XCPro35_Defs.BROWSEINFO();
             bi.lpszTitle = "Select directory";
@@ -641,7 +642,7 @@ namespace XCPro35Demo
 				m_strToOutput = path;
 
 			this.txtOutputPDF.Text = m_strToOutput;
-			this.btnOK.Enabled = true;
+			this.btnOK.Enabled = m_strToOutput != "";
 		}
 
 		private void btnOK_Click(object sender, System.EventArgs e)
@@ -693,8 +694,9 @@ namespace XCPro35Demo
 						opt.CompressionMethod = 0;
 						opt.CompressionLevel = 0;
 						// Appending makes every image in the range go into the one file name,
-						// since fileNum does not advance.
-						if(bMultypage)
+						// since fileNum does not advance; the first image replaces a file left
+						// from an earlier extraction.
+						if(bMultypage && iSavedImages > 0)
 							opt.bAppendToExisting = 1;
 						else
 							opt.bAppendToExisting = 0;

@@ -124,6 +124,35 @@ namespace XCPro35Demo.Tests
 			}
 		}
 
+		[Fact]
+		public void RangeWithoutStartBeginsAtPageOne()
+		{
+			string output = Path.Combine(dir, "out.pdf");
+			using (frmExtractPages f = RunExtractPages(MakePdf(5, false), output, "-2,5"))
+			{
+				Assert.Equal(new[] { 101, 102, 105 }, Widths(output));
+				Assert.Equal(DialogResult.OK, f.DialogResult);
+			}
+		}
+
+		[Fact]
+		public void CancelledFolderBrowseBeforeAnyFolderLeavesOkDisabled()
+		{
+			using (var f = new frmExtractImages())
+			{
+				f.Show();
+				Open(f, MakePdf(4, true));
+				f.GetType().GetMethod("EnableAll", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(f, null);
+				var t = new Timer { Interval = 200 };
+				t.Tick += (s, e) => { foreach (Form o in Application.OpenForms) if (o.Text == "Browse For Folder") { o.Close(); break; } };
+				t.Start();
+				Call(f, "btnOutputPDF_Click");
+				t.Dispose();
+				Assert.Equal("", f.GetOutputStr());
+				Assert.False(((Button)Field(f, "btnOK")).Enabled);
+			}
+		}
+
 		// Runs OK of the images dialog on pages 2..3, dismissing its closing message box.
 		void RunExtractImages(int format, bool imageXChange, bool multipage)
 		{
@@ -155,6 +184,14 @@ namespace XCPro35Demo.Tests
 			Assert.Equal("PNG 40x70;", Identify(Path.Combine(dir, "IMG2.png")));
 			Assert.Equal("PNG 80x30;", Identify(Path.Combine(dir, "IMG3.png")));
 			Assert.False(File.Exists(Path.Combine(dir, "IMG4.png")));
+		}
+
+		[Fact]
+		public void ExtractImagesMultipageAgainViaThePdfLibraryReplacesTheFile()
+		{
+			RunExtractImages(10, false, true);
+			RunExtractImages(10, false, true);
+			Assert.Equal("TIFF 50x50;TIFF 40x70;TIFF 80x30;", Identify(Path.Combine(dir, "IMG1.tif")));
 		}
 
 		[Fact]
