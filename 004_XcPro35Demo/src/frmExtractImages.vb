@@ -86,6 +86,7 @@ Public Class frmExtractImages
                 Dim retCode As Integer
                 retCode = PXCp_Init(m_pdf, g_RegKey, g_DevCode)
                 retCode = PXCp_ReadDocumentW(m_pdf, m_strFileName, 0)
+                If IS_DS_FAILED(retCode) Then Throw New Exception(ShowDSErrorString(retCode))
                 retCode = PXCp_GetPagesCount(m_pdf, m_PagesCount)
                 txtPages.Text = m_PagesCount.ToString()
                 txtSize.Text = GetSeparatedString(m_FileSize.ToString())
@@ -144,12 +145,13 @@ Public Class frmExtractImages
         idList = SHBrowseForFolder(bbrInfo)
         SHGetPathFromIDList(idList, sbFolderName)
         Dim FolderName As String = sbFolderName.ToString()
-        ' A cancelled or empty selection keeps the previously chosen folder.
+        ' A cancelled or empty selection keeps the previously chosen folder, and OK stays off
+        ' until there is one.
         If FolderName <> "" Then
             m_strToOutput = FolderName
         End If
         txtOutputPDF.Text = m_strToOutput
-        btnOK.Enabled = True
+        btnOK.Enabled = m_strToOutput <> ""
     End Sub
 
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
@@ -193,9 +195,10 @@ Public Class frmExtractImages
                     sfo.yDPI = 300
                     sfo.CompressionMethod = 0
                     sfo.CompressionLevel = 0
-                    If bMultipage Then
-                        ' Each image is appended to the one file named prefix plus 1, because
-                        ' file_no does not advance in multipage mode.
+                    If bMultipage And total > 0 Then
+                        ' Each image after the first saved is appended to the one file named
+                        ' prefix plus 1, because file_no does not advance in multipage mode; the
+                        ' first replaces a file of that name left from an earlier run.
                         sfo.bAppendToExisting = 1
                     Else
                         sfo.bAppendToExisting = 0
@@ -206,10 +209,11 @@ Public Class frmExtractImages
                     retCode = PXCp_GetDocImageAsXCPage(m_pdf, page, xcPage)
                     ' img is passed ByRef. When saving per image, it is written and reset to 0 on
                     ' each call. In multipage mode it keeps collecting pages across the loop.
-                    SaveViaImgXChange(img, xcPage, txtOutputPDF.Text + "\\" + prefix + file_no.ToString() + m_strSaveFmtExt(nSelFmtIndex), Not bMultipage)
+                    If IS_DS_SUCCESSFUL(retCode) Then retCode = SaveViaImgXChange(img, xcPage, txtOutputPDF.Text + "\\" + prefix + file_no.ToString() + m_strSaveFmtExt(nSelFmtIndex), Not bMultipage)
                 End If
 
-                total += 1
+                ' Only images read and saved are counted.
+                If IS_DS_SUCCESSFUL(retCode) Then total += 1
                 ' In multipage mode file_no stays at 1, so every image targets the same name, e.g.
                 ' IMG1.tif.
                 If Not bMultipage Then file_no += 1
@@ -219,7 +223,7 @@ Public Class frmExtractImages
         ' ImgXChange path. The XCPro35 path needs no final step because each call already
         ' appended.
         If optSaveImgX.Checked And bMultipage Then
-            SaveViaImgXChange(img, 0, txtOutputPDF.Text + "\\" + prefix + file_no.ToString() + m_strSaveFmtExt(nSelFmtIndex), True)
+            If IS_DS_FAILED(SaveViaImgXChange(img, 0, txtOutputPDF.Text + "\\" + prefix + file_no.ToString() + m_strSaveFmtExt(nSelFmtIndex), True)) Then total = 0
         End If
         MessageBox.Show(total.ToString() + " file(s) extracted", "PDF Toolbox", MessageBoxButtons.OK, MessageBoxIcon.Information)
         Me.Close()
@@ -302,10 +306,11 @@ Public Class frmExtractImages
 
     ''' <summary>
     ''' img is created on first use when it is 0. A page of 0 skips the insert. bSave writes the
-    ''' file, destroys img and sets it to 0, so the next call starts a new image.
+    ''' file, destroys img and sets it to 0, so the next call starts a new image. Returns the
+    ''' result of the save, or else of the last call made.
     ''' </summary>
-    Public Sub SaveViaImgXChange(ByRef img As Integer, _
-                                 ByVal page As Integer, ByVal fname As String, ByVal bSave As Boolean)
+    Public Function SaveViaImgXChange(ByRef img As Integer, _
+                                 ByVal page As Integer, ByVal fname As String, ByVal bSave As Boolean) As Integer
         Dim retCode As Integer
         If img = 0 Then
             retCode = IMG_ImageCreateEmpty(img)
@@ -323,10 +328,11 @@ Public Class frmExtractImages
         If bSave Then
             ' An existing file with the same name is replaced.
             retCode = IMG_ImageSaveToFileA(img, fname, CreationDisposition_Overwrite)
-            retCode = IMG_ImageDestroy(img)
+            IMG_ImageDestroy(img)
             img = 0
         End If
-    End Sub
+        Return retCode
+    End Function
 
     Private Sub cmbFmtSave_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbFmtSave.SelectedIndexChanged
         Select Case cmbFmtSave.SelectedIndex
