@@ -32,6 +32,7 @@ Public Class frmExtractPages
                 Dim retval As Integer
                 retval = PXCp_Init(m_pdf, g_RegKey, g_DevCode)
                 retval = PXCp_ReadDocumentW(m_pdf, m_strFileName, 0)
+                If IS_DS_FAILED(retval) Then Throw New Exception(ShowDSErrorString(retval))
                 retval = PXCp_GetPagesCount(m_pdf, m_PagesCount)
 
                 txtPages.Text = m_PagesCount.ToString
@@ -52,9 +53,8 @@ Public Class frmExtractPages
     Private Sub EnableAll()
         Dim ctl As Control
         For Each ctl In Me.Controls
-            ' Stops at the first listed control met in Controls order, so only the controls ahead
-            ' of it are enabled.
-            If ctl.Name = "label1" Or ctl.Name = "txtInputPDF" Or ctl.Name = "btnInputPDF" Or ctl.Name = "btnCancel" Or ctl.Name = "btnOK" Then Exit For
+            ' The listed controls are skipped; btnOK stays as it is until an output file is chosen.
+            If ctl.Name = "label1" Or ctl.Name = "txtInputPDF" Or ctl.Name = "btnInputPDF" Or ctl.Name = "btnCancel" Or ctl.Name = "btnOK" Then Continue For
             ctl.Enabled = True
         Next ctl
         m_bEnabled = True
@@ -63,9 +63,9 @@ Public Class frmExtractPages
     Private Sub DisableAll()
         Dim ctl As Control
         For Each ctl In Me.Controls
-            ' Same early stop as EnableAll, but btnOK is not in this list, so it is disabled if
-            ' the loop reaches it.
-            If ctl.Name = "label1" Or ctl.Name = "txtInputPDF" Or ctl.Name = "btnInputPDF" Or ctl.Name = "btnCancel" Then Exit For
+            ' Same skipped controls as EnableAll, but btnOK is not in this list, so it is
+            ' disabled.
+            If ctl.Name = "label1" Or ctl.Name = "txtInputPDF" Or ctl.Name = "btnInputPDF" Or ctl.Name = "btnCancel" Then Continue For
             ctl.Enabled = False
         Next ctl
         m_bEnabled = False
@@ -153,8 +153,8 @@ Public Class frmExtractPages
     End Function
 
     ''' <summary>
-    ''' Returns sorted page numbers, capped at max_value but not floored, so 0 can appear and
-    ''' duplicates are kept. Example with max_value 6: "1,2,5-7,x" gives 0,1,2,5,6.
+    ''' Returns sorted page numbers from 1, capped at max_value; items giving no page number are
+    ''' left out and duplicates are kept. Example with max_value 6: "1,2,5-7,x" gives 1,2,5,6.
     ''' </summary>
     Private Function GetPagesArray(ByVal strPages As String, ByVal max_value As Integer) As Integer()
         Dim buf As New List(Of Integer)
@@ -179,10 +179,10 @@ Public Class frmExtractPages
                     End If
                 End If
                 ' A reversed range such as "6-3" adds nothing because the loop does not run. A
-                ' missing start such as "-3" begins at 0.
+                ' missing start such as "-3" begins at 1.
                 If act_page > 0 Then
                     'if act_page equal 0, we will decide that parameter have not correct value.
-                    For i As Integer = old_page To act_page
+                    For i As Integer = Math.Max(old_page, 1) To act_page
                         buf.Add(i)
                     Next i
                 End If
@@ -191,7 +191,7 @@ Public Class frmExtractPages
                 If iPage > max_value Then
                     iPage = max_value
                 End If
-                buf.Add(iPage)
+                If iPage > 0 Then buf.Add(iPage)
             End If
         Next item
         buf.Sort()
@@ -234,6 +234,10 @@ Public Class frmExtractPages
         If Not m_strFileName = "" And Not m_strToOutput = "" Then
             Dim selected_pages_str As String = txtSelectedPage.Text
             Dim pages As Integer() = GetPagesArray(selected_pages_str, m_PagesCount)
+            If pages.Length = 0 Then
+                MessageBox.Show("No page to extract is selected", "PDF Toolbox", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Return
+            End If
             Dim retval As Integer = -1
             Dim pdf As Integer
             Dim ptr As Integer
@@ -256,7 +260,12 @@ Public Class frmExtractPages
 
 
             retval = PXCp_InsertPagesTo(m_pdf, pdf, params, pages.Length, 0)
-            retval = PXCp_WriteDocumentW(pdf, m_strToOutput, PXCp_CreationDisposition.PXCp_CreationDisposition_Overwrite, 0)
+            If IS_DS_SUCCESSFUL(retval) Then retval = PXCp_WriteDocumentW(pdf, m_strToOutput, PXCp_CreationDisposition.PXCp_CreationDisposition_Overwrite, 0)
+            PXCp_Delete(pdf)
+            If IS_DS_FAILED(retval) Then
+                ShowDSErrorString(Me, retval)
+                Return
+            End If
 
             ' m_pdf is left at 0 here, so the Closing handler does not delete it a second time.
             PXCp_Delete(m_pdf)
