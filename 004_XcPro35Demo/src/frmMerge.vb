@@ -55,6 +55,11 @@ Public Class frmMerge
 
                 strResult = PXCp_ReadDocumentW(hDoc, strFileName, 0)
 
+                If IS_DS_FAILED(strResult) Then
+                    PXCp_Delete(hDoc)
+                    Throw New Exception(ShowDSErrorString(strResult))
+                End If
+
                 strResult = PXCp_GetPagesCount(hDoc, pagesCount)
 
                 AddToList(strFileName, pagesCount)
@@ -126,6 +131,8 @@ Public Class frmMerge
             ' Item 0 was read as the base document, so only the later items are appended, in list
             ' order.
             For idxItem = 1 To lstView.Items.Count - 1
+                ' The first failure, of the base or of an appended file, ends the merge.
+                If IS_DS_FAILED(strResult) Then Exit For
                 strResult = PXCp_Init(hAppend, g_RegKey, g_DevCode)
 
                 strFileName = lstView.Items.Item(idxItem).Text
@@ -137,21 +144,28 @@ Public Class frmMerge
                 Dim copyPageRange(1) As PXCp_CopyPageRange
 
                 copyPageRange(0).StartPage = 0
-                strResult = PXCp_GetPagesCount(hAppend, pageCountAppend)
+                If IS_DS_SUCCESSFUL(strResult) Then strResult = PXCp_GetPagesCount(hAppend, pageCountAppend)
                 ' Page numbers are zero-based and the range is inclusive: a 5-page file copies
                 ' pages 0 to 4.
                 copyPageRange(0).EndPage = pageCountAppend - 1
                 copyPageRange(0).InsertBefore = -1
 
-                strResult = PXCp_InsertPagesTo(hAppend, hDoc, copyPageRange, 1, 0)
+                If IS_DS_SUCCESSFUL(strResult) Then strResult = PXCp_InsertPagesTo(hAppend, hDoc, copyPageRange, 1, 0)
 
-                strResult = PXCp_Delete(hAppend)
+                PXCp_Delete(hAppend)
             Next
 
-            strResult = PXCp_WriteDocumentW(hDoc, m_strToOutput, PXCp_CreationDisposition.PXCp_CreationDisposition_Overwrite, 0)
+            If IS_DS_SUCCESSFUL(strResult) Then strResult = PXCp_WriteDocumentW(hDoc, m_strToOutput, PXCp_CreationDisposition.PXCp_CreationDisposition_Overwrite, 0)
+
+            PXCp_Delete(hDoc)
+
+            If IS_DS_FAILED(strResult) Then Throw New Exception(ShowDSErrorString(strResult))
 
         Catch ex As Exception
             MessageBox.Show(ex.Message, "PDF Toolbox", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            ' The dialog does not end with OK after a failure.
+            Me.DialogResult = Windows.Forms.DialogResult.None
+            Return
         End Try
         Me.DialogResult = Windows.Forms.DialogResult.OK
         Me.Close()

@@ -25,6 +25,10 @@ Public Class frmOptimization
                 'Set Unicode file name
                 'Read document
                 RetCode = PXCp_ReadDocumentW(ModelHandle, strFileName, 0)
+                If IS_DS_FAILED(RetCode) Then
+                    PXCp_Delete(ModelHandle)
+                    Throw New Exception(ShowDSErrorString(RetCode))
+                End If
 
                 'defining of pages count
                 RetCode = PXCp_GetPagesCount(ModelHandle, PagesCount)
@@ -133,6 +137,9 @@ Public Class frmOptimization
                 retcode = PXCp_WriteDocumentW(ModelHandle, _
                                                    lstView.Items(idx).Text, _
                                                    PXCp_CreationDisposition.PXCp_CreationDisposition_Overwrite, 0)
+                'Quit Compressor
+                PXCp_Delete(ModelHandle)
+                If IS_DS_FAILED(retcode) Then Throw New Exception(ShowDSErrorString(retcode))
 
                 'Defining of file size 
                 FileSize = GetFileSize(lstView.Items(idx).Text)
