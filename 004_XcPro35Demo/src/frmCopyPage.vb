@@ -32,6 +32,7 @@ Public Class frmCopyPage
                 Dim lRes As Int32
                 lRes = PXCp_Init(m_pdf, g_RegKey, g_DevCode)
                 lRes = PXCp_ReadDocumentW(m_pdf, strPath, 0)
+                If IS_DS_FAILED(lRes) Then Throw New Exception(ShowDSErrorString(lRes))
                 lRes = PXCp_GetPagesCount(m_pdf, m_PagesCount)
                 txtPages.Text = m_PagesCount.ToString
                 ' Each Maximum is set before its Value, because a NumericUpDown rejects a Value
@@ -118,7 +119,15 @@ Public Class frmCopyPage
         ' written out next.
         lRes = PXCp_InsertPagesTo(m_pdf, intSrc, SourcePDF, 1, 0)
         ' An existing file at the output path is replaced.
-        lRes = PXCp_WriteDocumentW(intSrc, m_strToOutput, PXCp_CreationDisposition.PXCp_CreationDisposition_Overwrite, 0)
+        If IS_DS_SUCCESSFUL(lRes) Then lRes = PXCp_WriteDocumentW(intSrc, m_strToOutput, PXCp_CreationDisposition.PXCp_CreationDisposition_Overwrite, 0)
+        PXCp_Delete(intSrc)
+        ' A failure is shown and the dialog does not end with OK.
+        If IS_DS_FAILED(lRes) Then
+            ShowDSErrorString(Me, lRes)
+            Me.DialogResult = DialogResult.None
+            Return
+        End If
+        PXCp_Delete(m_pdf)
         m_pdf = 0
     End Sub
 

@@ -38,6 +38,7 @@ Partial Public Class frmCropPage
         Dim status As Integer
         status = XCPro35_Defs.PXCp_Init(m_pdf, XCPro35_Defs.g_RegKey, XCPro35_Defs.g_DevCode)
         status = XCPro35_Defs.PXCp_ReadDocumentW(m_pdf, strPath, 0)
+        If PXCp_Error.IS_DS_FAILED(status) Then Throw New Exception(PXCp_Error.ShowDSErrorString(status))
         status = XCPro35_Defs.PXCp_GetPagesCount(m_pdf, m_PagesCount)
         txtPages.Text = m_PagesCount.ToString()
         udPageNum.Maximum = m_PagesCount
@@ -115,12 +116,26 @@ Partial Public Class frmCropPage
             Return
         End If
         Dim rc As XCPro35_Defs.PXC_RectF
-        rc.left = Convert.ToDouble(txtLeft.Text)
-        rc.top = Convert.ToDouble(txtTop.Text)
-        rc.right = Convert.ToDouble(txtRight.Text)
-        rc.bottom = Convert.ToDouble(txtBottom.Text)
+        ' A margin that is no number is shown, and nothing is written.
+        Try
+            rc.left = Convert.ToDouble(txtLeft.Text)
+            rc.top = Convert.ToDouble(txtTop.Text)
+            rc.right = Convert.ToDouble(txtRight.Text)
+            rc.bottom = Convert.ToDouble(txtBottom.Text)
+        Catch exn As Exception
+            MessageBox.Show(exn.Message, "PDF Toolbox", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Me.DialogResult = DialogResult.None
+            Return
+        End Try
     Dim status As Integer = XCPro35_Defs.PXCp_PageSetBox(m_pdf, page, XCPro35_Defs.PXC_PageBox.PB_CropBox, rc)
-    status = XCPro35_Defs.PXCp_WriteDocumentW(m_pdf, m_strToOutput, XCPro35_Defs.PXCp_CreationDisposition.PXCp_CreationDisposition_Overwrite, 0)
+    If PXCp_Error.IS_DS_SUCCESSFUL(status) Then status = XCPro35_Defs.PXCp_WriteDocumentW(m_pdf, m_strToOutput, XCPro35_Defs.PXCp_CreationDisposition.PXCp_CreationDisposition_Overwrite, 0)
+    ' A failure is shown and the dialog does not end with OK.
+    If PXCp_Error.IS_DS_FAILED(status) Then
+      PXCp_Error.ShowDSErrorString(Me, status)
+      Me.DialogResult = DialogResult.None
+      Return
+    End If
+    XCPro35_Defs.PXCp_Delete(m_pdf)
     m_pdf = 0
     End Sub
 

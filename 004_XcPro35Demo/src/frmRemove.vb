@@ -26,6 +26,7 @@ Partial Public Class frmRemove
                 End If
                 PXCpRetCode = PXCp_Init(m_pdf, g_RegKey, g_DevCode)
                 PXCpRetCode = PXCp_ReadDocumentW(m_pdf, strPath, 0)
+                If IS_DS_FAILED(PXCpRetCode) Then Throw New Exception(ShowDSErrorString(PXCpRetCode))
 
                 PXCpRetCode = PXCp_GetPagesCount(m_pdf, m_PagesCount)
                 txtPages.Text = m_PagesCount.ToString
@@ -93,8 +94,14 @@ Partial Public Class frmRemove
         ' index, so page 3 becomes index 2.
         nPage = udPage.Value - 1
         PXCpRetCode = PXCp_RemovePage(m_pdf, nPage)
-        PXCpRetCode = PXCp_WriteDocumentW(m_pdf, m_strToOutput, PXCp_CreationDisposition.PXCp_CreationDisposition_Overwrite, CType(0, PXCp_Accesses))
+        If IS_DS_SUCCESSFUL(PXCpRetCode) Then PXCpRetCode = PXCp_WriteDocumentW(m_pdf, m_strToOutput, PXCp_CreationDisposition.PXCp_CreationDisposition_Overwrite, CType(0, PXCp_Accesses))
+        PXCp_Delete(m_pdf)
         m_pdf = 0
+        ' The document is released either way, so a failure ends the dialog with Cancel.
+        If IS_DS_FAILED(PXCpRetCode) Then
+            ShowDSErrorString(Me, PXCpRetCode)
+            Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        End If
     End Sub
 
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click

@@ -49,6 +49,7 @@ Public Class frmRotatePage
                 Dim iret As Integer = PXCp_Init(m_pdf, g_RegKey, g_DevCode)
 
                 iret = PXCp_ReadDocumentW(m_pdf, m_strFileName, 0)
+                If IS_DS_FAILED(iret) Then Throw New System.Exception(ShowDSErrorString(iret))
                 iret = PXCp_GetPagesCount(m_pdf, m_PagesCount)
                 txtPages.Text = m_PagesCount.ToString
                 ' Keeps the page choice within the document just read.
@@ -113,7 +114,15 @@ Public Class frmRotatePage
         Dim iAngle As Integer = CInt(udAngle.Value)
         Dim iret As Integer = PXCp_PageSetRotate(m_pdf, iPageNum, iAngle)
         ' An existing file at the output path is overwritten.
-        iret = PXCp_WriteDocumentW(m_pdf, m_strToOutput, PXCp_CreationDisposition.PXCp_CreationDisposition_Overwrite, 0)
+        If IS_DS_SUCCESSFUL(iret) Then iret = PXCp_WriteDocumentW(m_pdf, m_strToOutput, PXCp_CreationDisposition.PXCp_CreationDisposition_Overwrite, 0)
+        ' A failure is shown and the dialog does not end with OK.
+        If IS_DS_FAILED(iret) Then
+            ShowDSErrorString(Me, iret)
+            Me.DialogResult = System.Windows.Forms.DialogResult.None
+            Return
+        End If
+        PXCp_Delete(m_pdf)
+        m_pdf = 0
 
         Me.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.Close()
