@@ -71,6 +71,7 @@ Partial Public Class frmOutlines
                 nStatus = XCPro35_Defs.PXCp_Init(m_pdf, XCPro35_Defs.g_RegKey, XCPro35_Defs.g_DevCode)
 
                 nStatus = XCPro35_Defs.PXCp_ReadDocumentW(m_pdf, m_strFileName, 0)
+                If (PXCp_Error.IS_DS_FAILED(nStatus)) Then Throw New System.Exception(PXCp_Error.ShowDSErrorString(nStatus))
                 nStatus = XCPro35_Defs.PXCp_GetPagesCount(m_pdf, m_PagesCount)
                 ' Nodes from an earlier document are cleared, because their Tag handles belong to
                 ' the released document.
@@ -374,9 +375,15 @@ Partial Public Class frmOutlines
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
         Dim nStatus As Integer = 0
 
-        ' An existing file at the output path is overwritten. The handle is then cleared, so
+        ' An existing file at the output path is overwritten. A failure is shown and the dialog
+        ' stays open with the edited outline. Else the handle is released and cleared, so
         ' frmOutlines_Closed does not call PXCp_Delete on it.
         nStatus = XCPro35_Defs.PXCp_WriteDocumentW(m_pdf, m_strToOutput, XCPro35_Defs.PXCp_CreationDisposition.PXCp_CreationDisposition_Overwrite, 0)
+        If (PXCp_Error.IS_DS_FAILED(nStatus)) Then
+            PXCp_Error.ShowDSErrorString(Me, nStatus)
+            Return
+        End If
+        XCPro35_Defs.PXCp_Delete(m_pdf)
         m_pdf = 0
         Me.DialogResult = DialogResult.OK
     End Sub

@@ -101,6 +101,7 @@ Partial Public Class frmPDFVer
 
                 'Read the input file into memory.
                 rc = PXCp_ReadDocumentW(m_pdf, strInput, 0)
+                If IS_DS_FAILED(rc) Then Throw New Exception(ShowDSErrorString(rc))
 
                 'Get spec version
                 PXCp_GetSpecVersion(m_pdf, m_CurVer)
@@ -166,7 +167,7 @@ Partial Public Class frmPDFVer
         Dim rc As Integer
         Dim strNewVer As String 'String equivalent for the new version
         Dim iNewVer As Integer 'New version of the PDF file
-        strNewVer = cmbNewVer.SelectedItem.ToString
+        strNewVer = cmbNewVer.Text
         iNewVer = -1 ' We will use this value to check, if everithing alright
 
         ' Find out value for new ver in combo is into array of new versions.
@@ -181,10 +182,9 @@ Partial Public Class frmPDFVer
         Next
 
         If iNewVer = -1 Then
-            'Some strange situation. Should newer be. Currently it is can be 
-
-            'Only if we have written as well one new version to array m_iVers, but
-            'not the string value to the array m_sVers.
+            'The text typed into the combo is no version, or some strange situation:
+            'we have written as well one new version to array m_iVers, but not the
+            'string value to the array m_sVers.
 
             MessageBox.Show(Me, "Unknown error", Me.Text)
             Exit Sub
@@ -193,8 +193,14 @@ Partial Public Class frmPDFVer
             rc = PXCp_SetSpecVersion(m_pdf, m_iVers(iNewVer))
 
             'Save file to disk, overwriting existing file.
-            rc = PXCp_WriteDocumentW(m_pdf, _
+            If IS_DS_SUCCESSFUL(rc) Then rc = PXCp_WriteDocumentW(m_pdf, _
               m_strToOutput, PXCp_CreationDisposition.PXCp_CreationDisposition_Overwrite, 0)
+            'Show a failure, and stay open with the document
+            If IS_DS_FAILED(rc) Then
+                ShowDSErrorString(Me, rc)
+                Exit Sub
+            End If
+            PXCp_Delete(m_pdf)
             m_pdf = 0
             Me.DialogResult = DialogResult.OK
         End If
@@ -202,6 +208,14 @@ Partial Public Class frmPDFVer
 
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
         Close() 'Close form
+    End Sub
+
+    Private Sub frmPDFVer_Closed(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Closed
+        'If the document is still held, delete it
+        If m_pdf <> 0 Then
+            PXCp_Delete(m_pdf)
+            m_pdf = 0
+        End If
     End Sub
 
     Private Sub frmPDFVer_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load

@@ -50,6 +50,7 @@ Public Class frmPageInfo
                 ' init document and read content
                 Dim nRet As Integer = PXCp_Init(m_pdf, g_RegKey, g_DevCode)
                 nRet = PXCp_ReadDocumentW(m_pdf, m_strFileName, 0)
+                If IS_DS_FAILED(nRet) Then Throw New Exception(ShowDSErrorString(nRet))
 
                 ' get pages count
                 nRet = PXCp_GetPagesCount(m_pdf, m_PagesCount)
@@ -65,6 +66,7 @@ Public Class frmPageInfo
                 DisplayPageInfo()
 
             Catch ex As Exception
+                EnableAll(False)
                 MessageBox.Show(ex.Message, "PDF Toolbox", _
                                 MessageBoxButtons.OK, _
                                 MessageBoxIcon.Error)
@@ -149,6 +151,16 @@ Public Class frmPageInfo
                                 ByVal e As System.EventArgs) _
                                   Handles btnCancel.Click
         Me.Close()
+    End Sub
+
+    Private Sub frmPageInfo_Closed(ByVal sender As System.Object, _
+                                   ByVal e As System.EventArgs) _
+                                     Handles MyBase.Closed
+        ' close the document when the dialog is gone
+        If m_pdf <> 0 Then
+            PXCp_Delete(m_pdf)
+            m_pdf = 0
+        End If
     End Sub
 
     Private Sub udPageNum_ValueChanged(ByVal sender As System.Object, _

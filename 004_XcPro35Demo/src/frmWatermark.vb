@@ -71,6 +71,7 @@ Public Class frmWatermark
                 ' Read input pdf.
                 Dim ret As Int32 = PXCp_Init(m_pdf, g_RegKey, g_DevCode)
                 ret = PXCp_ReadDocumentW(m_pdf, m_strFileName, 0)
+                If IS_DS_FAILED(ret) Then Throw New Exception(ShowDSErrorString(ret))
                 ret = PXCp_GetPagesCount(m_pdf, m_PagesCount)
                 txtPagesCount.Text = m_PagesCount.ToString()
 
@@ -272,16 +273,27 @@ Public Class frmWatermark
                 ret = PXCp_AddWatermark(m_pdf, wk)
 
                 ' Write document.
-                ret = PXCp_WriteDocumentW( _
+                If IS_DS_SUCCESSFUL(ret) Then ret = PXCp_WriteDocumentW( _
                     m_pdf, _
                     m_strToOutput, _
                     PXCp_CreationDisposition.PXCp_CreationDisposition_Overwrite, _
                     0)
 
+                ' A failure is shown and the dialog ends without OK, because the document may
+                ' already hold the watermark.
+                If IS_DS_FAILED(ret) Then
+                    ShowDSErrorString(Me, ret)
+                    DialogResult = DialogResult.Cancel
+                    Return
+                End If
+
+                PXCp_Delete(m_pdf)
                 m_pdf = 0
                 Me.Close()
             Catch ex As Exception
+                ' The dialog stays open, so the value can be corrected.
                 MessageBox.Show(ex.Message, "PDF Toolbox", MessageBoxButtons.OK, MessageBoxIcon.[Error])
+                Return
             End Try
 
             DialogResult = DialogResult.OK
@@ -347,5 +359,14 @@ Public Class frmWatermark
     Private Sub btnCancel_Click(ByVal sender As System.Object, _
         ByVal e As System.EventArgs) Handles btnCancel.Click
         Me.Close()
+    End Sub
+
+    Private Sub frmWatermark_Closed(ByVal sender As System.Object, _
+        ByVal e As System.EventArgs) Handles MyBase.Closed
+        ' Release the document if the dialog closes without writing it.
+        If m_pdf <> 0 Then
+            PXCp_Delete(m_pdf)
+            m_pdf = 0
+        End If
     End Sub
 End Class
