@@ -61,10 +61,17 @@ Public Class frmTextExtraction
         ElseIf m_strOutputFile = "" Then
             MsgBox("Can't find output file, please select it!")
             Return
+        ElseIf txtUndecoded.Text.Length <> 1 Then
+            MsgBox("Replace by needs one character, please enter it!")
+            Return
         End If
 
         'init library
         r = PXCp_ET_Prepare(m_pdf)
+        If IS_DS_FAILED(r) Then
+            ShowDSErrorString(Me, r)
+            Return
+        End If
 
         'read current settings
         r = PXCp_ET_GetCurrentComposeParams(m_pdf, m_TextComposeOptions)
@@ -90,8 +97,7 @@ Public Class frmTextExtraction
             m_TextComposeOptions.Undecoded = PXP_TE_UnecodedCharacters.TEUC_Replace
         End If
 
-        ' Convert.ToChar needs exactly one character here; empty or longer text throws before the
-        ' output file is opened.
+        ' Convert.ToChar needs exactly one character here, which the input check made sure of.
         m_TextComposeOptions.ReplaceBy = Convert.ToChar(txtUndecoded.Text)
 
 
@@ -120,8 +126,11 @@ Public Class frmTextExtraction
             Next
             writer.Close()
         Catch ex As Exception
-            ' r holds the last library result, so only a failed library call shows an error text.
-            If IS_DS_FAILED(r) Then ShowDSErrorString(Me, r)
+            ' r holds the last library result, so a failed library call shows its error text, and
+            ' any other failure its message; the operation is not reported as complete.
+            If IS_DS_FAILED(r) Then ShowDSErrorString(Me, r) Else MsgBox(ex.Message)
+            PXCp_ET_Finish(m_pdf)
+            Return
         End Try
 
         'finish operation
