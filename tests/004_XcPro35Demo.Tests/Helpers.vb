@@ -15,7 +15,7 @@ Friend Module Helpers
 
     ' Runs a handler as its button would. File dialogs it opens get the next of fileNames typed in and
     ' Open / Save pressed; message boxes are read and closed (their texts are returned); any other
-    ' dialog goes to answer.
+    ' dialog (and a common dialog when no file name is left, e.g. the folder picker) goes to answer.
     Friend Function Run(o As Object, handler As String, Optional fileNames As String() = Nothing,
                         Optional answer As Action(Of Form) = Nothing) As List(Of String)
         Dim shown As New List(Of String), names As New Queue(Of String)(If(fileNames, {}))
@@ -24,7 +24,7 @@ Friend Module Helpers
                                For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
                                    If Not f.Modal OrElse Not f.Visible Then Continue For
                                    Dim kind As String = f.GetType().FullName
-                                   If kind.Contains("CommonDialog") Then
+                                   If kind.Contains("CommonDialog") AndAlso names.Count > 0 Then
                                        f.Controls.OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = names.Dequeue()
                                        f.Controls.OfType(Of Button).First(Function(b) b.Text = "Open" Or b.Text = "Save").PerformClick()
                                    ElseIf kind.Contains("MessageBox") Then
@@ -87,6 +87,23 @@ Friend Module Helpers
             "-dAutoFilterColorImages=false -sColorImageFilter=FlateEncode -sOutputFile=""" & pdf & """ """ & ps & """") With {.UseShellExecute = False})
         p.WaitForExit()
         Return pdf
+    End Function
+
+    ' A file that is no PDF, as a damaged one is.
+    Friend Function Damaged() As String
+        Dim f As String = Path.Combine(Dir, "damaged.pdf")
+        File.WriteAllText(f, "This is no PDF file.")
+        Return f
+    End Function
+
+    ' Chooses an output file through the handler, in a folder that is removed after the choice, so
+    ' that writing it fails.
+    Friend Function GoneOutput(o As Object, handler As String, name As String) As String
+        Dim folder As String = Directory.CreateDirectory(Path.Combine(Dir, "gone")).FullName
+        Dim f As String = Path.Combine(folder, name)
+        Run(o, handler, f)
+        Directory.Delete(folder, True)
+        Return f
     End Function
 
     Friend Function Output(name As String) As String

@@ -251,3 +251,143 @@ Public Class RuleTests
         Assert.Matches("^ +Column A {10,}Column B$", line)
     End Sub
 End Class
+
+' Failures the operations meet (a damaged input, an output that cannot be written, a value that is
+' no number) are shown, and no dialog takes them as done.
+Public Class FailureTests
+    <Theory>
+    <InlineData(GetType(frmMerge), "btnSelect_Click")>
+    <InlineData(GetType(frmOptimization), "btnSelect_Click")>
+    <InlineData(GetType(frmExtractPages), "btnInputPDF_Click")>
+    <InlineData(GetType(frmExtractImages), "btnInputPDF_Click")>
+    <InlineData(GetType(frmPageInfo), "btnInputPDF_Click")>
+    <InlineData(GetType(frmRotatePage), "btnInputPDF_Click")>
+    <InlineData(GetType(frmWatermark), "btnInputPDF_Click")>
+    <InlineData(GetType(frmPDFVer), "btnInput_Click")>
+    <InlineData(GetType(frmCropPage), "btnInputPDF_Click")>
+    <InlineData(GetType(frmCopyPage), "btnInputPDF_Click")>
+    <InlineData(GetType(frmRemove), "btnInputPDF_Click")>
+    Public Sub DamagedInputIsShownAsTheLibrarysError(form As Type, handler As String)
+        Dim f = CType(Activator.CreateInstance(form), Form)
+        f.Show()
+        Assert.StartsWith("Operation failed", Assert.Single(Run(f, handler, Damaged())))
+    End Sub
+
+    <Theory>
+    <InlineData(GetType(frmExtractPages), "btnInputPDF_Click", "btnOutputPDF_Click")>
+    <InlineData(GetType(frmRotatePage), "btnInputPDF_Click", "btnOutputPDF_Click")>
+    <InlineData(GetType(frmOutlines), "btnInputPDF_Click", "btnOutputPDF_Click")>
+    <InlineData(GetType(frmWatermark), "btnInputPDF_Click", "btnOutputPDF_Click")>
+    <InlineData(GetType(frmPDFVer), "btnInput_Click", "btnOutput_Click")>
+    <InlineData(GetType(frmCropPage), "btnInputPDF_Click", "btnOutputPDF_Click")>
+    <InlineData(GetType(frmCopyPage), "btnInputPDF_Click", "btnOutputPDF_Click")>
+    <InlineData(GetType(frmRemove), "btnInputPDF_Click", "btnOutputPDF_Click")>
+    Public Sub OutputThatCannotBeWrittenIsShownAndNotOK(form As Type, input As String, output As String)
+        Dim f = CType(Activator.CreateInstance(form), Form)
+        f.Show()
+        Run(f, input, Sample("fw", 2))
+        If TypeOf f Is frmExtractPages Then CType(f, frmExtractPages).txtSelectedPage.Text = "1"
+        Dim out As String = GoneOutput(f, output, "never.pdf")
+        Assert.StartsWith("Operation failed", Assert.Single(Run(f, "btnOK_Click")))
+        Assert.NotEqual(DialogResult.OK, f.DialogResult)
+        Assert.False(File.Exists(out))
+    End Sub
+
+    <Fact> Public Sub MergeStopsAtAFileThatNoLongerReads()
+        Dim f = Open(Of frmMerge)(), out As String = Output("merge-fails.pdf"), second As String = Sample("mf2", 2)
+        Run(f, "btnSelect_Click", Sample("mf1", 2))
+        Run(f, "btnSelect_Click", second)
+        Run(f, "btnOutputPDF_Click", out)
+        File.WriteAllText(second, "Overwritten since it was added.")
+        Assert.StartsWith("Operation failed", Assert.Single(Run(f, "btnOK_Click")))
+        Assert.NotEqual(DialogResult.OK, f.DialogResult)
+        Assert.False(File.Exists(out))
+    End Sub
+
+    <Fact> Public Sub TypedValuesThatCannotBeUsedAreShown()
+        Dim c = Open(Of frmCropPage)(), cropped As String = Output("crop-typed.pdf")
+        Run(c, "btnInputPDF_Click", Sample("tv"))
+        Run(c, "btnOutputPDF_Click", cropped)
+        c.txtLeft.Text = "left"
+        Assert.Single(Run(c, "btnOK_Click"))
+        Assert.False(File.Exists(cropped))
+        Dim v = Open(Of frmPDFVer)()
+        Run(v, "btnInput_Click", Sample("tv"))
+        Run(v, "btnOutput_Click", Output("ver-typed.pdf"))
+        v.cmbNewVer.SelectedIndex = -1
+        v.cmbNewVer.Text = "1.2"
+        Assert.Equal({"Unknown error"}, Run(v, "btnOK_Click"))
+        Dim w = Open(Of frmWatermark)()
+        Run(w, "btnInputPDF_Click", Sample("tv"))
+        Run(w, "btnOutputPDF_Click", Output("wm-typed.pdf"))
+        w.txtFontSize.Text = "big"
+        Assert.Single(Run(w, "btnOK_Click"))
+        Assert.NotEqual(DialogResult.OK, w.DialogResult)
+        Dim t = Open(Of frmTextExtraction)()
+        Run(t, "btnPDF_Click", Sample("tv"))
+        Run(t, "btnTxt_Click", Output("text-typed.txt"))
+        t.chkRun.Checked = False
+        t.txtUndecoded.Text = ""
+        Assert.Equal({"Replace by needs one character, please enter it!"}, Run(t, "btnOK_Click"))
+    End Sub
+
+    <Fact> Public Sub ExtractPagesTakesPagesFromOneAndRefusesNone()
+        Dim f = Open(Of frmExtractPages)(), out As String = Output("open-start.pdf")
+        Run(f, "btnInputPDF_Click", Sample("os"))
+        Run(f, "btnOutputPDF_Click", out)
+        f.txtSelectedPage.Text = "4-"
+        Assert.Equal({"No page to extract is selected"}, Run(f, "btnOK_Click"))
+        f.txtSelectedPage.Text = "-2"
+        Run(f, "btnOK_Click")
+        Dim t = Texts(out)
+        Assert.Equal(2, t.Length)
+        Assert.Contains("Page 1", t(0)) : Assert.Contains("Page 2", t(1))
+    End Sub
+
+    <Fact> Public Sub TextExtractionShowsWhatStopsIt()
+        Dim f = Open(Of frmTextExtraction)()
+        Run(f, "btnPDF_Click", Sample("ts", 2))
+        Dim out As String = GoneOutput(f, "btnTxt_Click", "never.txt")
+        f.chkRun.Checked = False
+        Dim shown = Run(f, "btnOK_Click")
+        Assert.Contains("never.txt", Assert.Single(shown))
+        Run(f, "btnTxt_Click", Output("text-damaged.txt"))
+        Run(f, "btnPDF_Click", Damaged())
+        Assert.StartsWith("Operation failed", Assert.Single(Run(f, "btnOK_Click")))
+    End Sub
+
+    <Fact> Public Sub ExtractImagesCountsSavedFilesAndStartsAMultipageFileAnew()
+        Dim dir As String = Directory.CreateDirectory(Path.Combine(Helpers.Dir, "img-multi")).FullName
+        For Each old In Directory.GetFiles(dir) : File.Delete(old) : Next
+        For pass As Integer = 1 To 2
+            Dim f = Open(Of frmExtractImages)()
+            Run(f, "btnInputPDF_Click", Sample("im"))
+            f.txtOutputPDF.Text = dir
+            f.cmbFmtSave.SelectedIndex = 10
+            f.chkMultypage.Checked = True
+            Assert.Equal({"3 file(s) extracted"}, Run(f, "btnOK_Click"))
+        Next
+        Using tif As Image = Image.FromFile(Path.Combine(dir, "IMG1.tif"))
+            Assert.Equal(3, tif.GetFrameCount(Imaging.FrameDimension.Page))
+        End Using
+        For Each imgX As Boolean In {False, True}
+            For Each multi As Boolean In {False, True}
+                Dim f = Open(Of frmExtractImages)()
+                Run(f, "btnInputPDF_Click", Sample("im"))
+                f.txtOutputPDF.Text = Path.Combine(dir, "gone")
+                f.optSaveImgX.Checked = imgX
+                f.cmbFmtSave.SelectedIndex = 10
+                f.chkMultypage.Checked = multi
+                Assert.Equal({"0 file(s) extracted"}, Run(f, "btnOK_Click"))
+            Next
+        Next
+    End Sub
+
+    <Fact> Public Sub ExtractImagesCancelledFolderChoiceLeavesOKOff()
+        Dim f = Open(Of frmExtractImages)()
+        Run(f, "btnInputPDF_Click", Sample("im"))
+        Run(f, "btnOutputPDF_Click", answer:=Sub(d) d.DialogResult = DialogResult.Cancel)
+        Assert.False(f.btnOK.Enabled)
+        Assert.Equal("", f.txtOutputPDF.Text)
+    End Sub
+End Class
