@@ -450,7 +450,9 @@ namespace XCPro35Demo
 
                     m_FileSize = XCPro35_Defs.GetFileSize(m_strFileName);
 					XCPro35_Defs.PXCp_Init(out m_pdf, XCPro35_Defs.g_RegKey, XCPro35_Defs.g_DevCode);
-					XCPro35_Defs.PXCp_ReadDocumentW(m_pdf, m_strFileName, 0);
+					int res = XCPro35_Defs.PXCp_ReadDocumentW(m_pdf, m_strFileName, 0);
+					if(PXCp_Error.IS_DS_FAILED(res))
+						throw new Exception(PXCp_Error.ShowDSErrorString(res));
 					XCPro35_Defs.PXCp_GetPagesCount(m_pdf, out m_PagesCount);
 
 					// pages count
@@ -559,10 +561,12 @@ namespace XCPro35Demo
 			
 		}
 
-		private void SaveViaImgXChange(ref int img, int page, string fname, bool bSave)
+		// Returns the result of the save, or else of the last call made.
+		private int SaveViaImgXChange(ref int img, int page, string fname, bool bSave)
 		{
+			int res = 0;
 			if(img == 0)
-				IMG_ImageCreateEmpty(out img);
+				res = IMG_ImageCreateEmpty(out img);
 		
 			// Page 0 means "nothing to add" and is used for the final save of a multipage image.
 			if(page != 0)
@@ -572,18 +576,18 @@ namespace XCPro35Demo
 				IMG_PageSetFormatLongParameter(page, FP_ID_XDPI, 300);
 				IMG_PageSetFormatLongParameter(page, FP_ID_YDPI, 300);
 
-				IMG_ImageInsertPage(img, -1, page);
+				res = IMG_ImageInsertPage(img, -1, page);
 			}
 
 			if(bSave)
 			{
-				IMG_ImageSaveToFileA(img, fname, CreationDisposition_Overwrite);
+				res = IMG_ImageSaveToFileA(img, fname, CreationDisposition_Overwrite);
 				IMG_ImageDestroy(img);
 				// Resetting to 0 makes the next call create a new image, so in single-file mode
 				// each page becomes its own file.
 				img = 0;
 			}
-
+			return res;
 		}
 	
 		private void EnableAll()
@@ -665,6 +669,7 @@ namespace XCPro35Demo
 
 
 			int iSavedImages = 0;
+			int res = 0;
 			int imgx = 0;
 
 			// The box can stay checked after switching to a format that disables it, so multipage
@@ -701,17 +706,19 @@ namespace XCPro35Demo
 						else
 							opt.bAppendToExisting = 0;
 						
-						XCPro35_Defs.PXCp_SaveDocImageIntoFileW(m_pdf, img, txtOutputPDF.Text + "\\" + strPrefix2 + fileNum.ToString() + m_strSaveFmtExt[nSaveFmt], ref opt);
+						res = XCPro35_Defs.PXCp_SaveDocImageIntoFileW(m_pdf, img, txtOutputPDF.Text + "\\" + strPrefix2 + fileNum.ToString() + m_strSaveFmtExt[nSaveFmt], ref opt);
 					}
 					else
 					{
 						int pgimg;
 						XCPro35_Defs.PXCp_GetDocImageAsXCPage(m_pdf, img, out pgimg);
 					
-						SaveViaImgXChange(ref imgx, pgimg, txtOutputPDF.Text + "\\" + strPrefix2 + fileNum.ToString() + m_strSaveFmtExt[nSaveFmt], !bMultypage);
+						res = SaveViaImgXChange(ref imgx, pgimg, txtOutputPDF.Text + "\\" + strPrefix2 + fileNum.ToString() + m_strSaveFmtExt[nSaveFmt], !bMultypage);
 					}
 
-					iSavedImages++;
+					// Only images that were saved are counted.
+					if(PXCp_Error.IS_DS_SUCCESSFUL(res))
+						iSavedImages++;
 
 					// The number grows only for separate files, giving IMG1.bmp, IMG2.bmp and so
 					// on across all pages. In multipage mode it stays 1, so every image targets
@@ -729,7 +736,8 @@ namespace XCPro35Demo
 				if(bMultypage)
 				{
 					int zero = 0;
-					SaveViaImgXChange(ref imgx, zero, txtOutputPDF.Text + "\\" + strPrefix2 + fileNum.ToString() + m_strSaveFmtExt[nSaveFmt], true);
+					if(PXCp_Error.IS_DS_FAILED(SaveViaImgXChange(ref imgx, zero, txtOutputPDF.Text + "\\" + strPrefix2 + fileNum.ToString() + m_strSaveFmtExt[nSaveFmt], true)))
+						iSavedImages = 0;
 				}
 			}
 

@@ -282,7 +282,9 @@ namespace XCPro35Demo
 					}
 					m_FileSize = XCPro35_Defs.GetFileSize(m_strFileName);
 					XCPro35Demo.XCPro35_Defs.PXCp_Init(out m_pdf, XCPro35_Defs.g_RegKey, XCPro35_Defs.g_DevCode);
-					XCPro35Demo.XCPro35_Defs.PXCp_ReadDocumentW(m_pdf, m_strFileName, 0);
+					int res = XCPro35Demo.XCPro35_Defs.PXCp_ReadDocumentW(m_pdf, m_strFileName, 0);
+					if (PXCp_Error.IS_DS_FAILED(res))
+						throw new Exception(PXCp_Error.ShowDSErrorString(res));
 					XCPro35Demo.XCPro35_Defs.PXCp_GetPagesCount(m_pdf, out m_PagesCount);
 					txtPages.Text = m_PagesCount.ToString();
 					txtSize.Text = XCPro35_Defs.GetSeparatedString(m_FileSize.ToString());
@@ -572,10 +574,17 @@ namespace XCPro35Demo
 					copy_range[i].EndPage = pages[i] - 1;
 					copy_range[i].InsertBefore = -1;
 				}
-				XCPro35Demo.XCPro35_Defs.PXCp_InsertPagesTo(m_pdf, pdf_new, copy_range, pages.Length, 0);
-				XCPro35Demo.XCPro35_Defs.PXCp_WriteDocumentW(pdf_new, m_strToOutput, 
-					XCPro35_Defs.PXCp_CreationDisposition.PXCp_CreationDisposition_Overwrite, 0);
+				int res = XCPro35Demo.XCPro35_Defs.PXCp_InsertPagesTo(m_pdf, pdf_new, copy_range, pages.Length, 0);
+				if (PXCp_Error.IS_DS_SUCCESSFUL(res))
+					res = XCPro35Demo.XCPro35_Defs.PXCp_WriteDocumentW(pdf_new, m_strToOutput, 
+						XCPro35_Defs.PXCp_CreationDisposition.PXCp_CreationDisposition_Overwrite, 0);
 				XCPro35Demo.XCPro35_Defs.PXCp_Delete(pdf_new);
+				// A failure is shown, and the dialog stays open with the document loaded.
+				if (PXCp_Error.IS_DS_FAILED(res))
+				{
+					System.Windows.Forms.MessageBox.Show(PXCp_Error.ShowDSErrorString(res), "PDF Toolbox", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Stop);
+					return;
+				}
 
 				// The source handle is set to 0 here so the Closing handler does not release it a
 				// second time.

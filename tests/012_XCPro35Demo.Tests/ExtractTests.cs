@@ -153,8 +153,52 @@ namespace XCPro35Demo.Tests
 			}
 		}
 
+		// Closes each message box the action shows and returns their texts; a file dialog gets fileName.
+		static string Shown(Action action, string fileName = null)
+		{
+			string shown = "";
+			var t = new Timer { Interval = 200 };
+			t.Tick += (s, e) => { foreach (Form o in Application.OpenForms) if (o.Text == "PDF Toolbox") {
+				shown += (string)o.GetType().GetField("msgbox_text", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(o) + ";";
+				o.Close(); break; }
+				else if (o.Modal && o.Visible && o.GetType().FullName.Contains("CommonDialog")) {
+				foreach (Control c in o.Controls) if (c is ComboBox && ((ComboBox)c).DropDownStyle == ComboBoxStyle.DropDown) c.Text = fileName;
+				foreach (Control c in o.Controls) if (c is Button && c.Text == "Open") ((Button)c).PerformClick();
+				break; } };
+			t.Start();
+			action();
+			t.Dispose();
+			return shown;
+		}
+
+		[Fact]
+		public void OutputThatCannotBeWrittenIsShown()
+		{
+			string gone = Path.Combine(dir, "gone");
+			frmExtractPages f = null;
+			Assert.NotEqual("", Shown(() => f = RunExtractPages(MakePdf(5, false), Path.Combine(gone, "out.pdf"), "1")));
+			Assert.Equal(DialogResult.None, f.DialogResult);
+			Assert.True(f.Visible);
+			f.Dispose();
+			foreach (bool imageXChange in new[] { false, true })
+				Assert.Equal("0 file(s) extracted;", Shown(() => RunExtractImages(1, imageXChange, false, gone)));
+		}
+
+		[Fact]
+		public void DamagedInputIsShown()
+		{
+			string bad = Path.Combine(dir, "bad.pdf");
+			File.WriteAllText(bad, "not a PDF");
+			foreach (Form f in new Form[] { new frmExtractPages(), new frmExtractImages() })
+				using (f)
+				{
+					f.Show();
+					Assert.Equal("Operation failed: The file is not a valid PDF document.;", Shown(() => Call(f, "btnInputPDF_Click"), bad));
+				}
+		}
+
 		// Runs OK of the images dialog on pages 2..3, dismissing its closing message box.
-		void RunExtractImages(int format, bool imageXChange, bool multipage)
+		void RunExtractImages(int format, bool imageXChange, bool multipage, string folder = null)
 		{
 			var f = new frmExtractImages();
 			f.Show();
@@ -167,7 +211,7 @@ namespace XCPro35Demo.Tests
 			((ComboBox)Field(f, "cmbFmtSave")).SelectedIndex = format;
 			((RadioButton)Field(f, imageXChange ? "optSaveImgX" : "optSavePro")).Checked = true;
 			((CheckBox)Field(f, "chkMultypage")).Checked = multipage;
-			((TextBox)Field(f, "txtOutputPDF")).Text = dir;
+			((TextBox)Field(f, "txtOutputPDF")).Text = folder ?? dir;
 			var t = new Timer { Interval = 200 };
 			t.Tick += (s, e) => { foreach (Form o in Application.OpenForms) if (o.Text == "PDF Toolbox") { o.Close(); break; } };
 			t.Start();
