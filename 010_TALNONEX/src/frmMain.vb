@@ -122,9 +122,12 @@ Public Class frmMain
         End If
 
         ' The name length is passed in characters.
-        TALNONEX_Funcs.PXC_WriteDocumentExA(hDoc, m_DstFileName, m_DstFileName.Length, nSaveFlags, "")
+        Dim res As Long = TALNONEX_Funcs.PXC_WriteDocumentExA(hDoc, m_DstFileName, m_DstFileName.Length, nSaveFlags, "")
         ' Runs whether or not the write succeeded. The handle must not be used after this.
         TALNONEX_Funcs.PXC_ReleaseDocument(hDoc)
+        If Common.IS_DS_FAILED(res) Then
+            System.Windows.Forms.MessageBox.Show(Me, "Could not write destination File")
+        End If
     End Sub
 
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
