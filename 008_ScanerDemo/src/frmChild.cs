@@ -129,6 +129,15 @@ namespace ScanerDemo
 
 				// The Bitmap wraps the copied memory in place rather than decoding it.
 				m_Bitmap = new Bitmap(width, height, stride, format, scan0);
+				// An indexed bitmap takes its colours from the DIB's palette (4-byte blue, green, red,
+				// reserved entries), not from the default palette of its format.
+				if ((format & PixelFormat.Indexed) != 0)
+				{
+					ColorPalette pal = m_Bitmap.Palette;
+					for (int i = 0; i < ppalsize / 4; i++)
+						pal.Entries[i] = Color.FromArgb(Marshal.ReadByte(ppal, i * 4 + 2), Marshal.ReadByte(ppal, i * 4 + 1), Marshal.ReadByte(ppal, i * 4));
+					m_Bitmap.Palette = pal;
+				}
 			}
 			catch (Exception ex)
 			{
@@ -359,7 +368,13 @@ namespace ScanerDemo
 				SelectObject(hdcImage, PageHandle);
 				DeleteDC(hdcImage);
 				ReleaseDC(this.pictureBox.Handle.ToInt32(), hdc);
-				errcode = (int)TALNONEX_Funcs.PXC_ReleaseDocument(pdf);
+				TALNONEX_Funcs.PXC_ReleaseDocument(pdf);
+				// errcode still holds the result of writing the file.
+				if (IS_DS_FAILED(errcode))
+				{
+					Common.ErrorBox(this, "Can't write pdf file!");
+					return false;
+				}
 				return true;
 			}
 

@@ -4,6 +4,7 @@ using System.Drawing;
 using System.IO;
 using System.Linq;
 using System.Reflection;
+using System.Runtime.InteropServices;
 using System.Windows.Forms;
 using ScanerDemo;
 using Xunit;
@@ -152,6 +153,50 @@ public class FrmMainTests
 			string s = p.StandardOutput.ReadToEnd();
 			p.WaitForExit();
 			return s;
+		}
+	}
+
+	[Fact]
+	public void SaveThatCannotWriteTheFileSaysSo()
+	{
+		using (frmMain frm = Start())
+		{
+			Menu(frm, "mnuTwain_CreateObj_Click");
+			Menu(frm, "mnuTwain_Scan_Click");
+			frmChild child = (frmChild)frm.MdiChildren[0];
+			child.Activate();
+			// A folder no file can be created in.
+			child.saveDlg.FileName = "/proc/scanerdemo008.pdf";
+			string text = "";
+			bool saved = true;
+			WithDialogs(() => saved = child.SaveToFile(),
+				dlg => dlg.AcceptButton.PerformClick(),
+				dlg => { text = (string)Get(dlg, "msgbox_text"); dlg.Close(); });
+			Assert.Equal("Can't write pdf file!", text);
+			Assert.False(saved);
+		}
+	}
+
+	[Fact]
+	public void PalettedPageShowsThePaletteColours()
+	{
+		// An 8-bit gray page, 4 x 2 pixels, top-down: header, 256 gray entries, rows of index values.
+		byte[] dib = new byte[40 + 1024 + 8];
+		int[] hdr = { 40, 4, -2, 8 << 16 | 1, 0, 8, 0, 0, 0, 0 };
+		Buffer.BlockCopy(hdr, 0, dib, 0, 40);
+		for (int i = 0; i < 256; i++)
+			dib[40 + i * 4] = dib[40 + i * 4 + 1] = dib[40 + i * 4 + 2] = (byte)i;
+		byte[] px = { 0, 60, 130, 200, 255, 250, 100, 10 };
+		Array.Copy(px, 0, dib, 40 + 1024, 8);
+		IntPtr p = Marshal.AllocHGlobal(dib.Length);
+		Marshal.Copy(dib, 0, p, dib.Length);
+		using (var child = new frmChild())
+		{
+			child.Initialize(0, p, dib.Length);
+			Marshal.FreeHGlobal(p);
+			Bitmap page = Page(child);
+			for (int k = 0; k < 8; k++)
+				Assert.Equal(Color.FromArgb(px[k], px[k], px[k]).ToArgb(), page.GetPixel(k % 4, k / 4).ToArgb());
 		}
 	}
 
