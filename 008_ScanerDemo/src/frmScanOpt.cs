@@ -675,6 +675,7 @@ namespace ScanerDemo
 			int value, supported, current;
 			try
 			{
+				cmbUnits.Items.Clear();
 				m_helper.GetUnits(out supported, out value, out current);
 				FillCombo(cmbUnits, m_UnitsData, supported, value);
 			}
@@ -769,6 +770,7 @@ namespace ScanerDemo
 			int value, supported, current;
 			try
 			{
+				cmbPixType.Items.Clear();
 				m_helper.GetPixelTypeInfo(out supported, out value, out current);
 				FillCombo(cmbPixType, m_PixelTypeData, supported, value);
 			}
@@ -782,6 +784,7 @@ namespace ScanerDemo
 			int value, supported, current;
 			try
 			{
+				cmbBitDepth.Items.Clear();
 				m_helper.GetBitsDepth(out supported, out value, out current);
 				FillCombo(cmbBitDepth, m_BppData, supported, value);
 			}
