@@ -328,7 +328,9 @@ namespace ScanerDemo
       // /adds devices to combo box
       foreach (Wia_Def.WIA_Device_Information info in m_pInfo)
       {
-        cmbDevID.Items.Add(info.DeviceDecsription);
+        // A device without a description keeps its place (the list takes no null item), so the
+        // combo index stays the index into m_pInfo.
+        cmbDevID.Items.Add(info.DeviceDecsription ?? string.Empty);
       }
       cmbDevID.Text = cmbDevID.Items[0].ToString();
       // /show data of 1st device
