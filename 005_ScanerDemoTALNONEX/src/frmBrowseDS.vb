@@ -78,6 +78,8 @@ Public Class frmBrowseDS
             Me.Close()
         Catch ex As System.Exception
             Common.ErrorBox(Me, ex.Message)
+            ' A failed selection closes the dialog as Cancel, not with Select's fixed OK result.
+            Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
         End Try
     End Sub
 End Class
