@@ -61,8 +61,9 @@ Public Class frmBrightnessContrast
         Try
             ' Brightness goes first; if SetContrast then fails, brightness stays applied and the
             ' dialog stays open.
-            m_helper.SetBrightness(trackBrightness.Value)
-            m_helper.SetContrast(trackContrast.Value)
+            ' A slider disabled at load, whose value was never read, is not sent.
+            If trackBrightness.Enabled Then m_helper.SetBrightness(trackBrightness.Value)
+            If trackContrast.Enabled Then m_helper.SetContrast(trackContrast.Value)
             Me.Close()
         Catch exp As Exception
             Common.ErrorBox(Me, exp.Message)
