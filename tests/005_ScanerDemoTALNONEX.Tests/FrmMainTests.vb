@@ -233,8 +233,17 @@ Public Class FrmMainTests
                             dlg.Close()
                         End Sub,
                         Sub(dlg)
-                            shown.Add(dlg.GetType().Name)
-                            dlg.Close()
+                            ' Looked at a little later, as it may be seen while the message box is
+                            ' still going; a dialog that closes itself is gone by then.
+                            Dim t As New System.Windows.Forms.Timer With {.Interval = 300}
+                            AddHandler t.Tick, Sub()
+                                                   t.Dispose()
+                                                   If dlg.Visible Then
+                                                       shown.Add(dlg.GetType().Name)
+                                                       dlg.Close()
+                                                   End If
+                                               End Sub
+                            t.Start()
                         End Sub)
             Assert.Equal({"The object is not created"}, shown.ToArray())
         End Using
