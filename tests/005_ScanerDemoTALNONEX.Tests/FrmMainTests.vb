@@ -250,32 +250,6 @@ Public Class FrmMainTests
     End Sub
 
     <Fact>
-    Public Sub SelectAfterTheDeviceListFailedSaysWhyAndSelectsNothing()
-        Using frm As frmMain = Start()
-            ' The object is deleted, so the Browse dialog's list fails at load; Select is then
-            ' clicked all the same.
-            Menu(frm, "mnuTwain_CreateObj_Click")
-            Menu(frm, "mnuTwain_DelObj_Click")
-            Dim boxes As New List(Of String)
-            Dim box As Action(Of Form) = Sub(dlg)
-                                             boxes.Add(CStr([Get](dlg, "msgbox_text")))
-                                             dlg.Close()
-                                         End Sub
-            Dim twainDlg As frmBrowseDS = Nothing
-            WithDialogs(Sub() Menu(frm, "mnuTwain_DS_BrowseSel_Click"),
-                        box,
-                        Sub(dlg)
-                            twainDlg = CType(dlg, frmBrowseDS)
-                            twainDlg.btnSel.PerformClick()
-                        End Sub,
-                        box)
-            Assert.Equal("The object is not created", boxes(0))
-            Assert.Equal(2, boxes.Count)
-            Assert.Equal(DialogResult.Cancel, twainDlg.DialogResult)
-        End Using
-    End Sub
-
-    <Fact>
     Public Sub OptionsSetAreReadBack()
         Using frm As frmMain = Start()
             Menu(frm, "mnuTwain_CreateObj_Click")

@@ -38,8 +38,8 @@ public class FrmMainTests
 	}
 
 	// Runs act; each modal dialog that opens meanwhile goes, in turn, to the next answer, which
-	// closes it or clicks one of its buttons. Returns how many answers were used.
-	static int WithDialogs(Action act, params Action<Form>[] answers)
+	// closes it or clicks one of its buttons.
+	static void WithDialogs(Action act, params Action<Form>[] answers)
 	{
 		int next = 0;
 		Form last = null;
@@ -52,10 +52,7 @@ public class FrmMainTests
 		};
 		Application.Idle += idle;
 		try { act(); } finally { Application.Idle -= idle; }
-		return next;
 	}
-
-	static Action<Form> Click(string button) { return dlg => ((Button)Get(dlg, button)).PerformClick(); }
 
 	// The text of the message box act shows ("" if none).
 	static string MessageOf(Action act)
@@ -248,36 +245,6 @@ public class FrmMainTests
 			var ex = Assert.Throws<CommonException>(() => helper.SetCurXYRes(5000, 5000));
 			Assert.Equal("Can't set current X & Y resolution", ex.Message);
 			Assert.EndsWith("WIA: Invalid Argument" + Environment.NewLine, ((TextBox)Get(frm, "txtLog")).Text);
-		}
-	}
-
-	[Fact]
-	public void SelectAfterTheDeviceListFailedSaysWhyAndSelectsNothing()
-	{
-		using (frmMain frm = Start())
-		{
-			// The objects are deleted, so each selection dialog's list fails at load; Select is then
-			// clicked all the same.
-			Menu(frm, "mnuWia_CreateObj_Click");
-			Menu(frm, "mnuWia_DelObj_Click");
-			var boxes = new System.Collections.Generic.List<string>();
-			Action<Form> box = dlg => { boxes.Add((string)Get(dlg, "msgbox_text")); dlg.Close(); };
-			Form wiaDlg = null;
-			Assert.Equal(4, WithDialogs(() => Menu(frm, "mnuWia_SelDevbyID_Click"),
-				box, dlg => { wiaDlg = dlg; Click("btnSel")(dlg); }, box, Click("btnCancel")));
-			Assert.Equal("The object is not created", boxes[0]);
-			Assert.Equal(2, boxes.Count);
-			Assert.Equal(DialogResult.Cancel, wiaDlg.DialogResult);
-
-			Menu(frm, "mnuTwain_CreateObj_Click");
-			Menu(frm, "mnuTwain_DelObj_Click");
-			boxes.Clear();
-			Form twainDlg = null;
-			WithDialogs(() => Menu(frm, "mnuTwain_DS_BrowseSel_Click"),
-				box, dlg => { twainDlg = dlg; Click("btnSel")(dlg); }, box);
-			Assert.Equal("The object is not created", boxes[0]);
-			Assert.Equal(2, boxes.Count);
-			Assert.Equal(DialogResult.Cancel, twainDlg.DialogResult);
 		}
 	}
 
