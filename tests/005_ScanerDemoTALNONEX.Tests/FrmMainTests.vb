@@ -22,19 +22,7 @@ Public Class FrmMainTests
 
     ' Runs act; the first dialog that opens meanwhile goes to answer, which closes it.
     Private Shared Sub WithDialog(ByVal act As Action, ByVal answer As Action(Of Form))
-        Dim idle As EventHandler = Nothing
-        idle = Sub(s, e)
-                   Dim dlg As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Modal AndAlso f.Visible)
-                   If dlg Is Nothing Then Return
-                   RemoveHandler Application.Idle, idle
-                   answer(dlg)
-               End Sub
-        AddHandler Application.Idle, idle
-        Try
-            act()
-        Finally
-            RemoveHandler Application.Idle, idle
-        End Try
+        WithDialogs(act, answer)
     End Sub
 
     ' Runs act; each modal dialog that opens meanwhile, the newest first, goes to the next answer.

@@ -25,16 +25,7 @@ public class FrmMainTests
 	// Runs act; the first dialog that opens meanwhile goes to answer, which closes it.
 	static void WithDialog(Action act, Action<Form> answer)
 	{
-		EventHandler idle = null;
-		idle = delegate
-		{
-			Form dlg = Application.OpenForms.Cast<Form>().FirstOrDefault(f => f.Modal && f.Visible);
-			if (dlg == null) return;
-			Application.Idle -= idle;
-			answer(dlg);
-		};
-		Application.Idle += idle;
-		try { act(); } finally { Application.Idle -= idle; }
+		WithDialogs(act, answer);
 	}
 
 	// Runs act; each modal dialog that opens meanwhile goes, in turn, to the next answer, which

@@ -212,11 +212,7 @@ namespace XCPro35Demo.Tests
 			((RadioButton)Field(f, imageXChange ? "optSaveImgX" : "optSavePro")).Checked = true;
 			((CheckBox)Field(f, "chkMultypage")).Checked = multipage;
 			((TextBox)Field(f, "txtOutputPDF")).Text = folder ?? dir;
-			var t = new Timer { Interval = 200 };
-			t.Tick += (s, e) => { foreach (Form o in Application.OpenForms) if (o.Text == "PDF Toolbox") { o.Close(); break; } };
-			t.Start();
-			Call(f, "btnOK_Click");
-			t.Dispose();
+			Shown(() => Call(f, "btnOK_Click"));
 			Assert.False(f.Visible);
 		}
 
