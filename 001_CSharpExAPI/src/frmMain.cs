@@ -758,10 +758,10 @@ namespace CSharpExAPI
 						{
 							SizeF theSize = ev.Graphics.MeasureString(str, f);
 							nXPos = ev.PageBounds.Left + ( ev.PageBounds.Width - theSize.Width ) / 2;
-							nYPos = nYPos + (float) theSize.Height;
+							nYPos = nYPos + theSize.Height;
 							if ( i == 1 )
 								nLineHeight -= nYPos;
-							nLineHeight -= (float) theSize.Height;
+							nLineHeight -= theSize.Height;
 							if(theSize.Width > ev.PageBounds.Width)
 								break;
 							// Print text
