@@ -733,7 +733,7 @@ namespace CSharpExAPI
 			// The text is stacked from the top down and mirrored from the bottom up. With page
 			// height H and first line height h1, the first pair is drawn at h1 and H - 2*h1. Each
 			// later line moves both positions inward by its own height.
-			float nLineHeight = ev.PageBounds.Height;
+			float nYPosMirror = ev.PageBounds.Height;
 			int i = 0;
 			using ( Pen p = new Pen( Color.FromArgb(255, 215, 0), 5 ) )
 			{
@@ -760,8 +760,8 @@ namespace CSharpExAPI
 							nXPos = ev.PageBounds.Left + ( ev.PageBounds.Width - theSize.Width ) / 2;
 							nYPos = nYPos + theSize.Height;
 							if ( i == 1 )
-								nLineHeight -= nYPos;
-							nLineHeight -= theSize.Height;
+								nYPosMirror -= nYPos;
+							nYPosMirror -= theSize.Height;
 							if(theSize.Width > ev.PageBounds.Width)
 								break;
 							// Print text
@@ -777,7 +777,7 @@ namespace CSharpExAPI
 								f,
 								br,
 								nXPos,
-								nLineHeight
+								nYPosMirror
 								);
 						}
 					}
