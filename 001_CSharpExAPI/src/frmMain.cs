@@ -716,9 +716,9 @@ namespace CSharpExAPI
 					if ( !m_bNeedSetDefPrnAfterPrint )
 						DefPrinter.Get( ref m_DefPrinter );
 					DefPrinter.Set( m_cstrPrinterName );
-					object obj1 = null;
-					object obj2 = null;
-					axWebBrowser.ExecWB( SHDocVw.OLECMDID.OLECMDID_PRINT, SHDocVw.OLECMDEXECOPT.OLECMDEXECOPT_DONTPROMPTUSER, ref obj1, ref obj2 );
+					object pvaIn = null;
+					object pvaOut = null;
+					axWebBrowser.ExecWB( SHDocVw.OLECMDID.OLECMDID_PRINT, SHDocVw.OLECMDEXECOPT.OLECMDEXECOPT_DONTPROMPTUSER, ref pvaIn, ref pvaOut );
 					m_bNeedSetDefPrnAfterPrint = true;
 				break;
 				default:
