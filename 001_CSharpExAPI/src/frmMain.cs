@@ -788,8 +788,8 @@ namespace CSharpExAPI
 
 		private void btnAbout_Click(object sender, System.EventArgs e)
 		{
-			frmAbout the_frmAbout = new frmAbout();
-			the_frmAbout.ShowDialog( this );
+			frmAbout dlg = new frmAbout();
+			dlg.ShowDialog( this );
 		}
 
 		private void btnClose_Click(object sender, System.EventArgs e)
