@@ -716,9 +716,9 @@ namespace CSharpExAPI
 					if ( !m_bNeedSetDefPrnAfterPrint )
 						DefPrinter.Get( ref m_DefPrinter );
 					DefPrinter.Set( m_cstrPrinterName );
-					object obj1 = null;
-					object obj2 = null;
-					axWebBrowser.ExecWB( SHDocVw.OLECMDID.OLECMDID_PRINT, SHDocVw.OLECMDEXECOPT.OLECMDEXECOPT_DONTPROMPTUSER, ref obj1, ref obj2 );
+					object pvaIn = null;
+					object pvaOut = null;
+					axWebBrowser.ExecWB( SHDocVw.OLECMDID.OLECMDID_PRINT, SHDocVw.OLECMDEXECOPT.OLECMDEXECOPT_DONTPROMPTUSER, ref pvaIn, ref pvaOut );
 					m_bNeedSetDefPrnAfterPrint = true;
 				break;
 				default:
@@ -733,7 +733,7 @@ namespace CSharpExAPI
 			// The text is stacked from the top down and mirrored from the bottom up. With page
 			// height H and first line height h1, the first pair is drawn at h1 and H - 2*h1. Each
 			// later line moves both positions inward by its own height.
-			float nLineHeight = ev.PageBounds.Height;
+			float nYPosMirror = ev.PageBounds.Height;
 			int i = 0;
 			using ( Pen p = new Pen( Color.FromArgb(255, 215, 0), 5 ) )
 			{
@@ -758,10 +758,10 @@ namespace CSharpExAPI
 						{
 							SizeF theSize = ev.Graphics.MeasureString(str, f);
 							nXPos = ev.PageBounds.Left + ( ev.PageBounds.Width - theSize.Width ) / 2;
-							nYPos = nYPos + (float) theSize.Height;
+							nYPos = nYPos + theSize.Height;
 							if ( i == 1 )
-								nLineHeight -= nYPos;
-							nLineHeight -= (float) theSize.Height;
+								nYPosMirror -= nYPos;
+							nYPosMirror -= theSize.Height;
 							if(theSize.Width > ev.PageBounds.Width)
 								break;
 							// Print text
@@ -777,7 +777,7 @@ namespace CSharpExAPI
 								f,
 								br,
 								nXPos,
-								nLineHeight
+								nYPosMirror
 								);
 						}
 					}
@@ -788,8 +788,8 @@ namespace CSharpExAPI
 
 		private void btnAbout_Click(object sender, System.EventArgs e)
 		{
-			frmAbout the_frmAbout = new frmAbout();
-			the_frmAbout.ShowDialog( this );
+			frmAbout dlg = new frmAbout();
+			dlg.ShowDialog( this );
 		}
 
 		private void btnClose_Click(object sender, System.EventArgs e)
