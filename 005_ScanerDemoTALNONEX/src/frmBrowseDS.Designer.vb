@@ -1,4 +1,3 @@
-' VB translation of 008_ScanerDemo/src/frmBrowseDS.cs (designer part).
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class frmBrowseDS
     Inherits System.Windows.Forms.Form

@@ -1,4 +1,3 @@
-' VB translation of 008_ScanerDemo/src/frmBrowseDS.cs, on the VB TwainHelper.
 ''' <summary>
 ''' Dialog that lists TWAIN data sources, shows the chosen source's identity and hands that
 ''' identity to the helper on Select.

@@ -1,4 +1,4 @@
-' VB translation of 008_ScanerDemo/src/frmMain.cs (designer part): the MDI main window.
+' The MDI main window (designer part).
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class frmMain
     Inherits System.Windows.Forms.Form

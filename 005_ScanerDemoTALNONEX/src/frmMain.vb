@@ -1,4 +1,4 @@
-' VB translation of 008_ScanerDemo/src/frmMain.cs: the MDI main window with the menus and toolbar.
+' The MDI main window with the menus and toolbar.
 Public Class frmMain
 
     Private m_TwainScaner As TwainScaner

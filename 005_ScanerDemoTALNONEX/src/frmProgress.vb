@@ -1,6 +1,5 @@
-' The progress window WiaScaner shows while a WIA transfer runs (the VB twin of 008's
-' frmProgress.cs): WiaScaner creates it once, calls Show, SetVal with 0..100 per progress
-' callback, and Hide.
+' The progress window WiaScaner shows while a WIA transfer runs: WiaScaner creates it once,
+' calls Show, SetVal with 0..100 per progress callback, and Hide.
 Public Class frmProgress
     Inherits System.Windows.Forms.Form
 
