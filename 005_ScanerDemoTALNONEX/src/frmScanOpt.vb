@@ -24,29 +24,29 @@ Public Class frmScanOpt
     ''' Each bits value is a distinct power of two, so the mask test treats them independently.
     ''' Array order sets the order of the combo items.
     ''' </summary>
-    Private m_UnitsData As UnitsInfo() = New UnitsInfo() {New UnitsInfo(1, "Inches"), _
-                                                              New UnitsInfo(2, "Centimeters"), _
-                                                              New UnitsInfo(4, "Picas"), _
-                                                              New UnitsInfo(8, "Points"), _
-                                                              New UnitsInfo(16, "Twips"), _
-                                                              New UnitsInfo(32, "Pixels")}
+    Private m_UnitsData As UnitsInfo() = New UnitsInfo() {New UnitsInfo(Twain_Def.UNITS_INCHES, "Inches"), _
+                                                              New UnitsInfo(Twain_Def.UNITS_CENTIMETERS, "Centimeters"), _
+                                                              New UnitsInfo(Twain_Def.UNITS_PICAS, "Picas"), _
+                                                              New UnitsInfo(Twain_Def.UNITS_POINTS, "Points"), _
+                                                              New UnitsInfo(Twain_Def.UNITS_TWIPS, "Twips"), _
+                                                              New UnitsInfo(Twain_Def.UNITS_PIXELS, "Pixels")}
 
-    Private m_PixelTypeData As UnitsInfo() = New UnitsInfo() {New UnitsInfo(1, "Black & White"), _
-                                                                  New UnitsInfo(2, "Gray"), _
-                                                                  New UnitsInfo(4, "RGB"), _
-                                                                  New UnitsInfo(8, "Palette")}
+    Private m_PixelTypeData As UnitsInfo() = New UnitsInfo() {New UnitsInfo(Twain_Def.PT_BW, "Black & White"), _
+                                                                  New UnitsInfo(Twain_Def.PT_GRAY, "Gray"), _
+                                                                  New UnitsInfo(Twain_Def.PT_RGB, "RGB"), _
+                                                                  New UnitsInfo(Twain_Def.PT_PALETTE, "Palette")}
 
     ''' <summary>
     ''' bits holds a flag, not a bit count: flag 32 is shown as "24 bpp" and 64 as "32 bpp". Keep
     ''' these pairs in step with the masks the helper returns.
     ''' </summary>
-    Private m_BppData As UnitsInfo() = New UnitsInfo() {New UnitsInfo(1, "1 bpp"), _
-                                                         New UnitsInfo(2, "2 bpp"), _
-                                                         New UnitsInfo(4, "4 bpp"), _
-                                                         New UnitsInfo(8, "8 bpp"), _
-                                                         New UnitsInfo(16, "16 bpp"), _
-                                                         New UnitsInfo(32, "24 bpp"), _
-                                                         New UnitsInfo(64, "32 bpp")}
+    Private m_BppData As UnitsInfo() = New UnitsInfo() {New UnitsInfo(Twain_Def.BITS_1, "1 bpp"), _
+                                                         New UnitsInfo(Twain_Def.BITS_2, "2 bpp"), _
+                                                         New UnitsInfo(Twain_Def.BITS_4, "4 bpp"), _
+                                                         New UnitsInfo(Twain_Def.BITS_8, "8 bpp"), _
+                                                         New UnitsInfo(Twain_Def.BITS_16, "16 bpp"), _
+                                                         New UnitsInfo(Twain_Def.BITS_24, "24 bpp"), _
+                                                         New UnitsInfo(Twain_Def.BITS_32, "32 bpp")}
 
 
     Private Const NotDefined As String = "N/D"
