@@ -100,10 +100,10 @@ Public Class frmScanOpt
 
     Private Sub LoadUnits()
         Dim ui As UnitsInfo
-        Dim value As Integer, supported As Integer, current As Integer
+        Dim value As Integer, supported As Integer, defValue As Integer
         Try
             cmbUnits.Items.Clear()
-            m_helper.GetUnits(supported, value, current)
+            m_helper.GetUnits(supported, value, defValue)
             Dim i As Integer = -1
             For Each ui In m_UnitsData
                 ' supported is a bit mask and each table entry is one flag, so an entry is listed
@@ -158,15 +158,15 @@ Public Class frmScanOpt
     End Sub
 
     Private Sub LoadXYResolution()
-        Dim maxValue As Single, minValue As Single, defValue As Single, curValue As Single
+        Dim defValue As Single, curValue As Single, maxValue As Single, minValue As Single
         Try
-            m_helper.GetXResolutionInfo(curValue, defValue, minValue, maxValue)
-            txtXRes.Text = minValue.ToString()
+            m_helper.GetXResolutionInfo(minValue, maxValue, curValue, defValue)
+            txtXRes.Text = curValue.ToString()
         Catch ex As Exception
         End Try
         Try
-            m_helper.GetYResolutionInfo(curValue, defValue, minValue, maxValue)
-            txtYRes.Text = minValue.ToString()
+            m_helper.GetYResolutionInfo(minValue, maxValue, curValue, defValue)
+            txtYRes.Text = curValue.ToString()
         Catch ex As Exception
         End Try
     End Sub
@@ -186,10 +186,10 @@ Public Class frmScanOpt
 
     Private Sub LoadPixelType()
         Dim ui As UnitsInfo
-        Dim value As Integer, supported As Integer, current As Integer
+        Dim value As Integer, supported As Integer, defValue As Integer
         Try
             cmbPixType.Items.Clear()
-            m_helper.GetPixelTypeInfo(supported, value, current)
+            m_helper.GetPixelTypeInfo(supported, value, defValue)
             Dim i As Integer = -1
             For Each ui In m_PixelTypeData
                 If (supported And ui.bits) = ui.bits Then
@@ -211,10 +211,10 @@ Public Class frmScanOpt
 
     Private Sub LoadBpp()
         Dim ui As UnitsInfo
-        Dim value As Integer, supported As Integer, current As Integer
+        Dim value As Integer, supported As Integer, defValue As Integer
         Try
             cmbBitDepth.Items.Clear()
-            m_helper.GetBitsDepth(supported, value, current)
+            m_helper.GetBitsDepth(supported, value, defValue)
             Dim i As Integer = -1
             For Each ui In m_BppData
                 If (supported And ui.bits) = ui.bits Then
@@ -280,9 +280,9 @@ Public Class frmScanOpt
             Dim val As Integer = -1
             ' The selection is matched back by display name, so names within a table must stay
             ' unique and must match the strings added by the loader.
-            Dim curSelectedUnits As String = cmbPixType.Text
+            Dim curSelectedType As String = cmbPixType.Text
             For i = 0 To m_PixelTypeData.Length - 1
-                If (curSelectedUnits = m_PixelTypeData(i).name) Then
+                If (curSelectedType = m_PixelTypeData(i).name) Then
                     val = m_PixelTypeData(i).bits
                 End If
             Next
@@ -298,9 +298,9 @@ Public Class frmScanOpt
             Dim val As Integer = -1
             ' As with pixel type, the match is by display name, so the "bpp" text must stay in
             ' step with m_BppData.
-            Dim curSelectedUnits As String = cmbBitDepth.Text
+            Dim curSelectedDepth As String = cmbBitDepth.Text
             For i = 0 To m_BppData.Length - 1
-                If (curSelectedUnits = m_BppData(i).name) Then
+                If (curSelectedDepth = m_BppData(i).name) Then
                     val = m_BppData(i).bits
                 End If
             Next
