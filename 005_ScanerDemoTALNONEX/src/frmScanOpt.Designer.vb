@@ -18,7 +18,7 @@ Partial Class frmScanOpt
     'It can be modified using the Windows Form Designer.  
     'Do not modify it using the code editor.
     Friend WithEvents btnCancel As System.Windows.Forms.Button
-    Friend WithEvents btnOK As System.Windows.Forms.Button
+    Friend WithEvents btnReload As System.Windows.Forms.Button
     Friend WithEvents grpMultyScan As System.Windows.Forms.GroupBox
     Friend WithEvents btnSetMulty As System.Windows.Forms.Button
     Friend WithEvents txtImgCount As System.Windows.Forms.TextBox
@@ -64,7 +64,7 @@ Partial Class frmScanOpt
     Friend WithEvents label1 As System.Windows.Forms.Label
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
         Me.btnCancel = New System.Windows.Forms.Button
-        Me.btnOK = New System.Windows.Forms.Button
+        Me.btnReload = New System.Windows.Forms.Button
         Me.grpMultyScan = New System.Windows.Forms.GroupBox
         Me.btnSetMulty = New System.Windows.Forms.Button
         Me.txtImgCount = New System.Windows.Forms.TextBox
@@ -122,12 +122,12 @@ Partial Class frmScanOpt
         Me.btnCancel.TabIndex = 19
         Me.btnCancel.Text = "OK"
         '
-        'btnOK
+        'btnReload
         '
-        Me.btnOK.Location = New System.Drawing.Point(431, 287)
-        Me.btnOK.Name = "btnOK"
-        Me.btnOK.TabIndex = 18
-        Me.btnOK.Text = "Reload all"
+        Me.btnReload.Location = New System.Drawing.Point(431, 287)
+        Me.btnReload.Name = "btnReload"
+        Me.btnReload.TabIndex = 18
+        Me.btnReload.Text = "Reload all"
         '
         'grpMultyScan
         '
@@ -517,7 +517,7 @@ Partial Class frmScanOpt
         Me.AutoScaleBaseSize = New System.Drawing.Size(5, 13)
         Me.ClientSize = New System.Drawing.Size(598, 324)
         Me.Controls.Add(Me.btnCancel)
-        Me.Controls.Add(Me.btnOK)
+        Me.Controls.Add(Me.btnReload)
         Me.Controls.Add(Me.grpMultyScan)
         Me.Controls.Add(Me.grpImgLayout)
         Me.Controls.Add(Me.grpPixType)

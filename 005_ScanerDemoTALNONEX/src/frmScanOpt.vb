@@ -335,7 +335,7 @@ Public Class frmScanOpt
         End Try
     End Sub
 
-    Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
+    Private Sub btnReload_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnReload.Click
         LoadAllInformation()
     End Sub
 
