@@ -327,10 +327,7 @@ Public Class WiaHelper
         End If
     End Sub
 
-    ''' <summary>
-    ''' Reads the optical Y resolution into val despite the Set in its name.
-    ''' </summary>
-    Public Sub SetOpticalYRes(ByRef val As Integer)
+    Public Sub GetOpticalYRes(ByRef val As Integer)
         Dim nRes As Integer
 
         If m_object = 0 Then
