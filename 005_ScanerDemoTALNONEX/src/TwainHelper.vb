@@ -374,7 +374,7 @@ Public Class TwainHelper
 
         ' pData is replaced before the error check. The caller receives the array even when the
         ' call then throws.
-        pData = (idents)
+        pData = idents
 
         If Not Me.TraceError(error_code) Then
             Throw New CommonException("SXC_GetSourcesInfo", "Can't retrieve source information")
@@ -1110,7 +1110,7 @@ Public Class TwainScaner
         End If
         Try
             Dim frm As New frmBrowseDS(m_helper)
-            frm.ShowDialog(CType(Me.m_parent, Form))
+            frm.ShowDialog(Me.m_parent)
         Catch ex As Exception
             Throw
         End Try
@@ -1176,7 +1176,7 @@ Public Class TwainScaner
         Try
             Dim frm As New frmScanOpt(m_helper)
             frm.Initialize()
-            frm.ShowDialog(CType(Me.m_parent, Form))
+            frm.ShowDialog(Me.m_parent)
         Catch ex As Exception
             ' Unlike the scan and source commands, the option dialogs report errors in a message
             ' box and do not pass them on.
@@ -1190,7 +1190,7 @@ Public Class TwainScaner
         End If
         Try
             Dim frm As New frmBrightnessContrast(m_helper)
-            frm.ShowDialog(CType(Me.m_parent, Form))
+            frm.ShowDialog(Me.m_parent)
         Catch ex As Exception
             Common.ErrorBox(m_parent, ex.Message)
         End Try
