@@ -235,7 +235,7 @@ Public Class frmChild
             Dim height As Integer
             Dim ppalsize, stride As Integer
             Dim ppal, scan0 As IntPtr
-            Dim PageHandle, nPage, nImgIdx As Integer
+            Dim hOldObject, nPage, nImgIdx As Integer
             Dim width As Integer
 
             filename = saveDlg.FileName
@@ -278,7 +278,7 @@ Public Class frmChild
             'create DDB image
             hbmimage = CreateDIBitmap(hdc, m_BitmapData, 4, New IntPtr(m_BitmapData.ToInt64() + bmih.biSize + ppalsize), m_BitmapData, 0)
             'select and add image into dc
-            PageHandle = SelectObject(hdcImage, hbmimage)
+            hOldObject = SelectObject(hdcImage, hbmimage)
             'Add image to the page into document scope
             nImgIdx = 0
             errcode = TALNONEX_Funcs.PXC_AddImageFromHBITMAP(pdf, New IntPtr(hbmimage), ppal, nImgIdx)
@@ -287,7 +287,7 @@ Public Class frmChild
             'Once successful, release the initial created image and destroy the device context.
             If IS_DS_FAILED(errcode) Then
                 'Release DC before exit on error
-                SelectObject(hdcImage, PageHandle)
+                SelectObject(hdcImage, hOldObject)
                 ' The DC is deleted only after its original object has been selected back.
                 DeleteDC(hdcImage)
                 ReleaseDC(Me.pictureBox.Handle.ToInt32(), hdc)
@@ -303,7 +303,7 @@ Public Class frmChild
             'So we can see the image in a viewer - next line!
             errcode = TALNONEX_Funcs.PXC_WriteDocumentA(pdf, filename)
             'Release dc
-            SelectObject(hdcImage, PageHandle)
+            SelectObject(hdcImage, hOldObject)
             DeleteDC(hdcImage)
             ReleaseDC(Me.pictureBox.Handle.ToInt32(), hdc)
             TALNONEX_Funcs.PXC_ReleaseDocument(pdf)
