@@ -937,11 +937,11 @@ Public Class TwainHelper
     Public Sub TraceLastStatus(ByRef str As String)
         ' The status code is read from the library for the most recent TWAIN call. It stays 0 if
         ' the library does not set it.
-        Dim m_StatusCode As Short = 0
+        Dim statusCode As Short = 0
         Dim error_code As Integer
 
         ' Getting last status code recorded
-        error_code = Twain_Def.SXC_GetCurStatus(Me.m_object, m_StatusCode)
+        error_code = Twain_Def.SXC_GetCurStatus(Me.m_object, statusCode)
 
         Debuggi.WriteLine("SXC_GetStatus", error_code)
 
@@ -949,7 +949,7 @@ Public Class TwainHelper
 
         ' A status of 0 returns without adding a description. The order of the cases does not
         ' matter because each value is distinct, which is why 20 can come before 19.
-        Select Case m_StatusCode
+        Select Case statusCode
             Case 1
                 str &= "TWCC_BUMMER   -> Failure due to unknown causes"
             Case 2
