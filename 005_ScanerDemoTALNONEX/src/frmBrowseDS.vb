@@ -49,15 +49,15 @@ Public Class frmBrowseDS
         Try
             ' Any value other than -1 is used directly as the index, e.g. ShowData(0) shows the
             ' first source whatever is selected.
-            Dim num As Integer = If(selected = -1, cmbDS.SelectedIndex, selected)
-            txtManufactureName.Text = New String(m_DSData(num).Manufacturer)
-            txtProdFamily.Text = New String(m_DSData(num).ProductFamily)
-            txtProdName.Text = New String(m_DSData(num).ProductName)
+            Dim index As Integer = If(selected = -1, cmbDS.SelectedIndex, selected)
+            txtManufactureName.Text = New String(m_DSData(index).Manufacturer)
+            txtProdFamily.Text = New String(m_DSData(index).ProductFamily)
+            txtProdName.Text = New String(m_DSData(index).ProductName)
             ' Shown as "major.minor"; MajorNum 2 and MinorNum 1 give "2.1".
-            txtSoftVer.Text = String.Format("{0}.{1}", m_DSData(num).Version.MajorNum, m_DSData(num).Version.MinorNum)
-            txtSoftInfo.Text = New String(m_DSData(num).Version.Info)
-            txtProtoVer.Text = String.Format("{0}.{1}", m_DSData(num).ProtocolMajor, m_DSData(num).ProtocolMinor)
-            txtDSUI.Text = m_DSData(num).Id.ToString()
+            txtSoftVer.Text = String.Format("{0}.{1}", m_DSData(index).Version.MajorNum, m_DSData(index).Version.MinorNum)
+            txtSoftInfo.Text = New String(m_DSData(index).Version.Info)
+            txtProtoVer.Text = String.Format("{0}.{1}", m_DSData(index).ProtocolMajor, m_DSData(index).ProtocolMinor)
+            txtDSUI.Text = m_DSData(index).Id.ToString()
         Catch ex As System.Exception
             Common.ErrorBox(Me, ex.Message)
         End Try
