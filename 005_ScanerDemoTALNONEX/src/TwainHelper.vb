@@ -374,7 +374,7 @@ Public Class TwainHelper
 
         ' pData is replaced before the error check. The caller receives the array even when the
         ' call then throws.
-        pData = (idents)
+        pData = idents
 
         If Not Me.TraceError(error_code) Then
             Throw New CommonException("SXC_GetSourcesInfo", "Can't retrieve source information")
@@ -886,13 +886,13 @@ Public Class TwainHelper
         End If
 
         Dim err As String = ""
-        ThrowError(hr, err)
+        DescribeError(hr, err)
         Me.AddLog(err)
 
         Return False
 
     End Function
-    Public Sub ThrowError(ByVal hr As Integer, ByRef err As String)
+    Public Sub DescribeError(ByVal hr As Integer, ByRef err As String)
         ' Only the codes -1 to -12 have a description. Any other code is logged with its number,
         ' so -13 gives "Unknown Error (code: -13)".
         Select Case hr
@@ -937,11 +937,11 @@ Public Class TwainHelper
     Public Sub TraceLastStatus(ByRef str As String)
         ' The status code is read from the library for the most recent TWAIN call. It stays 0 if
         ' the library does not set it.
-        Dim m_StatusCode As Short = 0
+        Dim statusCode As Short = 0
         Dim error_code As Integer
 
         ' Getting last status code recorded
-        error_code = Twain_Def.SXC_GetCurStatus(Me.m_object, m_StatusCode)
+        error_code = Twain_Def.SXC_GetCurStatus(Me.m_object, statusCode)
 
         Debuggi.WriteLine("SXC_GetStatus", error_code)
 
@@ -949,7 +949,7 @@ Public Class TwainHelper
 
         ' A status of 0 returns without adding a description. The order of the cases does not
         ' matter because each value is distinct, which is why 20 can come before 19.
-        Select Case m_StatusCode
+        Select Case statusCode
             Case 1
                 str &= "TWCC_BUMMER   -> Failure due to unknown causes"
             Case 2
@@ -1110,7 +1110,7 @@ Public Class TwainScaner
         End If
         Try
             Dim frm As New frmBrowseDS(m_helper)
-            frm.ShowDialog(CType(Me.m_parent, Form))
+            frm.ShowDialog(Me.m_parent)
         Catch ex As Exception
             Throw
         End Try
@@ -1176,7 +1176,7 @@ Public Class TwainScaner
         Try
             Dim frm As New frmScanOpt(m_helper)
             frm.Initialize()
-            frm.ShowDialog(CType(Me.m_parent, Form))
+            frm.ShowDialog(Me.m_parent)
         Catch ex As Exception
             ' Unlike the scan and source commands, the option dialogs report errors in a message
             ' box and do not pass them on.
@@ -1190,7 +1190,7 @@ Public Class TwainScaner
         End If
         Try
             Dim frm As New frmBrightnessContrast(m_helper)
-            frm.ShowDialog(CType(Me.m_parent, Form))
+            frm.ShowDialog(Me.m_parent)
         Catch ex As Exception
             Common.ErrorBox(m_parent, ex.Message)
         End Try
