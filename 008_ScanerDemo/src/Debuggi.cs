@@ -1,4 +1,3 @@
-// C# translation of 005_ScanerDemoTALNONEX/src/Debuggi.vb.
 namespace ScanerDemo
 {
 	//This class used to exclude "Debug.WriteLine()" and "Debug.Assert()" calls from the project

@@ -1,5 +1,3 @@
-// C# translation of 005_ScanerDemoTALNONEX/src/ScanerCallbackManager.vb; the event's delegate
-// carries the name 008's code subscribes with (ScanerCallbackEventHandler).
 using System;
 
 namespace ScanerDemo

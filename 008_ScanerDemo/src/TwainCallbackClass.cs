@@ -1,4 +1,3 @@
-// C# translation of 005_ScanerDemoTALNONEX/src/TwainCallbackClass.vb.
 using System;
 
 namespace ScanerDemo

@@ -1,6 +1,3 @@
-// C# translation of 005_ScanerDemoTALNONEX/src/WiaScaner.vb, with SelectDataSourceUI and Uninit
-// (called by frmMain, present in neither language) written onto WiaHelper's SelectDeviceUI and
-// DeleteWiaObject, as TwainScaner does for TWAIN.
 using System;
 using System.Windows.Forms;
 

@@ -1,6 +1,5 @@
-// C# translation of 005_ScanerDemoTALNONEX/src/frmChild.vb + frmChild.Designer.vb. Pointers are
-// computed in 64 bits and handed to gdi32 as IntPtr, and the page buffer is freed once however
-// often the form is disposed.
+// Pointers are computed in 64 bits and handed to gdi32 as IntPtr, and the page buffer is freed once
+// however often the form is disposed.
 using System;
 using System.Drawing;
 using System.Drawing.Imaging;

@@ -1,5 +1,5 @@
-// The progress window WiaScaner shows while a WIA transfer runs (exists in neither language):
-// WiaScaner creates it once, calls Show, SetVal with 0..100 per progress callback, and Hide.
+// The progress window WiaScaner shows while a WIA transfer runs: WiaScaner creates it once, calls
+// Show, SetVal with 0..100 per progress callback, and Hide.
 using System;
 using System.Windows.Forms;
 

@@ -1,5 +1,3 @@
-// C# translation of 005_ScanerDemoTALNONEX/src/frmScanOpt.vb + frmScanOpt.Designer.vb, on the C#
-// TwainHelper (out/ref parameters).
 using System;
 using System.Windows.Forms;
 
