@@ -200,7 +200,7 @@ namespace ScanerDemo
 
 		public void OpenSource()
 		{
-			if(m_object == (int)0) throw(new EmptyTwainObjectException());
+			if(m_object == 0) throw(new EmptyTwainObjectException());
 
 			AddLog("Open Data Source...");
 			
@@ -707,40 +707,40 @@ namespace ScanerDemo
 			string str;
 			switch (hr)
 			{
-				case -1:
+				case Twain_Def.Twain_Err:
 					str = "  >>> 'Twain_Err': General error in TWAIN library";
 					break;
-				case -2:
+				case Twain_Def.Twain_Err_NoDll:
 					str = "  >>> 'Twain_Err_NoDll': there is no TWAIN_32.dll installed in the system";
 					break;
-				case -3:
+				case Twain_Def.Twain_Err_BadDll:
 					str = "  >>> 'Twain_Err_BadDll': TWAIN_32.dll is corrupted and dosen't containe proper functions";
 					break;
-				case -4:
+				case Twain_Def.Twain_Err_NO_DSM:
 					str = "  >>> 'Twain_Err_NO_DSM': No Data Source Manager";
 					break;
-				case -5:
+				case Twain_Def.Twain_Err_NO_DS:
 					str = "  >>> 'Twain_Err_NO_DS': No Data Source";
 					break;
-				case -6:
+				case Twain_Def.Twain_Err_Canceled:
 					str = "  >>> 'Twain_Err_Canceled': Operation canseled by the user";
 					break;
-				case -7:
+				case Twain_Def.Twain_Err_Failure:
 					str = "  >>> 'Twain_Err_Failure': Operation failed";
 					break;
-				case -8:
+				case Twain_Def.Twain_Err_InvalidArg:
 					str = "  >>> 'Twain_Err_InvalidArg': Invalid argument";
 					break;
-				case -9:
+				case Twain_Def.Twain_Err_SetFailed:
 					str = "  >>> 'Twain_Err_SetFailed': Set capability failed";
 					break;
-				case -10:
+				case Twain_Def.Twain_Err_WrongSeq:
 					str = "  >>> 'Twain_Err_WrongSeq': Wrong sequanca";
 					break;
-				case -11:
+				case Twain_Def.Twain_Err_Unsupported:
 					str = "  >>> 'Twain_Err_Unsupported': Unsupported capability";
 					break;
-				case -12:
+				case Twain_Def.Twain_Err_NO_DS_Sel:
 					str = "  >>> 'Twain_Err_NO_DS_Sel': No Data Source selected";
 					break;
 				default: str = "  >>> Unknown Error (code: " + hr.ToString() + ")"; break;

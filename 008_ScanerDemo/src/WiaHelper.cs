@@ -465,16 +465,16 @@ namespace ScanerDemo
 			string err = "";
 			switch(hr)
 			{
-				case -1:
+				case Wia_Def.WIA_ERR:
 					err = "WIA: Unknown Error";
 					break;
-				case -2:
+				case Wia_Def.WIA_ERR_NO_DEV_MAN:
 					err = "WIA: Invalid Device Name";
 					break;
-				case -3:
+				case Wia_Def.WIA_ERR_NO_DEV_ITEM:
 					err = "WIA: Invalid Device Item";
 					break;
-				case -4:
+				case Wia_Def.WIA_ERR_INVALID_ARG:
 					err = "WIA: Invalid Argument";
 					break;
 			}
