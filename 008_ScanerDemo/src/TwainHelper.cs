@@ -691,7 +691,7 @@ namespace ScanerDemo
 			else
 			{
 				string error="";
-				ThrowError(hr, ref error);
+				GetErrorText(hr, ref error);
 				AddLog(error);
 				return false;
 			}
@@ -702,7 +702,7 @@ namespace ScanerDemo
 		/// This only builds the message text into error and never throws. The numbers -1 to -12 are
 		/// the library's own result codes. Any other value is shown with its raw code.
 		/// </summary>
-		private void ThrowError(int hr, ref string error)
+		private void GetErrorText(int hr, ref string error)
 		{
 			string str;
 			switch (hr)

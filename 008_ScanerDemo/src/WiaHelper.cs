@@ -372,7 +372,7 @@ namespace ScanerDemo
 				throw new CommonException("SXC_WIAGetOpticalXRes", "Can't retrieve optical X resolution");
 		}
 		
-		public void SetOpticalYRes(out int val)
+		public void GetOpticalYRes(out int val)
 		{
 			if(m_object == 0)
 				throw new EmptyWIAObjectException();
