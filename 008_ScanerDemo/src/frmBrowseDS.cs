@@ -329,17 +329,15 @@ namespace ScanerDemo
     	try{
       	// Any value other than -1 is used directly as the index, e.g. ShowData(0) shows the first
       	// source whatever is selected.
-      	int num = (selected==-1)? cmbDS.SelectedIndex : selected;
-      	txtManufactureName.Text = new string(m_DSData[num].Manufacturer);
-      	txtProdFamily.Text = new string(m_DSData[num].ProductFamily);
-      	txtProdName.Text = new string(m_DSData[num].ProductName);
+      	int index = (selected==-1)? cmbDS.SelectedIndex : selected;
+      	txtManufactureName.Text = new string(m_DSData[index].Manufacturer);
+      	txtProdFamily.Text = new string(m_DSData[index].ProductFamily);
+      	txtProdName.Text = new string(m_DSData[index].ProductName);
       	// Shown as "major.minor"; MajorNum 2 and MinorNum 1 give "2.1".
-      	string text1 = string.Format("{0}.{1}",m_DSData[num].Version.MajorNum,m_DSData[num].Version.MinorNum);
-      	txtSoftVer.Text = text1;
-      	txtSoftInfo.Text = new string(m_DSData[num].Version.Info);
-      	string text2 = string.Format("{0}.{1}",m_DSData[num].ProtocolMajor,m_DSData[num].ProtocolMinor);
-      	txtProtoVer.Text = text2;
-      	txtDSUI.Text = m_DSData[num].Id.ToString();
+      	txtSoftVer.Text = string.Format("{0}.{1}",m_DSData[index].Version.MajorNum,m_DSData[index].Version.MinorNum);
+      	txtSoftInfo.Text = new string(m_DSData[index].Version.Info);
+      	txtProtoVer.Text = string.Format("{0}.{1}",m_DSData[index].ProtocolMajor,m_DSData[index].ProtocolMinor);
+      	txtDSUI.Text = m_DSData[index].Id.ToString();
       	}catch(System.Exception ex){
       		Common.ErrorBox(this,ex.Message);
     	}
@@ -353,8 +351,7 @@ namespace ScanerDemo
     {
     	try{
       	int index = cmbDS.SelectedIndex;
-      	string text1 = string.Format("Selecting device # {0}\nProduct Family name is: {1}",index,new string(m_DSData[index].ProductFamily));
-      	Common.InfoBox(this,text1);
+      	Common.InfoBox(this,string.Format("Selecting device # {0}\nProduct Family name is: {1}",index,new string(m_DSData[index].ProductFamily)));
       	// Passed by reference to the array element itself, so any change the helper makes is kept
       	// in m_DSData.
       	m_helper.SelectSourceByID(ref m_DSData[index]);
