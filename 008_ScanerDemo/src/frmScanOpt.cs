@@ -566,29 +566,29 @@ namespace ScanerDemo
 		/// Each bits value is a distinct power of two, so the mask test treats them independently.
 		/// Array order sets the order of the combo items.
 		/// </summary>
-		private UnitsInfo[] m_UnitsData = new UnitsInfo[] {new UnitsInfo(1, "Inches"),
-															 new UnitsInfo(2, "Centimeters"),
-															 new UnitsInfo(4, "Picas"),
-															 new UnitsInfo(8, "Points"),
-															 new UnitsInfo(16, "Twips"),
-															 new UnitsInfo(32, "Pixels")};
+		private UnitsInfo[] m_UnitsData = new UnitsInfo[] {new UnitsInfo(Twain_Def.UNITS_INCHES, "Inches"),
+															 new UnitsInfo(Twain_Def.UNITS_CENTIMETERS, "Centimeters"),
+															 new UnitsInfo(Twain_Def.UNITS_PICAS, "Picas"),
+															 new UnitsInfo(Twain_Def.UNITS_POINTS, "Points"),
+															 new UnitsInfo(Twain_Def.UNITS_TWIPS, "Twips"),
+															 new UnitsInfo(Twain_Def.UNITS_PIXELS, "Pixels")};
 
-		private UnitsInfo[] m_PixelTypeData = new UnitsInfo[] {new UnitsInfo(1, "Black & White"),
-																 new UnitsInfo(2, "Gray"),
-																 new UnitsInfo(4, "RGB"),
-																 new UnitsInfo(8, "Palette")};
+		private UnitsInfo[] m_PixelTypeData = new UnitsInfo[] {new UnitsInfo(Twain_Def.PT_BW, "Black & White"),
+																 new UnitsInfo(Twain_Def.PT_GRAY, "Gray"),
+																 new UnitsInfo(Twain_Def.PT_RGB, "RGB"),
+																 new UnitsInfo(Twain_Def.PT_PALETTE, "Palette")};
 
 		/// <summary>
 		/// bits holds a flag, not a bit count: flag 32 is shown as "24 bpp" and 64 as "32 bpp". Keep
 		/// these pairs in step with the masks the helper returns.
 		/// </summary>
-		private UnitsInfo[] m_BppData = new UnitsInfo[] {new UnitsInfo(1, "1 bpp"),
-														   new UnitsInfo(2, "2 bpp"),
-														   new UnitsInfo(4, "4 bpp"),
-														   new UnitsInfo(8, "8 bpp"),
-														   new UnitsInfo(16, "16 bpp"),
-														   new UnitsInfo(32, "24 bpp"),
-														   new UnitsInfo(64, "32 bpp")};
+		private UnitsInfo[] m_BppData = new UnitsInfo[] {new UnitsInfo(Twain_Def.BITS_1, "1 bpp"),
+														   new UnitsInfo(Twain_Def.BITS_2, "2 bpp"),
+														   new UnitsInfo(Twain_Def.BITS_4, "4 bpp"),
+														   new UnitsInfo(Twain_Def.BITS_8, "8 bpp"),
+														   new UnitsInfo(Twain_Def.BITS_16, "16 bpp"),
+														   new UnitsInfo(Twain_Def.BITS_24, "24 bpp"),
+														   new UnitsInfo(Twain_Def.BITS_32, "32 bpp")};
 
 		private const string NotDefined = "N/D";
 
@@ -670,11 +670,11 @@ namespace ScanerDemo
 
 		private void LoadUnits()
 		{
-			int value, supported, current;
+			int value, supported, defValue;
 			try
 			{
 				cmbUnits.Items.Clear();
-				m_helper.GetUnits(out supported, out value, out current);
+				m_helper.GetUnits(out supported, out value, out defValue);
 				FillCombo(cmbUnits, m_UnitsData, supported, value);
 			}
 			catch (Exception)
@@ -730,16 +730,16 @@ namespace ScanerDemo
 			float maxValue, minValue, defValue, curValue;
 			try
 			{
-				m_helper.GetXResolutionInfo(out curValue, out defValue, out minValue, out maxValue);
-				txtXRes.Text = minValue.ToString();
+				m_helper.GetXResolutionInfo(out minValue, out maxValue, out curValue, out defValue);
+				txtXRes.Text = curValue.ToString();
 			}
 			catch (Exception)
 			{
 			}
 			try
 			{
-				m_helper.GetYResolutionInfo(out curValue, out defValue, out minValue, out maxValue);
-				txtYRes.Text = minValue.ToString();
+				m_helper.GetYResolutionInfo(out minValue, out maxValue, out curValue, out defValue);
+				txtYRes.Text = curValue.ToString();
 			}
 			catch (Exception)
 			{
@@ -765,11 +765,11 @@ namespace ScanerDemo
 
 		private void LoadPixelType()
 		{
-			int value, supported, current;
+			int value, supported, defValue;
 			try
 			{
 				cmbPixType.Items.Clear();
-				m_helper.GetPixelTypeInfo(out supported, out value, out current);
+				m_helper.GetPixelTypeInfo(out supported, out value, out defValue);
 				FillCombo(cmbPixType, m_PixelTypeData, supported, value);
 			}
 			catch (Exception)
@@ -779,11 +779,11 @@ namespace ScanerDemo
 
 		private void LoadBpp()
 		{
-			int value, supported, current;
+			int value, supported, defValue;
 			try
 			{
 				cmbBitDepth.Items.Clear();
-				m_helper.GetBitsDepth(out supported, out value, out current);
+				m_helper.GetBitsDepth(out supported, out value, out defValue);
 				FillCombo(cmbBitDepth, m_BppData, supported, value);
 			}
 			catch (Exception)
