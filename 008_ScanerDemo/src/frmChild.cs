@@ -293,7 +293,7 @@ namespace ScanerDemo
 				int height;
 				int ppalsize, stride;
 				IntPtr ppal, scan0;
-				int PageHandle, nPage, nImgIdx;
+				int hOldObject, nPage, nImgIdx;
 				int width;
 
 				filename = saveDlg.FileName;
@@ -322,9 +322,8 @@ namespace ScanerDemo
 				GetBitmapInfo(m_BitmapData, m_DataSize, out width, out height, out format, out ppal, out ppalsize, out stride, out scan0, out bmih);
 
 				//Create the page for our image.
-				nPage = 0;
 				// A US Letter page of 612 x 792 points.
-				errcode = (int)TALNONEX_Funcs.PXC_AddPage(pdf, I2L(8.5), I2L(11), out nPage);
+				errcode = TALNONEX_Funcs.PXC_AddPage(pdf, I2L(8.5), I2L(11), out nPage);
 				if (IS_DS_FAILED(errcode))
 				{
 					Common.ErrorBox(this, "Can't create page object!");
@@ -338,17 +337,16 @@ namespace ScanerDemo
 				//create DDB image
 				hbmimage = CreateDIBitmap(hdc, m_BitmapData, 4, new IntPtr(m_BitmapData.ToInt64() + bmih.biSize + ppalsize), m_BitmapData, 0);
 				//select and add image into dc
-				PageHandle = SelectObject(hdcImage, hbmimage);
+				hOldObject = SelectObject(hdcImage, hbmimage);
 				//Add image to the page into document scope
-				nImgIdx = 0;
-				errcode = (int)TALNONEX_Funcs.PXC_AddImageFromHBITMAP(pdf, new IntPtr(hbmimage), ppal, out nImgIdx);
+				errcode = TALNONEX_Funcs.PXC_AddImageFromHBITMAP(pdf, new IntPtr(hbmimage), ppal, out nImgIdx);
 
 				//Error checking in case we haven't passed a valid Bitmap object!
 				//Once successful, release the initial created image and destroy the device context.
 				if (IS_DS_FAILED(errcode))
 				{
 					//Release DC before exit on error
-					SelectObject(hdcImage, PageHandle);
+					SelectObject(hdcImage, hOldObject);
 					// The DC is deleted only after its original object has been selected back.
 					DeleteDC(hdcImage);
 					ReleaseDC(this.pictureBox.Handle.ToInt32(), hdc);
@@ -356,15 +354,13 @@ namespace ScanerDemo
 					Common.ErrorBox(this, "Can't add image!");
 					return (false);
 				}
-				PageWidth = 0;
-				PageHeight = 0;
-				errcode = (int)TALNONEX_Funcs.PXC_GetImageDimension(pdf, nImgIdx, out PageWidth, out PageHeight);
+				errcode = TALNONEX_Funcs.PXC_GetImageDimension(pdf, nImgIdx, out PageWidth, out PageHeight);
 				//Insert image to page and write document to a file
-				errcode = (int)TALNONEX_Funcs.PXC_PlaceImage(nPage, nImgIdx, 0, PageHeight, PageWidth, PageHeight);
+				errcode = TALNONEX_Funcs.PXC_PlaceImage(nPage, nImgIdx, 0, PageHeight, PageWidth, PageHeight);
 				//So we can see the image in a viewer - next line!
-				errcode = (int)TALNONEX_Funcs.PXC_WriteDocumentA(pdf, filename);
+				errcode = TALNONEX_Funcs.PXC_WriteDocumentA(pdf, filename);
 				//Release dc
-				SelectObject(hdcImage, PageHandle);
+				SelectObject(hdcImage, hOldObject);
 				DeleteDC(hdcImage);
 				ReleaseDC(this.pictureBox.Handle.ToInt32(), hdc);
 				TALNONEX_Funcs.PXC_ReleaseDocument(pdf);
