@@ -95,7 +95,7 @@ namespace ScanerDemo
 				//订阅Scaner事件
 				m_helper.ScanerMsg += new ScanerCallbackManager.ScanerCallbackEventHandler( 	OnScan );
 			}
-			catch (Exception e)
+			catch (Exception)
 			{
 				// A bare throw keeps the original stack trace, so the caller sees the error
 				// exactly as TwainHelper raised it.
@@ -140,7 +140,7 @@ namespace ScanerDemo
 				frmBrowseDS dlg = new frmBrowseDS( m_helper );
 				dlg.ShowDialog( m_parent );	
 			}
-			catch (Exception e)
+			catch (Exception)
 			{
 				throw;
 			}
@@ -161,7 +161,7 @@ namespace ScanerDemo
 				//传递父窗体
 				m_helper.Scan( m_parent, true );
 			}
-			catch (Exception ex)
+			catch (Exception)
 			{
 				throw;
 			}
@@ -181,7 +181,7 @@ namespace ScanerDemo
 				// and OnScan, not as a return value.
 				m_helper.Scan( m_parent, false );
 			}
-			catch (Exception ex)
+			catch (Exception)
 			{
 				throw;
 			}
@@ -233,7 +233,7 @@ namespace ScanerDemo
 				m_helper.GetNumberOfSources( out Num );
 				Common.InfoBox( m_parent, "Total numbers of TWAIN sources are: " + Num );
 			}
-			catch (Exception e)
+			catch (Exception)
 			{
 				throw;
 			}
