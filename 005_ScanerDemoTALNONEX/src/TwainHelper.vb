@@ -886,13 +886,13 @@ Public Class TwainHelper
         End If
 
         Dim err As String = ""
-        DescribeError(hr, err)
+        GetErrorText(hr, err)
         Me.AddLog(err)
 
         Return False
 
     End Function
-    Public Sub DescribeError(ByVal hr As Integer, ByRef err As String)
+    Public Sub GetErrorText(ByVal hr As Integer, ByRef err As String)
         ' Only the codes -1 to -12 have a description. Any other code is logged with its number,
         ' so -13 gives "Unknown Error (code: -13)".
         Select Case hr
