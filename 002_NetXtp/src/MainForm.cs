@@ -61,7 +61,7 @@ namespace NetXtp
 		[DllImport("user32.dll")]
 		private static extern int GetSystemMenu(int hwnd, int bRevert);
 		[DllImport("user32.dll")]
-		private static extern int AppendMenu(int hMenu, int Flagsw, int IDNewItem, string lpNewItem);
+		private static extern int AppendMenu(int hMenu, int wFlags, int IDNewItem, string lpNewItem);
 
 		/// <summary>
 		/// Matches the FTP radio button that MainForm_Load checks.
@@ -82,16 +82,16 @@ namespace NetXtp
 
 			// Extend the System Menu under the application
 
-			int m_iMnu, m_iMnuReturn;
+			int hSysMenu;
 			// With bRevert 0, GetSystemMenu returns the window's own system menu so that items can
 			// be appended to it.
-			m_iMnu = GetSystemMenu(this.Handle.ToInt32(), 0);
+			hSysMenu = GetSystemMenu(this.Handle.ToInt32(), 0);
 
 			// This entry has no text and command id 0; it is appended just before the About item.
-			m_iMnuReturn = AppendMenu(m_iMnu, 0x0A00, 0, null);
+			AppendMenu(hSysMenu, 0x0A00, 0, null);
 			// 666 is the command id that WndProc matches to open the About dialog. Keep the two
 			// values in step.
-			m_iMnuReturn = AppendMenu(m_iMnu, 0x0000, 666, "About...");
+			AppendMenu(hSysMenu, 0x0000, 666, "About...");
 		}
 
 		/// <summary>
@@ -911,7 +911,6 @@ namespace NetXtp
 				String str = "";
 				Bytes2StringA( ref str, lpsz );
 				lblStatus.Text += str;
-				lpsz = null;
 			}
 			else if( 0 == nRet )
 				lblStatus.Text += "OK";
