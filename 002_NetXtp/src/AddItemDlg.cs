@@ -13,12 +13,12 @@ namespace NetXtp
 		private System.Windows.Forms.Button btnOK;
 		private System.Windows.Forms.Button btnCancel;
 
-		// caption1 and caption2 label the name and the value boxes.
-		public AddItemDlg(string caption1, string caption2)
+		// nameCaption and valueCaption label the name and the value boxes.
+		public AddItemDlg(string nameCaption, string valueCaption)
 		{
 			InitializeComponent();
-			lblName.Text = caption1 + ":";
-			lblValue.Text = caption2 + ":";
+			lblName.Text = nameCaption + ":";
+			lblValue.Text = valueCaption + ":";
 		}
 
 		// Read after ShowDialog returns OK.
