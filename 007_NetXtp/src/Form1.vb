@@ -2,7 +2,7 @@ Imports System.Runtime.InteropServices
 Public Class Form1
 
     Private Declare Function GetSystemMenu Lib "user32.dll" (ByVal hwnd As Integer, ByVal bRevert As Integer) As Integer
-    Private Declare Function AppendMenu Lib "user32.dll" (ByVal hMenu As Integer, ByVal Flagsw As Integer, ByVal IDNewItem As Integer, ByVal lpNewItem As String) As Integer
+    Private Declare Function AppendMenu Lib "user32.dll" (ByVal hMenu As Integer, ByVal wFlags As Integer, ByVal IDNewItem As Integer, ByVal lpNewItem As String) As Integer
 
     Public Sub New()
         MyBase.New()
@@ -26,8 +26,8 @@ Public Class Form1
         MyBase.WndProc(m)
         If m.Msg = &H112 Then     ' WM_SYSCOMMAND
             If (m.WParam.ToInt32 = &H29A) Then
-                Dim frmAbterZwei As New frmAbout
-                frmAbterZwei.ShowDialog(Me)
+                Dim dlg As New frmAbout
+                dlg.ShowDialog(Me)
             End If
         End If
     End Sub
@@ -221,7 +221,7 @@ Public Class Form1
             'Passive mode
             If chkPassiveMode.Checked Then
                 ' Bit 1 of the flags passed to NXC_xTP_Send; it is set only for FTP.
-                lFlags = lFlags Or 1
+                lFlags = lFlags Or NetLib.NXC_xTPSendFlags.SFlag_FTP_PassiveMode
             End If
         End If
 
@@ -292,7 +292,6 @@ UL_RET:
             sTemp = ""
             Bytes2StringA(sTemp, arr)
             lblStatus.Text = lblStatus.Text & sTemp
-            arr = Nothing
         Else
             If nErr = 0 Then
                 lblStatus.Text = lblStatus.Text & "OK"
@@ -319,7 +318,7 @@ UL_RET:
         ShowDefProxySettings(Not chkUseDefProxySet.Checked)
     End Sub
 
-    Private Sub MainForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) _
+    Private Sub Form1_Load(ByVal sender As Object, ByVal e As System.EventArgs) _
         Handles MyBase.Load
         ' This is set before rdoFTP so that ShowProxyServer sees it. Checking rdoFTP raises
         ' CheckedChanged, which sets m_nType and the enabled state of the controls.
