@@ -9,12 +9,12 @@ Public Class AddItemDlg
     Friend WithEvents btnOK As System.Windows.Forms.Button
     Friend WithEvents btnCancel As System.Windows.Forms.Button
 
-    ' caption1 and caption2 label the name and the value boxes.
-    Public Sub New(ByVal caption1 As String, ByVal caption2 As String)
+    ' nameCaption and valueCaption label the name and the value boxes.
+    Public Sub New(ByVal nameCaption As String, ByVal valueCaption As String)
         MyBase.New()
         InitializeComponent()
-        lblName.Text = caption1 & ":"
-        lblValue.Text = caption2 & ":"
+        lblName.Text = nameCaption & ":"
+        lblValue.Text = valueCaption & ":"
     End Sub
 
     ' Read after ShowDialog returns OK.
