@@ -80,10 +80,8 @@ Public Class ex_strokes
         Dim caps() As TALNONEX_Funcs.PXC_LineCap
         Dim names() As String
         Dim ind As Integer
-        Dim dy As Double
         x = PW / 2
         y = PH - I2L(3)
-        dy = I2L(1.5)
 
         PXC_SetLineWidth(page, P2L(20))
         PXC_SetStrokeColor(page, black)
@@ -162,11 +160,9 @@ Public Class ex_strokes
         Dim x, y As Double
         Dim names() As String
         Dim ind As Integer
-        Dim dy As Double
 
         x = PW / 2 - I2L(2)
         y = PH - I2L(7.7)
-        dy = I2L(1.5)
 
         PXC_SetLineWidth(page, P2L(15))
         PXC_SetStrokeColor(page, black)
@@ -198,7 +194,7 @@ Public Class ex_strokes
 
     Public Shared Sub Ex_Stroke7(ByVal pdf As Integer, ByVal page As Integer)
 
-        Dim x, y, ellWidth, ellHeight, xInset, yInset As Double
+        Dim x, y, ellWidth, ellHeight, yInset As Double
         Dim it, greyRange As Integer
         Dim bound As TALNONEX_Funcs.PXC_RectF
         Dim numSteps As Integer
@@ -211,7 +207,6 @@ Public Class ex_strokes
         ' byte CByte needs.
         numSteps = 255
         greyRange = CInt(255.0 / numSteps)
-        xInset = (ellWidth / ellHeight)
         ' Each side moves in by this much per step, so after 255 steps the square has shrunk by
         ' 255/510 of its width on each side, which brings it almost to its centre.
         yInset = ellWidth / (2 * numSteps)
@@ -246,9 +241,6 @@ Public Class ex_strokes
         Dim bound As TALNONEX_Funcs.PXC_RectF
         Dim ellWidth, ellHeight As Double
         Dim pattern As Integer
-
-        errc = 0
-        image = errc
 
         ' If the image fails to load, this example is left off the page and the caller still
         ' returns 0. The relative path depends on the process's working directory.
@@ -311,11 +303,7 @@ Public Class ex_strokes
     End Function
     Public Shared Function Ex_Stroke(ByVal pdf As Integer) As Integer
 
-        Dim err As Integer = 0
-
-        err = Ex_Stroke_P1(pdf)
-
-        Return err
+        Return Ex_Stroke_P1(pdf)
     End Function
 
 End Class
