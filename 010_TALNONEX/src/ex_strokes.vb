@@ -194,41 +194,41 @@ Public Class ex_strokes
 
     Public Shared Sub Ex_Stroke7(ByVal pdf As Integer, ByVal page As Integer)
 
-        Dim x, y, ellWidth, ellHeight, yInset As Double
-        Dim it, greyRange As Integer
+        Dim x, y, width, height, inset As Double
+        Dim it, greyStep As Integer
         Dim bound As TALNONEX_Funcs.PXC_RectF
         Dim numSteps As Integer
 
         x = I2L(2.5)
         y = PH - I2L(9.4)
-        ellWidth = I2L(1.5)
-        ellHeight = I2L(1.5)
-        ' With 255 steps, greyRange works out to 1, so the grey runs 0 to 254 and always fits the
+        width = I2L(1.5)
+        height = I2L(1.5)
+        ' With 255 steps, greyStep works out to 1, so the grey runs 0 to 254 and always fits the
         ' byte CByte needs.
         numSteps = 255
-        greyRange = CInt(255.0 / numSteps)
+        greyStep = CInt(255.0 / numSteps)
         ' Each side moves in by this much per step, so after 255 steps the square has shrunk by
         ' 255/510 of its width on each side, which brings it almost to its centre.
-        yInset = ellWidth / (2 * numSteps)
+        inset = width / (2 * numSteps)
 
         PXC_SetLineWidth(page, P2L(1))
 
         With bound
-            .left = x - ellWidth / 2
-            .top = y + ellHeight / 2
-            .right = x + ellWidth / 2
-            .bottom = y - ellHeight / 2
+            .left = x - width / 2
+            .top = y + height / 2
+            .right = x + width / 2
+            .bottom = y - height / 2
         End With
 
         ' Each square is closed and stroked on its own, so each step keeps its own grey.
         For it = 0 To numSteps - 1
-            PXC_SetStrokeGray(page, CByte(it * greyRange))
+            PXC_SetStrokeGray(page, CByte(it * greyStep))
             PXC_Rect(page, bound.left, bound.top, bound.right, bound.bottom)
             PXC_StrokePath(page, True)
-            bound.left += yInset
-            bound.right -= yInset
-            bound.top -= yInset
-            bound.bottom += yInset
+            bound.left += inset
+            bound.right -= inset
+            bound.top -= inset
+            bound.bottom += inset
         Next it
 
         Title(pdf, page, x, y - P2L(65), "SetStrokeGray", P2L(15))
