@@ -47,13 +47,13 @@ Public Class ex_dur
     ''' </summary>
     Public Shared Function Ex_Dur_Pn(ByVal pdf As Integer) As Integer
 
-        Dim PE_R As Double = Common.I2L(2.5), PE_X As Double = Common.I2L(2.5)
+        Dim dialX As Double = Common.I2L(2.5), dialY As Double = Common.I2L(2.5)
 
         Dim s As Double = 6.0
         Dim pageID As Integer = 0
         Dim page As Integer
         Dim ret As Integer = 0
-        Dim bottomBound As Double = Common.I2L(2.0)
+        Dim radius As Double = Common.I2L(2.0)
         Dim center As PXC_PointF
         center.x = 0.0 : center.y = 0.0
         Dim angle As Double = 90.0
@@ -69,12 +69,12 @@ Public Class ex_dur
 
             PXC_SetLineWidth(page, P2L(1.0))
             ' The origin moves to the dial centre before rotating, so the hand drawn from (0,0) to
-            ' (bottomBound,0) points along the current angle.
-            PXC_CS_Translate(page, PE_R, PE_X)
+            ' (radius,0) points along the current angle.
+            PXC_CS_Translate(page, dialX, dialY)
             PXC_CS_Rotate(page, angle)
-            PXC_Circle(page, center, bottomBound)
+            PXC_Circle(page, center, radius)
             PXC_MoveTo(page, 0.0, 0.0)
-            PXC_LineTo(page, bottomBound, 0.0)
+            PXC_LineTo(page, radius, 0.0)
 
             PXC_StrokePath(page, False)
             ' Only these pages get a duration; the first page has none.
