@@ -48,13 +48,13 @@ namespace TALNONEX
         /// </summary>
         public static int Ex_Dur_Pn(int pdf)
         {
-            double PE_R = Common.I2L(2.5), PE_X = Common.I2L(2.5);
+            double dialX = Common.I2L(2.5), dialY = Common.I2L(2.5);
 
             double s = 6.0;
             int pageID = 0;
             int page;
             int ret = 0;
-            double bottomBound = Common.I2L(2.0);
+            double radius = Common.I2L(2.0);
             PXC_PointF center;
             center.x = 0.0; center.y = 0.0;
             double angle = 90.0;
@@ -69,12 +69,12 @@ namespace TALNONEX
 
                 PXC_SetLineWidth(page, P2L(1.0));
                 // The origin moves to the dial centre before rotating, so the hand drawn from (0,0) to
-                // (bottomBound,0) points along the current angle.
-                PXC_CS_Translate(page, PE_R, PE_X);
+                // (radius,0) points along the current angle.
+                PXC_CS_Translate(page, dialX, dialY);
                 PXC_CS_Rotate(page, angle);
-                PXC_Circle(page, center, bottomBound);
+                PXC_Circle(page, center, radius);
                 PXC_MoveTo(page, 0.0, 0.0);
-                PXC_LineTo(page, bottomBound, 0.0);
+                PXC_LineTo(page, radius, 0.0);
 
                 PXC_StrokePath(page, false);
                 // Only these pages get a duration; the first page has none.
