@@ -80,10 +80,8 @@ Public Class ex_strokes
         Dim caps() As TALNONEX_Funcs.PXC_LineCap
         Dim names() As String
         Dim ind As Integer
-        Dim dy As Double
         x = PW / 2
         y = PH - I2L(3)
-        dy = I2L(1.5)
 
         PXC_SetLineWidth(page, P2L(20))
         PXC_SetStrokeColor(page, black)
@@ -162,11 +160,9 @@ Public Class ex_strokes
         Dim x, y As Double
         Dim names() As String
         Dim ind As Integer
-        Dim dy As Double
 
         x = PW / 2 - I2L(2)
         y = PH - I2L(7.7)
-        dy = I2L(1.5)
 
         PXC_SetLineWidth(page, P2L(15))
         PXC_SetStrokeColor(page, black)
@@ -198,42 +194,41 @@ Public Class ex_strokes
 
     Public Shared Sub Ex_Stroke7(ByVal pdf As Integer, ByVal page As Integer)
 
-        Dim x, y, ellWidth, ellHeight, xInset, yInset As Double
-        Dim it, greyRange As Integer
+        Dim x, y, width, height, inset As Double
+        Dim it, greyStep As Integer
         Dim bound As TALNONEX_Funcs.PXC_RectF
         Dim numSteps As Integer
 
         x = I2L(2.5)
         y = PH - I2L(9.4)
-        ellWidth = I2L(1.5)
-        ellHeight = I2L(1.5)
-        ' With 255 steps, greyRange works out to 1, so the grey runs 0 to 254 and always fits the
+        width = I2L(1.5)
+        height = I2L(1.5)
+        ' With 255 steps, greyStep works out to 1, so the grey runs 0 to 254 and always fits the
         ' byte CByte needs.
         numSteps = 255
-        greyRange = CInt(255.0 / numSteps)
-        xInset = (ellWidth / ellHeight)
+        greyStep = CInt(255.0 / numSteps)
         ' Each side moves in by this much per step, so after 255 steps the square has shrunk by
         ' 255/510 of its width on each side, which brings it almost to its centre.
-        yInset = ellWidth / (2 * numSteps)
+        inset = width / (2 * numSteps)
 
         PXC_SetLineWidth(page, P2L(1))
 
         With bound
-            .left = x - ellWidth / 2
-            .top = y + ellHeight / 2
-            .right = x + ellWidth / 2
-            .bottom = y - ellHeight / 2
+            .left = x - width / 2
+            .top = y + height / 2
+            .right = x + width / 2
+            .bottom = y - height / 2
         End With
 
         ' Each square is closed and stroked on its own, so each step keeps its own grey.
         For it = 0 To numSteps - 1
-            PXC_SetStrokeGray(page, CByte(it * greyRange))
+            PXC_SetStrokeGray(page, CByte(it * greyStep))
             PXC_Rect(page, bound.left, bound.top, bound.right, bound.bottom)
             PXC_StrokePath(page, True)
-            bound.left += yInset
-            bound.right -= yInset
-            bound.top -= yInset
-            bound.bottom += yInset
+            bound.left += inset
+            bound.right -= inset
+            bound.top -= inset
+            bound.bottom += inset
         Next it
 
         Title(pdf, page, x, y - P2L(65), "SetStrokeGray", P2L(15))
@@ -246,9 +241,6 @@ Public Class ex_strokes
         Dim bound As TALNONEX_Funcs.PXC_RectF
         Dim ellWidth, ellHeight As Double
         Dim pattern As Integer
-
-        errc = 0
-        image = errc
 
         ' If the image fails to load, this example is left off the page and the caller still
         ' returns 0. The relative path depends on the process's working directory.
@@ -311,11 +303,7 @@ Public Class ex_strokes
     End Function
     Public Shared Function Ex_Stroke(ByVal pdf As Integer) As Integer
 
-        Dim err As Integer = 0
-
-        err = Ex_Stroke_P1(pdf)
-
-        Return err
+        Return Ex_Stroke_P1(pdf)
     End Function
 
 End Class
