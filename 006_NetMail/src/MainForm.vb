@@ -1,5 +1,5 @@
 Imports System.Runtime.InteropServices
-Imports NetLib
+Imports NetMail.NetLib
 
 Public Class MainForm
 
