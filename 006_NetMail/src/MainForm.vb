@@ -88,10 +88,8 @@ Public Class MainForm
     Private Function DoSendEmail() As Integer
         Dim hMail As Integer, nRet As Integer
         Dim info As New NXC_SMTPInfoA
-        Dim tmp As New NXC_SMTPInfoA
         Dim nFlags As Integer
 
-        info = tmp
         With info
             .dwSize = Marshal.SizeOf(info)
             ' ReDim x(256) allocates 257 zero-filled bytes. For a client send these fields stay
@@ -185,7 +183,6 @@ Public Class MainForm
             Dim str As String = ""
             Bytes2StringA(str, buf)
             sStatus = sStatus + str
-            buf = Nothing
         Else
             sStatus = sStatus + "OK"
         End If
