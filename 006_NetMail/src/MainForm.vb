@@ -104,17 +104,17 @@ Public Class MainForm
                 If chkReqAuth.Checked Then
                     ' Flag bit 1 asks for login with the user and password below. Bit 2 asks for
                     ' secure authentication.
-                    .nFlags = .nFlags Or 1
+                    .nFlags = .nFlags Or NXC_MailFlags.Flags_NeedAuth
                     String2BytesA(.szUser, txtAccountName.Text)
                     String2BytesA(.szPassword, txtPassword.Text)
                 End If
-                If chkReqAuth.Checked AndAlso chkLogonSecure.Checked Then .nFlags = .nFlags Or 2
+                If chkReqAuth.Checked AndAlso chkLogonSecure.Checked Then .nFlags = .nFlags Or NXC_MailFlags.Flags_NeedTLS
             End If
         End With
 
         nRet = NXC_Mail_Init(hMail, m_nTypeEmail, info)
         ' Init failed, so there is no handle to free.
-        If nRet <> 0 Then
+        If nRet <> S_OK Then
             Return nRet
         End If
 
@@ -125,32 +125,32 @@ Public Class MainForm
 
         ' nRet is already 0 from Init, so an empty From field does not block the later steps. Each
         ' step runs only if all earlier ones succeeded.
-        If nRet = 0 And txtTo.Text.Length > 0 Then
+        If nRet = S_OK And txtTo.Text.Length > 0 Then
             nRet = NXC_Mail_SetRecipientsA(hMail, NXC_MailRecipient.Recipient_To, txtTo.Text)
         End If
 
-        If nRet = 0 And txtCC.Text.Length > 0 Then
+        If nRet = S_OK And txtCC.Text.Length > 0 Then
             nRet = NXC_Mail_SetRecipientsA(hMail, NXC_MailRecipient.Recipient_Cc, txtCC.Text)
         End If
 
-        If nRet = 0 And txtBCC.Text.Length > 0 Then
+        If nRet = S_OK And txtBCC.Text.Length > 0 Then
             nRet = NXC_Mail_SetRecipientsA(hMail, NXC_MailRecipient.Recipient_BCc, txtBCC.Text)
         End If
 
-        If nRet = 0 And txtSubj.Text.Length > 0 Then
+        If nRet = S_OK And txtSubj.Text.Length > 0 Then
             nRet = NXC_Mail_SetSubjectA(hMail, txtSubj.Text)
         End If
 
-        If nRet = 0 And txtContent.Text.Length > 0 Then
+        If nRet = S_OK And txtContent.Text.Length > 0 Then
             nRet = NXC_Mail_SetContentA(hMail, txtContent.Text)
         End If
 
-        If nRet = 0 And txtFile.Text.Length > 0 Then
+        If nRet = S_OK And txtFile.Text.Length > 0 Then
             nRet = NXC_Mail_AddAttachmentA(hMail, txtFile.Text, "", "")
         End If
 
         ' The first failing setter's code is returned after the handle is freed.
-        If nRet <> 0 Then
+        If nRet <> S_OK Then
             NXC_Mail_Free(hMail)
             Return nRet
         End If
@@ -158,7 +158,7 @@ Public Class MainForm
         nFlags = 0
         If m_nTypeEmail = NXC_MailType.MailType_Client AndAlso chkShowClientDlg.Checked Then
             ' Flag bit 8 shows the client's dialog and is only used for the default client.
-            nFlags = nFlags Or 8
+            nFlags = nFlags Or NXC_MailSendFlags.SFlag_MAPI_SendDialog
         End If
         nRet = NXC_Mail_Send(hMail, nFlags)
         ' The handle is freed whether or not the send succeeded.
