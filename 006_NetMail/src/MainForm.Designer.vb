@@ -8,7 +8,7 @@ Partial Class MainForm
     Friend WithEvents grpStatus As System.Windows.Forms.GroupBox
     Friend WithEvents lblStatus As System.Windows.Forms.Label
     Friend WithEvents grpMailInfo As System.Windows.Forms.GroupBox
-    Friend WithEvents btnBowse As System.Windows.Forms.Button
+    Friend WithEvents btnBrowse As System.Windows.Forms.Button
     Friend WithEvents txtFile As System.Windows.Forms.TextBox
     Friend WithEvents lblFile As System.Windows.Forms.Label
     Friend WithEvents txtContent As System.Windows.Forms.TextBox
@@ -61,7 +61,7 @@ Partial Class MainForm
         Me.grpStatus = New System.Windows.Forms.GroupBox
         Me.lblStatus = New System.Windows.Forms.Label
         Me.grpMailInfo = New System.Windows.Forms.GroupBox
-        Me.btnBowse = New System.Windows.Forms.Button
+        Me.btnBrowse = New System.Windows.Forms.Button
         Me.txtFile = New System.Windows.Forms.TextBox
         Me.lblFile = New System.Windows.Forms.Label
         Me.txtContent = New System.Windows.Forms.TextBox
@@ -138,7 +138,7 @@ Partial Class MainForm
         '
         'grpMailInfo
         '
-        Me.grpMailInfo.Controls.Add(Me.btnBowse)
+        Me.grpMailInfo.Controls.Add(Me.btnBrowse)
         Me.grpMailInfo.Controls.Add(Me.txtFile)
         Me.grpMailInfo.Controls.Add(Me.lblFile)
         Me.grpMailInfo.Controls.Add(Me.txtContent)
@@ -160,12 +160,12 @@ Partial Class MainForm
         Me.grpMailInfo.TabStop = False
         Me.grpMailInfo.Text = "E-mail information"
         '
-        'btnBowse
+        'btnBrowse
         '
-        Me.btnBowse.Location = New System.Drawing.Point(280, 208)
-        Me.btnBowse.Name = "btnBowse"
-        Me.btnBowse.TabIndex = 16
-        Me.btnBowse.Text = "Browse..."
+        Me.btnBrowse.Location = New System.Drawing.Point(280, 208)
+        Me.btnBrowse.Name = "btnBrowse"
+        Me.btnBrowse.TabIndex = 16
+        Me.btnBrowse.Text = "Browse..."
         '
         'txtFile
         '

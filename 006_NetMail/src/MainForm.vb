@@ -194,7 +194,7 @@ Public Class MainForm
         Me.Close()
     End Sub
 
-    Private Sub btnBowse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBowse.Click
+    Private Sub btnBrowse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBrowse.Click
         If openFileDlg.ShowDialog(Me) = DialogResult.OK Then
             txtFile.Text = openFileDlg.FileName
         End If
