@@ -673,7 +673,6 @@ namespace NetMail
 				string sText="";
 				this.Bytes2StringA(ref sText, pErr);
 				Res+=sText;
-				pErr = null;
 			}
 			else
 			{
