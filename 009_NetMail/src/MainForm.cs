@@ -37,7 +37,7 @@ namespace NetMail
 		private System.Windows.Forms.Label lblContent;
 		private System.Windows.Forms.TextBox txtFile;
 		private System.Windows.Forms.Label lblFile;
-		private System.Windows.Forms.Button btnBowse;
+		private System.Windows.Forms.Button btnBrowse;
 		private System.Windows.Forms.GroupBox grpStatus;
 		private System.Windows.Forms.Label lblStatus;
 		private System.Windows.Forms.Button btnSend;
@@ -100,7 +100,7 @@ namespace NetMail
 			this.chkShowClientDlg = new System.Windows.Forms.CheckBox();
 			this.rdoDefClient = new System.Windows.Forms.RadioButton();
 			this.grpMailInfo = new System.Windows.Forms.GroupBox();
-			this.btnBowse = new System.Windows.Forms.Button();
+			this.btnBrowse = new System.Windows.Forms.Button();
 			this.txtFile = new System.Windows.Forms.TextBox();
 			this.lblFile = new System.Windows.Forms.Label();
 			this.txtContent = new System.Windows.Forms.TextBox();
@@ -274,7 +274,7 @@ namespace NetMail
 			// grpMailInfo
 			// 
 			this.grpMailInfo.Controls.AddRange(new System.Windows.Forms.Control[] {
-			this.btnBowse,
+			this.btnBrowse,
 			this.txtFile,
 			this.lblFile,
 			this.txtContent,
@@ -296,13 +296,13 @@ namespace NetMail
 			this.grpMailInfo.TabStop = false;
 			this.grpMailInfo.Text = "E-mail information";
 			// 
-			// btnBowse
+			// btnBrowse
 			// 
-			this.btnBowse.Location = new System.Drawing.Point(280, 208);
-			this.btnBowse.Name = "btnBowse";
-			this.btnBowse.TabIndex = 16;
-			this.btnBowse.Text = "Browse...";
-			this.btnBowse.Click += new System.EventHandler(this.btnBowse_Click);
+			this.btnBrowse.Location = new System.Drawing.Point(280, 208);
+			this.btnBrowse.Name = "btnBrowse";
+			this.btnBrowse.TabIndex = 16;
+			this.btnBrowse.Text = "Browse...";
+			this.btnBrowse.Click += new System.EventHandler(this.btnBrowse_Click);
 			// 
 			// txtFile
 			// 
@@ -686,7 +686,7 @@ namespace NetMail
 			this.Close();
 		}
 
-		private void btnBowse_Click(object sender, System.EventArgs e)
+		private void btnBrowse_Click(object sender, System.EventArgs e)
 		{
 			// A cancelled dialog keeps the previous path.
 			if(DialogResult.OK==this.openFileDlg.ShowDialog(this))
