@@ -1,4 +1,4 @@
-// C# declarations of the native netlib30 library (mail and FTP/HTTP upload), after 006_NetMail/src/NetLib.vb, under the
+// C# declarations of the native netlib30 library (mail and FTP/HTTP upload), under the
 // names and forms the C# parts call; global namespace, compiled into 009 and 002 by a linked Compile item.
 using System;
 using System.Runtime.InteropServices;

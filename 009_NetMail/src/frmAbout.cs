@@ -1,5 +1,5 @@
-// C# translation of 005_ScanerDemoTALNONEX/src/frmAbout.vb + frmAbout.Designer.vb, in the global namespace:
-// the one frmAbout of the C# parts (001, 002, 003, 008, 009), compiled into each by a linked Compile item.
+// The one frmAbout of the C# parts (001, 002, 003, 008, 009, 012), in the global namespace,
+// compiled into each by a linked Compile item.
 using System;
 using System.Windows.Forms;
 
