@@ -7,13 +7,13 @@ using System.Runtime.InteropServices;
 namespace XCPro35Demo
 {
 	/// <summary>
-	/// The main window: picks one of the operations and opens its dialog. C# translation of the
-	/// VB demo's frmMain, holding the two operations whose dialogs this project has.
+	/// The main window: picks one of the operations and opens its dialog, holding the two
+	/// operations whose dialogs this project has.
 	/// </summary>
 	public class frmMain : System.Windows.Forms.Form
 	{
 		/// <summary>
-		/// Option number chosen by the radio buttons (3 or 4, as in the VB demo), and the key for
+		/// Option number chosen by the radio buttons (3 or 4), and the key for
 		/// btnNext_Click's switch. A new option needs a matching value in both places.
 		/// </summary>
 		private int m_Selected;
@@ -96,7 +96,7 @@ namespace XCPro35Demo
 			// optExtractPages
 			// 
 			// The handler is attached before Checked is set, so the first option is selected
-			// from the start, as the VB designer's WithEvents field does.
+			// from the start.
 			this.optExtractPages.CheckedChanged += new System.EventHandler(this.optExtractPages_CheckedChanged);
 			this.optExtractPages.Checked = true;
 			this.optExtractPages.Location = new System.Drawing.Point(8, 8);
