@@ -662,9 +662,6 @@ namespace XCPro35Demo
 				strPrefix = "IMG";
 
 			int fileNum = 1;
-			string strPrefix2 = this.txtImagePrefix.Text;
-			if(strPrefix2 == "")
-				strPrefix2 = "IMG";
 			int nSaveFmt = this.cmbFmtSave.SelectedIndex;
 
 
@@ -706,14 +703,14 @@ namespace XCPro35Demo
 						else
 							opt.bAppendToExisting = 0;
 						
-						res = XCPro35_Defs.PXCp_SaveDocImageIntoFileW(m_pdf, img, txtOutputPDF.Text + "\\" + strPrefix2 + fileNum.ToString() + m_strSaveFmtExt[nSaveFmt], ref opt);
+						res = XCPro35_Defs.PXCp_SaveDocImageIntoFileW(m_pdf, img, txtOutputPDF.Text + "\\" + strPrefix + fileNum.ToString() + m_strSaveFmtExt[nSaveFmt], ref opt);
 					}
 					else
 					{
 						int pgimg;
 						XCPro35_Defs.PXCp_GetDocImageAsXCPage(m_pdf, img, out pgimg);
 					
-						res = SaveViaImgXChange(ref imgx, pgimg, txtOutputPDF.Text + "\\" + strPrefix2 + fileNum.ToString() + m_strSaveFmtExt[nSaveFmt], !bMultypage);
+						res = SaveViaImgXChange(ref imgx, pgimg, txtOutputPDF.Text + "\\" + strPrefix + fileNum.ToString() + m_strSaveFmtExt[nSaveFmt], !bMultypage);
 					}
 
 					// Only images that were saved are counted.
@@ -735,8 +732,7 @@ namespace XCPro35Demo
 				// empty image is created and saved.
 				if(bMultypage)
 				{
-					int zero = 0;
-					if(PXCp_Error.IS_DS_FAILED(SaveViaImgXChange(ref imgx, zero, txtOutputPDF.Text + "\\" + strPrefix2 + fileNum.ToString() + m_strSaveFmtExt[nSaveFmt], true)))
+					if(PXCp_Error.IS_DS_FAILED(SaveViaImgXChange(ref imgx, 0, txtOutputPDF.Text + "\\" + strPrefix + fileNum.ToString() + m_strSaveFmtExt[nSaveFmt], true)))
 						iSavedImages = 0;
 				}
 			}
