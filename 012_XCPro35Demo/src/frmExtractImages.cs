@@ -538,7 +538,7 @@ namespace XCPro35Demo
 			m_nSaveFmt[12] = 1346590752; //'PCX'
 			m_nSaveFmt[13] =  1145264160; //'DCX'
 
-			m_nSaveFmtBpp[0] = fmt_cnt;
+			m_nSaveFmtBpp[0] = 14;
 			m_nSaveFmtBpp[1] = 13;
 			m_nSaveFmtBpp[2] = 9;
 			m_nSaveFmtBpp[3] = 17;
@@ -547,7 +547,7 @@ namespace XCPro35Demo
 			m_nSaveFmtBpp[6] = 13;
 			m_nSaveFmtBpp[7] = 13;
 			m_nSaveFmtBpp[8] = 13;
-			m_nSaveFmtBpp[9] = fmt_cnt;
+			m_nSaveFmtBpp[9] = 14;
 			m_nSaveFmtBpp[10] = 9;
 			m_nSaveFmtBpp[11] = 1;
 			m_nSaveFmtBpp[12] = 13;
