@@ -277,15 +277,15 @@ namespace XCPro35Demo
 					// created in its place.
 					if (m_pdf != 0)
 					{
-						XCPro35Demo.XCPro35_Defs.PXCp_Delete(m_pdf);
+						XCPro35_Defs.PXCp_Delete(m_pdf);
 						m_pdf = 0;
 					}
 					m_FileSize = XCPro35_Defs.GetFileSize(m_strFileName);
-					XCPro35Demo.XCPro35_Defs.PXCp_Init(out m_pdf, XCPro35_Defs.g_RegKey, XCPro35_Defs.g_DevCode);
-					int res = XCPro35Demo.XCPro35_Defs.PXCp_ReadDocumentW(m_pdf, m_strFileName, 0);
+					XCPro35_Defs.PXCp_Init(out m_pdf, XCPro35_Defs.g_RegKey, XCPro35_Defs.g_DevCode);
+					int res = XCPro35_Defs.PXCp_ReadDocumentW(m_pdf, m_strFileName, 0);
 					if (PXCp_Error.IS_DS_FAILED(res))
 						throw new Exception(PXCp_Error.ShowDSErrorString(res));
-					XCPro35Demo.XCPro35_Defs.PXCp_GetPagesCount(m_pdf, out m_PagesCount);
+					XCPro35_Defs.PXCp_GetPagesCount(m_pdf, out m_PagesCount);
 					txtPages.Text = m_PagesCount.ToString();
 					txtSize.Text = XCPro35_Defs.GetSeparatedString(m_FileSize.ToString());
 					if (!m_bEnabled)
@@ -338,7 +338,7 @@ namespace XCPro35Demo
 		{
 			if (m_pdf > 0)
 			{
-				XCPro35Demo.XCPro35_Defs.PXCp_Delete(m_pdf);
+				XCPro35_Defs.PXCp_Delete(m_pdf);
 				m_pdf = 0;
 			}
 			m_pdf = 0;
@@ -564,8 +564,8 @@ namespace XCPro35Demo
 
 				int pdf_new;
 
-				XCPro35Demo.XCPro35_Defs.PXCp_Init(out pdf_new, XCPro35_Defs.g_RegKey, XCPro35_Defs.g_DevCode);
-				XCPro35_Defs.PXCp_CopyPageRange[] copy_range = new XCPro35Demo.XCPro35_Defs.PXCp_CopyPageRange[pages.Length];
+				XCPro35_Defs.PXCp_Init(out pdf_new, XCPro35_Defs.g_RegKey, XCPro35_Defs.g_DevCode);
+				XCPro35_Defs.PXCp_CopyPageRange[] copy_range = new XCPro35_Defs.PXCp_CopyPageRange[pages.Length];
 				for (int i = 0; i < pages.Length; ++i)
 				{
 					// The user enters pages counted from 1, but the SDK ranges count from 0. Each
@@ -574,11 +574,11 @@ namespace XCPro35Demo
 					copy_range[i].EndPage = pages[i] - 1;
 					copy_range[i].InsertBefore = -1;
 				}
-				int res = XCPro35Demo.XCPro35_Defs.PXCp_InsertPagesTo(m_pdf, pdf_new, copy_range, pages.Length, 0);
+				int res = XCPro35_Defs.PXCp_InsertPagesTo(m_pdf, pdf_new, copy_range, pages.Length, 0);
 				if (PXCp_Error.IS_DS_SUCCESSFUL(res))
-					res = XCPro35Demo.XCPro35_Defs.PXCp_WriteDocumentW(pdf_new, m_strToOutput, 
+					res = XCPro35_Defs.PXCp_WriteDocumentW(pdf_new, m_strToOutput, 
 						XCPro35_Defs.PXCp_CreationDisposition.PXCp_CreationDisposition_Overwrite, 0);
-				XCPro35Demo.XCPro35_Defs.PXCp_Delete(pdf_new);
+				XCPro35_Defs.PXCp_Delete(pdf_new);
 				// A failure is shown, and the dialog stays open with the document loaded.
 				if (PXCp_Error.IS_DS_FAILED(res))
 				{
@@ -588,7 +588,7 @@ namespace XCPro35Demo
 
 				// The source handle is set to 0 here so the Closing handler does not release it a
 				// second time.
-				XCPro35Demo.XCPro35_Defs.PXCp_Delete(m_pdf);
+				XCPro35_Defs.PXCp_Delete(m_pdf);
 				m_pdf = 0;
 				DialogResult = DialogResult.OK;
 				Close();
@@ -608,7 +608,7 @@ namespace XCPro35Demo
 		{
 			if (m_pdf != 0)
 			{
-				XCPro35Demo.XCPro35_Defs.PXCp_Delete(m_pdf);
+				XCPro35_Defs.PXCp_Delete(m_pdf);
 				m_pdf = 0;
 			}
 		}
