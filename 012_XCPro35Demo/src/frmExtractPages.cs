@@ -339,7 +339,6 @@ namespace XCPro35Demo
 			if (m_pdf > 0)
 			{
 				XCPro35_Defs.PXCp_Delete(m_pdf);
-				m_pdf = 0;
 			}
 			m_pdf = 0;
 			m_PagesCount = 0;
