@@ -100,7 +100,7 @@ namespace XCPro35Demo_aspnet
 				if(m_iVers[i] != (int)m_CurVer)
 					cmbNewVer.Items.Add(m_sVers[i]);
 			}
-			cmbNewVer.SelectedIndex = Math.Min((int)m_CurVer - 16, cmbNewVer.Items.Count - 1);
+			cmbNewVer.SelectedIndex = Math.Min(m_CurVer - XCPro35_Defs.PXC_SpecVersion.PXC_SpecVersion_1_0, cmbNewVer.Items.Count - 1);
 		}
 
 
@@ -138,7 +138,7 @@ namespace XCPro35Demo_aspnet
 				XCPro35_Defs.PXC_SpecVersion curver;
 				XCPro35_Defs.PXCp_GetSpecVersion(pdf, out curver);
 				m_CurVer = curver;				
-				txtCurVer.Text = m_sVers[(int)m_CurVer-16];
+				txtCurVer.Text = m_sVers[m_CurVer - XCPro35_Defs.PXC_SpecVersion.PXC_SpecVersion_1_0];
 				cmbNewVer.Enabled = true;
 				txtInputPDF.Text = URL;
 
