@@ -72,11 +72,10 @@ namespace XCPro35Demo_aspnet
 
 		public static void DisplayRes(bool bError, string text, Label lblStatus)
 		{
-			WebControl w = lblStatus;
 			if (bError == true)
-				w.ForeColor = Color.Red;
+				lblStatus.ForeColor = Color.Red;
 			else
-				w.ForeColor = Color.Black;
+				lblStatus.ForeColor = Color.Black;
 			lblStatus.Text = "Result: " + text;
 		}
 
