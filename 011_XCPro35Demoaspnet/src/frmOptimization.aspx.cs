@@ -79,7 +79,6 @@ namespace XCPro35Demo_aspnet
 				return;
 			}
 			
-			string destName = srcdir +"\\Result.pdf";
 			for( int i = 0; i < URL.Length; i++)
 			{
 				if( URL[i] != null)
