@@ -192,16 +192,16 @@ namespace XCPro35Demo_aspnet
 					if( ctrl is WebControl)
 					{
 						WebControl txtBox = (WebControl)ctrl;
-						bool bIgnore = true;
+						bool bChange = true;
 						foreach (string str in strIgnore)
 						{
 							if( txtBox.ID == str )
 							{
-								bIgnore = false;
+								bChange = false;
 								break;
 							}
 						}
-						if( bIgnore )
+						if( bChange )
 							txtBox.Enabled = bEnable;
 					}
 				}
