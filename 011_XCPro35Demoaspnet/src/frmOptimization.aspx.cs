@@ -34,8 +34,8 @@ namespace XCPro35Demo_aspnet
 		{
 			for(int i = 1; i < tblMain.Rows.Count; i++)
 			{
-				HtmlTableCell hrow = tblMain.Rows[i].Cells[0];
-				ShowAnotherControl(hrow.Controls, true);
+				HtmlTableCell cell = tblMain.Rows[i].Cells[0];
+				ShowAnotherControl(cell.Controls, true);
 				btnProcess.Visible = true;
 				btnRefresh.Visible = false;
 			}
@@ -52,15 +52,15 @@ namespace XCPro35Demo_aspnet
 			int GoodCnt = 0;
 			for(int i = 1; i < tblMain.Rows.Count; i++)
 			{
-				HtmlTableCell hrow = tblMain.Rows[i].Cells[0];
-				// inlclude an empty label in the hrow so we can display file info in it.
+				HtmlTableCell cell = tblMain.Rows[i].Cells[0];
+				// inlclude an empty label in the cell so we can display file info in it.
 				Label lbl = new Label();
 				lbl.Attributes.Add("runat", "server");
 				lbl.ID = "lblFileName"+i;
 				lbl.Text = "No File";
-				hrow.Controls.Add(lbl);
+				cell.Controls.Add(lbl);
 				
-				ShowAnotherControl(hrow.Controls, false);
+				ShowAnotherControl(cell.Controls, false);
 				HtmlInputFile fl = (HtmlInputFile)tblMain.Rows[i].Cells[0].Controls[0];
 				if( fl.PostedFile.ContentLength > 0 )
 				{
