@@ -1,4 +1,4 @@
-Imports XcPro35_Defs
+Imports XcPro35Demo.XCPro35_Defs
 Imports System.Runtime.InteropServices
 Imports System.IO
 
@@ -44,7 +44,7 @@ Public Class frmTextExtraction
         cmbUndecodedChars.SelectedIndex = 0
     End Sub
 
-    Private Sub frmTextExtraction_Closing(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Closed
+    Private Sub frmTextExtraction_Closed(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Closed
         If m_pdf <> 0 Then
             PXCp_Delete(m_pdf)
             m_pdf = 0
@@ -114,8 +114,7 @@ Public Class frmTextExtraction
                 'this code get text information using Unicode (in purpose of text analize)
                 r = PXCp_ET_GetPageContentAsTextW(m_pdf, i, m_TextComposeOptions, pText, textLen)
                 ' textLen counts UTF-16 characters, so exactly that many are read from pText.
-                Dim str As String = Marshal.PtrToStringUni(pText, textLen)
-                writer.Write(str)
+                writer.Write(Marshal.PtrToStringUni(pText, textLen))
 
                 ' Separators go only between pages, never after the last one.
                 If i < m_PagesCount - 1 Then
@@ -160,8 +159,7 @@ Public Class frmTextExtraction
 
         ' The previous document is already released, so cancelling this dialog leaves no document
         ' open.
-        Dim d As DialogResult = openFileDlg.ShowDialog()
-        If d = System.Windows.Forms.DialogResult.OK Then
+        If openFileDlg.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
             If openFileDlg.FileName = "" Then Return
             m_strInputFile = openFileDlg.FileName
             txtPDF.Text = m_strInputFile
@@ -186,8 +184,7 @@ Finish:
     End Sub
 
     Private Sub btnTxt_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnTxt.Click
-        Dim d As DialogResult = saveFileDlg.ShowDialog()
-        If d = System.Windows.Forms.DialogResult.OK Then
+        If saveFileDlg.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
             m_strOutputFile = saveFileDlg.FileName
             txtTxt.Text = m_strOutputFile
         End If
