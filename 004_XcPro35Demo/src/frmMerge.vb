@@ -43,24 +43,22 @@ Public Class frmMerge
 
                 Dim pagesCount As Integer = 0
                 Dim hDoc As Integer = 0
-                Dim strResult As String
+                Dim nRet As Integer
 
                 Dim strFileName As String
 
                 strFileName = openFileDlg.FileName
 
-                strResult = 0
+                nRet = PXCp_Init(hDoc, g_RegKey, g_DevCode)
 
-                strResult = PXCp_Init(hDoc, g_RegKey, g_DevCode)
+                nRet = PXCp_ReadDocumentW(hDoc, strFileName, 0)
 
-                strResult = PXCp_ReadDocumentW(hDoc, strFileName, 0)
-
-                If IS_DS_FAILED(strResult) Then
+                If IS_DS_FAILED(nRet) Then
                     PXCp_Delete(hDoc)
-                    Throw New Exception(ShowDSErrorString(strResult))
+                    Throw New Exception(ShowDSErrorString(nRet))
                 End If
 
-                strResult = PXCp_GetPagesCount(hDoc, pagesCount)
+                nRet = PXCp_GetPagesCount(hDoc, pagesCount)
 
                 AddToList(strFileName, pagesCount)
 
@@ -118,11 +116,11 @@ Public Class frmMerge
             Dim idxItem As Integer
 
             Dim hDoc As Integer = 0
-            Dim strResult As Integer
+            Dim nRet As Integer
 
-            strResult = PXCp_Init(hDoc, g_RegKey, g_DevCode)
+            nRet = PXCp_Init(hDoc, g_RegKey, g_DevCode)
 
-            strResult = PXCp_ReadDocumentW(hDoc, lstView.Items.Item(0).Text, 0)
+            nRet = PXCp_ReadDocumentW(hDoc, lstView.Items.Item(0).Text, 0)
 
             Dim strFileName As String
             Dim hAppend As Integer
@@ -132,34 +130,34 @@ Public Class frmMerge
             ' order.
             For idxItem = 1 To lstView.Items.Count - 1
                 ' The first failure, of the base or of an appended file, ends the merge.
-                If IS_DS_FAILED(strResult) Then Exit For
-                strResult = PXCp_Init(hAppend, g_RegKey, g_DevCode)
+                If IS_DS_FAILED(nRet) Then Exit For
+                nRet = PXCp_Init(hAppend, g_RegKey, g_DevCode)
 
                 strFileName = lstView.Items.Item(idxItem).Text
 
-                strResult = PXCp_ReadDocumentW(hAppend, strFileName, 0)
+                nRet = PXCp_ReadDocumentW(hAppend, strFileName, 0)
 
                 ' A bound of 1 gives two elements; only the first is filled, matching the range
                 ' count of 1 passed below.
                 Dim copyPageRange(1) As PXCp_CopyPageRange
 
                 copyPageRange(0).StartPage = 0
-                If IS_DS_SUCCESSFUL(strResult) Then strResult = PXCp_GetPagesCount(hAppend, pageCountAppend)
+                If IS_DS_SUCCESSFUL(nRet) Then nRet = PXCp_GetPagesCount(hAppend, pageCountAppend)
                 ' Page numbers are zero-based and the range is inclusive: a 5-page file copies
                 ' pages 0 to 4.
                 copyPageRange(0).EndPage = pageCountAppend - 1
                 copyPageRange(0).InsertBefore = -1
 
-                If IS_DS_SUCCESSFUL(strResult) Then strResult = PXCp_InsertPagesTo(hAppend, hDoc, copyPageRange, 1, 0)
+                If IS_DS_SUCCESSFUL(nRet) Then nRet = PXCp_InsertPagesTo(hAppend, hDoc, copyPageRange, 1, 0)
 
                 PXCp_Delete(hAppend)
             Next
 
-            If IS_DS_SUCCESSFUL(strResult) Then strResult = PXCp_WriteDocumentW(hDoc, m_strToOutput, PXCp_CreationDisposition.PXCp_CreationDisposition_Overwrite, 0)
+            If IS_DS_SUCCESSFUL(nRet) Then nRet = PXCp_WriteDocumentW(hDoc, m_strToOutput, PXCp_CreationDisposition.PXCp_CreationDisposition_Overwrite, 0)
 
             PXCp_Delete(hDoc)
 
-            If IS_DS_FAILED(strResult) Then Throw New Exception(ShowDSErrorString(strResult))
+            If IS_DS_FAILED(nRet) Then Throw New Exception(ShowDSErrorString(nRet))
 
         Catch ex As Exception
             MessageBox.Show(ex.Message, "PDF Toolbox", MessageBoxButtons.OK, MessageBoxIcon.Error)

@@ -62,7 +62,6 @@ Public Class frmOptimization
         btnRemove.Enabled = False
         btnRemoveAll.Enabled = False
         btnOK.Enabled = False
-        btnOK.Enabled = False
         ' Select is left enabled because it is the only way to add a file, and adding one calls
         ' EnableAll.
         btnSelect.Enabled = True
@@ -77,7 +76,6 @@ Public Class frmOptimization
         'pages count
         lstItem.SubItems.Add(PagesCount.ToString)
         'File size
-        strFileSize = FileSize.ToString
         strFileSize = GetSeparatedString(FileSize.ToString)
         ' This fills the third column, the size before. The OK handler appends the fourth.
         lstItem.SubItems.Add(strFileSize)
