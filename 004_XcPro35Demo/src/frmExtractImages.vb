@@ -157,8 +157,6 @@ Public Class frmExtractImages
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
         Dim nPageStart As Integer = Convert.ToInt32(udFromPage.Value)
         Dim nPageEnd As Integer = Convert.ToInt32(udToPage.Value)
-        Dim strImgPrefix As String = txtImagePrefix.Text '  Prefix for each saved image
-        If strImgPrefix = "" Then strImgPrefix = "IMG"
         Dim retCode As Integer = 0
         '  File number for single image
         Dim file_no As Integer = 1
@@ -171,7 +169,7 @@ Public Class frmExtractImages
         Dim nSelFmtIndex As Integer = cmbFmtSave.SelectedIndex
         Dim img As Integer = 0
         Dim nImgCount As Integer
-        Dim page As Integer
+        Dim hImage As Integer
         Dim xcPage As Integer
         ' The checkbox is enabled only for GIF, TIFF and DCX, so a box left checked under another
         ' format still yields one file per image.
@@ -182,7 +180,7 @@ Public Class frmExtractImages
             retCode = PXCp_ImageGetCountOnPage(m_pdf, nPage, nImgCount)
             For nImg As Integer = 0 To nImgCount - 1
                 Dim matrix As New PXC_Matrix
-                retCode = PXCp_ImageGetFromPage(m_pdf, nPage, nImg, page, matrix)
+                retCode = PXCp_ImageGetFromPage(m_pdf, nPage, nImg, hImage, matrix)
                 Dim sfo As New PXCp_SaveImageOptions
                 '  Saving extracted image via XCPro35
                 If optSavePro.Checked Then
@@ -203,10 +201,10 @@ Public Class frmExtractImages
                     Else
                         sfo.bAppendToExisting = 0
                     End If
-                    retCode = PXCp_SaveDocImageIntoFileW(m_pdf, page, txtOutputPDF.Text + "\\" + prefix + file_no.ToString() + m_strSaveFmtExt(nSelFmtIndex), sfo)
+                    retCode = PXCp_SaveDocImageIntoFileW(m_pdf, hImage, txtOutputPDF.Text + "\\" + prefix + file_no.ToString() + m_strSaveFmtExt(nSelFmtIndex), sfo)
                 Else
                     '  Saving extracted image via ImgXChange 
-                    retCode = PXCp_GetDocImageAsXCPage(m_pdf, page, xcPage)
+                    retCode = PXCp_GetDocImageAsXCPage(m_pdf, hImage, xcPage)
                     ' img is passed ByRef. When saving per image, it is written and reset to 0 on
                     ' each call. In multipage mode it keeps collecting pages across the loop.
                     If IS_DS_SUCCESSFUL(retCode) Then retCode = SaveViaImgXChange(img, xcPage, txtOutputPDF.Text + "\\" + prefix + file_no.ToString() + m_strSaveFmtExt(nSelFmtIndex), Not bMultipage)

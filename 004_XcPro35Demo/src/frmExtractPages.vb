@@ -232,17 +232,14 @@ Public Class frmExtractPages
         ' OnError clears both paths, so after a failed load OK does nothing until a new input is
         ' read.
         If Not m_strFileName = "" And Not m_strToOutput = "" Then
-            Dim selected_pages_str As String = txtSelectedPage.Text
-            Dim pages As Integer() = GetPagesArray(selected_pages_str, m_PagesCount)
+            Dim pages As Integer() = GetPagesArray(txtSelectedPage.Text, m_PagesCount)
             If pages.Length = 0 Then
                 MessageBox.Show("No page to extract is selected", "PDF Toolbox", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Return
             End If
             Dim retval As Integer = -1
             Dim pdf As Integer
-            Dim ptr As Integer
             RemoveIdentity(pages)
-            ptr = pages.Length
 
             retval = PXCp_Init(pdf, g_RegKey, g_DevCode)
             ' These ReDim bounds make pages.Length + 1 elements. Only the first pages.Length are
