@@ -108,19 +108,19 @@ Public Class frmCopyPage
             MessageBox.Show("Start page number can't be larger than End page number")
             Return
         End If
-        Dim intSrc As Int32
+        Dim hDest As Int32
         Dim lRes As Int32
-        lRes = PXCp_Init(intSrc, g_RegKey, g_DevCode)
-        Dim SourcePDF(0) As PXCp_CopyPageRange
-        SourcePDF(0).StartPage = iStart
-        SourcePDF(0).EndPage = iEnd
-        SourcePDF(0).InsertBefore = -1
-        ' The selected pages from m_pdf end up in intSrc, the freshly initialised document that is
+        lRes = PXCp_Init(hDest, g_RegKey, g_DevCode)
+        Dim copyPageRange(0) As PXCp_CopyPageRange
+        copyPageRange(0).StartPage = iStart
+        copyPageRange(0).EndPage = iEnd
+        copyPageRange(0).InsertBefore = -1
+        ' The selected pages from m_pdf end up in hDest, the freshly initialised document that is
         ' written out next.
-        lRes = PXCp_InsertPagesTo(m_pdf, intSrc, SourcePDF, 1, 0)
+        lRes = PXCp_InsertPagesTo(m_pdf, hDest, copyPageRange, 1, 0)
         ' An existing file at the output path is replaced.
-        If IS_DS_SUCCESSFUL(lRes) Then lRes = PXCp_WriteDocumentW(intSrc, m_strToOutput, PXCp_CreationDisposition.PXCp_CreationDisposition_Overwrite, 0)
-        PXCp_Delete(intSrc)
+        If IS_DS_SUCCESSFUL(lRes) Then lRes = PXCp_WriteDocumentW(hDest, m_strToOutput, PXCp_CreationDisposition.PXCp_CreationDisposition_Overwrite, 0)
+        PXCp_Delete(hDest)
         ' A failure is shown and the dialog does not end with OK.
         If IS_DS_FAILED(lRes) Then
             ShowDSErrorString(Me, lRes)

@@ -179,7 +179,7 @@ Partial Public Class frmOutlines
 
         Dim bmAdd As New frmAddOutline(False, m_PagesCount)
 
-        Dim NewFromtHandle As Integer
+        Dim NewItemHandle As Integer
         If DialogResult.OK = bmAdd.ShowDialog(Me) Then
             Dim bmInfo As New XCPro35_Defs.PXCp_BMInfo()
             Dim dest As New XCPro35_Defs.PXCp_BMDestination()
@@ -211,7 +211,7 @@ Partial Public Class frmOutlines
             Dim status As Int32
             ' PBM_APPEND under the selected item corresponds to adding the tree node as a child of
             ' Selected below.
-            status = XCPro35_Defs.PXCp_BMInsertItem(m_pdf, CInt(Selected.Tag), XCPro35_Defs.PXCp_OutlinePos.PBM_APPEND, NewFromtHandle, bmInfo)
+            status = XCPro35_Defs.PXCp_BMInsertItem(m_pdf, CInt(Selected.Tag), XCPro35_Defs.PXCp_OutlinePos.PBM_APPEND, NewItemHandle, bmInfo)
             ' The unmanaged title and URL are freed only after the SDK call returns, since bmInfo
             ' carries raw pointers to them.
             System.Runtime.InteropServices.Marshal.FreeHGlobal(bmInfo.TitleW)
@@ -220,7 +220,7 @@ Partial Public Class frmOutlines
             End If
 
             Dim newNode As TreeNode = Selected.Nodes.Add(bmAdd.m_sTitle)
-            newNode.Tag = NewFromtHandle
+            newNode.Tag = NewItemHandle
         End If
     End Sub
     ''------------------------------------------------------------------------------------------

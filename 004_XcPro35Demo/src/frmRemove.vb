@@ -12,7 +12,6 @@ Partial Public Class frmRemove
     Private Sub btnInputPDF_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnInputPDF.Click
         openFileDlg.Filter = "PDF Files|*.pdf"
         If System.Windows.Forms.DialogResult.OK = openFileDlg.ShowDialog Then
-            Dim e1 As Exception
             Dim PXCpRetCode As Integer
             Try
                 Dim strPath As String
@@ -35,7 +34,7 @@ Partial Public Class frmRemove
                 udPage.Value = 1
                 txtInputPDF.Text = strPath
                 EnableAll(True)
-            Catch e1
+            Catch e1 As Exception
                 ' Clears the handle, page count and output path and disables the controls.
                 OnError()
                 MessageBox.Show(e1.Message, "PDF Toolbox", MessageBoxButtons.OK, MessageBoxIcon.Error)
