@@ -49,7 +49,7 @@ Public Class frmWatermark
     ''' <summary>
     ''' The order must match m_ModeNames, because m_ModeID indexes both arrays.
     ''' </summary>
-    Private m_TRModes As String() = {PXC_TextRenderingMode.PXC_TextRendering_Fill, _
+    Private m_TRModes As PXC_TextRenderingMode() = {PXC_TextRenderingMode.PXC_TextRendering_Fill, _
             PXC_TextRenderingMode.PXC_TextRendering_Stroke, PXC_TextRenderingMode.PXC_TextRendering_FillStroke, _
             PXC_TextRenderingMode.PXC_TextRendering_Invisible}
 
@@ -220,15 +220,11 @@ Public Class frmWatermark
                     XCPro35_Defs.StringToShortArr(m_FontNames(m_FontID), wk.m_FontName)
                     ' Convert.ToInt32 throws on empty or non-numeric text. The Catch below reports
                     ' the exception and nothing is written.
-                    Dim fontSize As Int32 = Convert.ToInt32(txtFontSize.Text)
-                    wk.m_FontSize = fontSize
+                    wk.m_FontSize = Convert.ToInt32(txtFontSize.Text)
 
-                    wk.m_Mode = CType( _
-                        m_TRModes(m_ModeID), _
-                        PXC_TextRenderingMode)
+                    wk.m_Mode = m_TRModes(m_ModeID)
 
-                    Dim lineWidth As Int32 = Convert.ToInt32(txtLineWidth.Text)
-                    wk.m_LineWidth = lineWidth
+                    wk.m_LineWidth = Convert.ToInt32(txtLineWidth.Text)
 
                     Dim R As Byte = colorDlg.Color.R
                     Dim G As Byte = colorDlg.Color.G
@@ -255,10 +251,8 @@ Public Class frmWatermark
                     End If
                     wk.m_PlaceType = CType((nPage - 1), PXC_WaterPlaceType)
                     wk.m_ImagePageNumber = 0
-                    Dim width As Int32 = Convert.ToInt32(txtWidth.Text)
-                    Dim height As Int32 = Convert.ToInt32(txtHeight.Text)
-                    wk.m_Width = width
-                    wk.m_Height = height
+                    wk.m_Width = Convert.ToInt32(txtWidth.Text)
+                    wk.m_Height = Convert.ToInt32(txtHeight.Text)
                     wk.m_TransColor = -1
                     If m_bKeepAspect = True Then
                         wk.m_bKeepAspect = 1
