@@ -29,7 +29,9 @@ Partial Public Class frmPDFVer
        "Ver. 1.2", "Ver. 1.3", "Ver. 1.4", "Ver. 1.5", "Ver. 1.6"} 'Array of the
     'string values of the versions
 
-    Private m_iVers() As Integer = New Integer() {16, 17, 18, 19, 20, 21, 22}
+    Private m_iVers() As Integer = New Integer() {PXC_SpecVersion.PXC_SpecVersion_1_0, _
+       PXC_SpecVersion.PXC_SpecVersion_1_1, PXC_SpecVersion.PXC_SpecVersion_1_2, PXC_SpecVersion.PXC_SpecVersion_1_3, _
+       PXC_SpecVersion.PXC_SpecVersion_1_4, PXC_SpecVersion.PXC_SpecVersion_1_5, PXC_SpecVersion.PXC_SpecVersion_1_6}
     'Array of the enum integer values of the versions
 
     Private m_strToOutput As String 'Name of output file
@@ -48,7 +50,7 @@ Partial Public Class frmPDFVer
             End If
         Next
         'By default the version next to the current one is selected
-        Dim iSel As Integer = m_CurVer - 16
+        Dim iSel As Integer = m_CurVer - PXC_SpecVersion.PXC_SpecVersion_1_0
         ' Because the current version is left out of the combo, the index of the current version
         ' in m_sVers picks the next higher version. For example, current 20 (Ver. 1.4) gives index
         ' 4, which is "Ver. 1.5". For current 22 the index 6 is past the last of six items, so it
@@ -107,7 +109,7 @@ Partial Public Class frmPDFVer
                 PXCp_GetSpecVersion(m_pdf, m_CurVer)
 
                 'Display version
-                Me.txtCurVer.Text = m_sVers(m_CurVer - 16)
+                Me.txtCurVer.Text = m_sVers(m_CurVer - PXC_SpecVersion.PXC_SpecVersion_1_0)
 
                 'Enable work with versions
                 Me.cmbNewVer.Enabled = True
